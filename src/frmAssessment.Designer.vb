@@ -1,0 +1,51 @@
+Partial Class frmAssess
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ClassGrid As DataGridView
+    Friend WithEvents ToolStripButton7 As ToolStripButton
+    Friend WithEvents ToolStripButton8 As ToolStripButton
+    Friend WithEvents Timer1 As Timer
+    Friend WithEvents SplitContainer6 As SplitContainer
+    Friend WithEvents SOLVAVOFeatureGrid As DataGridView
+    Friend WithEvents MSIDFlag As ToolStripStatusLabel
+    Friend WithEvents FileToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents NewToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents OpenToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As ToolStripSeparator
+    Friend WithEvents SaveAsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As ToolStripSeparator
+    Friend WithEvents ReportToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As ToolStripSeparator
+    Friend WithEvents CloseToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStrip4 As ToolStrip
+    Friend WithEvents ToolStripButton9 As ToolStripButton
+    Friend WithEvents ToolStripButton10 As ToolStripButton
+    Friend WithEvents ToolStripButton11 As ToolStripButton
+    Friend WithEvents ToolStripButton12 As ToolStripButton
+    Friend WithEvents ToolStripLabel2 As ToolStripLabel
+    Friend WithEvents RecentFilesToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents File1ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents File2ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents File3ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents File4ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents File5ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents File6ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents File7ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents File8ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents File9ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents File10ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem4 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+    Friend WithEvents ToolStripLabel1 As ToolStripLabel
+    Friend WithEvents ToolStripSeparator3 As ToolStripSeparator
+    Friend WithEvents ToolStripButton5 As ToolStripButton
+    Friend WithEvents RankingGrid As DataGridView
+    Friend WithEvents HelpToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ShowMeHelpCentreToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents EditToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents OpenLandAndFeatureManagerToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents DeleteFeatureToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ContextMenuStrip1 As ContextMenuStrip
+    Friend WithEvents OpenLandAndFeatureManagerToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents DeleteFeatureToolStripMenuItem1 As ToolStripMenuItem
+End Class
