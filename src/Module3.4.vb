@@ -4,7 +4,7 @@ Partial Module Module3
     ''' Returns True when [SNH-Impact-Factor-Parameters] has a row for this SNHID and PID, and
     ''' writes the TeltaFen paragraph. LID is not used.
     ''' </summary>
-    Public Function feature_teltafen_guidance_report_old(writer As Object, LID, SNHID, PID) As Boolean
+    Public Function feature_teltafen_guidance_report_old(writer As Object, LID As Object, SNHID As Object, PID As Object) As Boolean
 
         Dim database2 As DAO.Database
         Dim dbengine As DAO.DBEngine
@@ -46,7 +46,7 @@ Partial Module Module3
     ''' parameter filter and LID = 0 turns off the land-selection filters. Returns True when any
     ''' [Feature-Impact] row exists, even if every guidance row is then filtered out.
     ''' </summary>
-    Public Function feature_guidance_report(writer As Object, LID, FID, PID) As Boolean
+    Public Function feature_guidance_report(writer As Object, LID As Object, FID As Object, PID As Object) As Boolean
 
         Dim database2 As DAO.Database
         Dim dbengine As DAO.DBEngine

@@ -256,7 +256,7 @@ ex:
     ''' of its lowest value, scales it by FT and sums. For example, max 4 and min -6 with FT 2 adds
     ''' 12. If tp has no impacts, this returns 0.
     ''' </summary>
-    Public Function calc_max_value(ByVal tp As Object, ByVal FT) As Object
+    Public Function calc_max_value(ByVal tp As Object, ByVal FT As Object) As Object
 
         ' will be the maximum of the max 
         ' and abs of min sum for that impact type
