@@ -179,7 +179,7 @@ dispense2:
     ''' Searches the whole tree, child levels included. When several nodes share the key the last
     ''' one found stays selected; when none match the selection is left unchanged.
     ''' </summary>
-    Private Sub Select_TV_node(ByVal tvc As TreeView, ByVal key As String)
+    Public Sub Select_TV_node(ByVal tvc As TreeView, ByVal key As String)
         Dim TreeNodes As TreeNode() = tvc.Nodes.Find(key, True)
         For Each tnode As TreeNode In TreeNodes
             tvc.Focus()

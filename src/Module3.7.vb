@@ -25,7 +25,7 @@ Partial Module Module3
 
         Dim impactname As Object
 
-        impactname = TeltaFen_impact_details(IID, 1)
+        impactname = get_TeltaFen_impact_details(IID, 1)
 
         If title = "" Then
 

@@ -14,7 +14,7 @@ Partial Module Module3
 
         ' Every bar in all three tables is scaled against this one value, so bar lengths are
         ' comparable across rows and themes.
-        maxsize = unweighted_size_group(0, 0)
+        maxsize = get_unweighted_size_group(0, 0)
 
         Dim e, p As Object
         Dim q, r, s, ETot1, Tot1, NTot1, ETot2, Tot2, NTot2, diffID As Object
@@ -67,7 +67,7 @@ Partial Module Module3
 
                     writer.WriteLine("<tr>")
 
-                    e = impact_name_central(p, i, 2)
+                    e = get_impact_name_central(p, i, 2)
 
                     ' The name is written unescaped into the alt attribute and the cell text.
                     e = Replace(e, "&", "and")

@@ -12,7 +12,7 @@ Partial Module Module4
         End If
 
         Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
-        Dim mydbe As DAO.DBEngine = Activator.CreateInstance(t)
+        Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
         db = mydbe.OpenDatabase(nuts3db, False, False, "MS Access;PWD=<password>")
@@ -84,7 +84,7 @@ Partial Module Module4
         ' gets the first GeoDataID for a PID
 
         Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
-        Dim mydbe As DAO.DBEngine = Activator.CreateInstance(t)
+        Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
         db = mydbe.OpenDatabase(nuts3db, False, False, "MS Access;PWD=<password>")
@@ -115,7 +115,7 @@ Partial Module Module4
         ' gets the GeoDataID for a MapID
 
         Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
-        Dim mydbe As DAO.DBEngine = Activator.CreateInstance(t)
+        Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
         db = mydbe.OpenDatabase(nuts3db, False, False, "MS Access;PWD=<password>")
@@ -142,7 +142,7 @@ Partial Module Module4
         ' tp = 1 - name, 2 - desc, 3 - table, 4 - field, 5 - ref id, 6 - map id
 
         Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
-        Dim mydbe As DAO.DBEngine = Activator.CreateInstance(t)
+        Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
         db = mydbe.OpenDatabase(nuts3db, False, False, "MS Access;PWD=<password>")
@@ -185,7 +185,7 @@ Partial Module Module4
         ' gets the NUTS3 code for a NUTS3_ID
 
         Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
-        Dim mydbe As DAO.DBEngine = Activator.CreateInstance(t)
+        Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
         db = mydbe.OpenDatabase(nuts3db, False, False, "MS Access;PWD=<password>")
@@ -212,7 +212,7 @@ Partial Module Module4
         ' gets quess1 data based on NUTS3_systemID as in OSCAR
 
         Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
-        Dim mydbe As DAO.DBEngine = Activator.CreateInstance(t)
+        Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
         Dim OOp_dbase = "D:\Work\EC OSCAR project\VB and DB\dbases\new_oscar_operations_UK.mdb"
@@ -249,7 +249,7 @@ Partial Module Module4
         ' calls the function that returns the most likely RVC class based on the percentage of farms
 
         Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
-        Dim mydbe As DAO.DBEngine = Activator.CreateInstance(t)
+        Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
         Dim OOp_dbase = "D:\Work\EC OSCAR project\VB and DB\dbases\new_oscar_operations_UK.mdb"
@@ -313,7 +313,7 @@ Partial Module Module4
         ' calls the function that returns the most likely RVC class based on the percentage of farms
 
         Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
-        Dim mydbe As DAO.DBEngine = Activator.CreateInstance(t)
+        Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
         ' Each NUTS0_ID reads its own database file, whose name ends in that ID.
@@ -383,7 +383,7 @@ Partial Module Module4
         ' tp = 2 - utilised agricultural area
 
         Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
-        Dim mydbe As DAO.DBEngine = Activator.CreateInstance(t)
+        Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
         db = mydbe.OpenDatabase(nuts3db, False, False, "MS Access;PWD=<password>")
@@ -421,7 +421,7 @@ Partial Module Module4
         ' gets field fname of table tbn for a NUTS3 code
 
         Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
-        Dim mydbe As DAO.DBEngine = Activator.CreateInstance(t)
+        Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
         db = mydbe.OpenDatabase(nuts3db, False, False, "MS Access;PWD=<password>")
@@ -458,7 +458,7 @@ Partial Module Module4
         ' finds the latest SOLVAVO year as in SOLVAVO tables
         get_latest_SOLVAVO_year = Nothing
         Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
-        Dim mydbe As DAO.DBEngine = Activator.CreateInstance(t)
+        Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
         db = mydbe.OpenDatabase(efadb, False, False, "MS Access;PWD=<password>")
@@ -485,7 +485,7 @@ Partial Module Module4
         ' tp = 5 - unique id
 
         Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
-        Dim mydbe As DAO.DBEngine = Activator.CreateInstance(t)
+        Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
         db = mydbe.OpenDatabase(efadb, False, False, "MS Access;PWD=<password>")
@@ -529,7 +529,7 @@ Partial Module Module4
         convert_to_class = Nothing
 
         Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
-        Dim mydbe As DAO.DBEngine = Activator.CreateInstance(t)
+        Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
         db = mydbe.OpenDatabase(efadb, False, False, "MS Access;PWD=<password>")
@@ -558,7 +558,7 @@ Partial Module Module4
         is_it_convert_to_class = Nothing
 
         Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
-        Dim mydbe As DAO.DBEngine = Activator.CreateInstance(t)
+        Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
         db = mydbe.OpenDatabase(efadb, False, False, "MS Access;PWD=<password>")
@@ -584,7 +584,7 @@ Partial Module Module4
         ' gets the tolerance as in Maps for specified MapID
 
         Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
-        Dim mydbe As DAO.DBEngine = Activator.CreateInstance(t)
+        Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
         db = mydbe.OpenDatabase(efadb, False, False, "MS Access;PWD=<password>")

@@ -23,10 +23,10 @@ Partial Module SOLVAVORules
         Dim Max_sp_new
         Dim CC_max_sps_new
         Dim test_species_no
-        ' Each call creates its own DAO engine from this CLSID and opens the farm database, which
+        ' Each call creates its own DAO engine and opens the farm database, which
         ' is closed again at the_end.
         Dim jetEngine As Guid = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
-        dbEngine2 = Activator.CreateInstance(Type.GetTypeFromCLSID(jetEngine))
+        dbEngine2 = New DAO.DBEngine
         db2 = dbEngine2.OpenDatabase(current_fmdb, False, False)
 
         'Get all CC species groups selected from 59 and 105
@@ -139,10 +139,10 @@ the_end:
         Dim arranged_assessment
         Dim db1, db2 As DAO.Database
         Dim jetEngine As Guid = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
-        dbEngine1 = Activator.CreateInstance(Type.GetTypeFromCLSID(jetEngine))
+        dbEngine1 = New DAO.DBEngine
         db1 = dbEngine1.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
         jetEngine = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
-        dbEngine2 = Activator.CreateInstance(Type.GetTypeFromCLSID(jetEngine))
+        dbEngine2 = New DAO.DBEngine
         db2 = dbEngine2.OpenDatabase(current_fmdb, False, False)
         ' Single quotes are doubled so the assessment name can sit inside a quoted SQL literal.
         arranged_assessment = Replace(current_assessment, "'", "''")
@@ -256,10 +256,10 @@ the_end:
         Dim dbEngine1, dbEngine2 As DAO.DBEngine
         Dim db1, db2 As DAO.Database
         Dim jetEngine As Guid = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
-        dbEngine1 = Activator.CreateInstance(Type.GetTypeFromCLSID(jetEngine))
+        dbEngine1 = New DAO.DBEngine
         db1 = dbEngine1.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
         jetEngine = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
-        dbEngine2 = Activator.CreateInstance(Type.GetTypeFromCLSID(jetEngine))
+        dbEngine2 = New DAO.DBEngine
         db2 = dbEngine2.OpenDatabase(current_fmdb, False, False)
 
         efafeaturearray = "SELECT * from [Rules - Invalid Parameters] where [MSID] = " & MSID & " and [EID] = " & EID & " and [FID] = " & FID & " and [SOLVAVO Year] = " & solvavo_year
@@ -334,7 +334,7 @@ the_end:
         Dim db3 As DAO.Database
         Dim arranged_assessment
         Dim jetEngine As Guid = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
-        dbEngine3 = Activator.CreateInstance(Type.GetTypeFromCLSID(jetEngine))
+        dbEngine3 = New DAO.DBEngine
         db3 = dbEngine3.OpenDatabase(current_fmdb, False, False)
         arranged_assessment = Replace(current_assessment, "'", "''")
 
@@ -421,10 +421,10 @@ the_end:
         Dim dbEngine1, dbEngine2 As DAO.DBEngine
         Dim db1, db2 As DAO.Database
         Dim jetEngine As Guid = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
-        dbEngine1 = Activator.CreateInstance(Type.GetTypeFromCLSID(jetEngine))
+        dbEngine1 = New DAO.DBEngine
         db1 = dbEngine1.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
         jetEngine = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
-        dbEngine2 = Activator.CreateInstance(Type.GetTypeFromCLSID(jetEngine))
+        dbEngine2 = New DAO.DBEngine
         db2 = dbEngine2.OpenDatabase(current_fmdb, False, False)
 
         'Get the required features for this element
@@ -515,7 +515,7 @@ the_end:
         Dim isvalid As Boolean = False
 
         Dim jetEngine As Guid = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
-        dbEngine = Activator.CreateInstance(Type.GetTypeFromCLSID(jetEngine))
+        dbEngine = New DAO.DBEngine
         db = dbEngine.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
 
         sqlstring = "SELECT * from [Rules - Species] where [Member State ID] = " & MSID & " and [Element ID] = " & EID & " and [Species ID] = " & SpID & " and [SOLVAVO Year] = " & solvavo_year
@@ -549,7 +549,7 @@ the_end:
         Dim isvalid As Boolean = False
 
         Dim jetEngine As Guid = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
-        dbEngine = Activator.CreateInstance(Type.GetTypeFromCLSID(jetEngine))
+        dbEngine = New DAO.DBEngine
         db = dbEngine.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
 
         sqlstring = "SELECT * from [Rules - Species] where [Member State ID] = " & MSID & " and [Element ID] = " & EID & " and [Species ID] = " & SpID & " and [SOLVAVO Year] = " & solvavo_year

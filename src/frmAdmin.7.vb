@@ -10,6 +10,7 @@ Partial Public Class frmAdmin
         Dim doc_dir As String
         Dim Rst01, Rst02, Rst03, Rst04 As DAO.Recordset
         Dim iWeb As Object
+        Dim i As Integer, j As String, sfID As Object, impact_type As String, jWeb As Object
         Dim control As String
         Dim combo_type As String
         Dim App As Process  'starts browser
@@ -107,7 +108,7 @@ Partial Public Class frmAdmin
                     If i = 1 Then j = "ES"
                     If i = 2 Then j = "BD"
                     If i = 3 Then j = "MG"
-                    pID = DirectCast(ListBox7.Items(iWeb), ItemData).Value
+                    pID = DirectCast(ListBox7.Items(iWeb), ItemData).s
                     sqlII = "SELECT * from [Feature-Impact] where [Top impact ID] = " & i & " and [Impact ID] = " & pID
                     Rst02 = db.OpenRecordset(sqlII)
                     ' Impacts that no feature uses are skipped and get no heading. The recordset
@@ -310,13 +311,13 @@ Item_end:
         'paste copied impact data for this feature
 
         Dim chkd, chkdRF, s_type, s_impact_t, sel_t, imp_area, TID2, ans
-        chkd = DirectCast(ToolStripComboBox11.SelectedItem, ItemData).Value
+        chkd = DirectCast(ToolStripComboBox11.SelectedItem, ItemData).s
 
         ' The copied source data is loaded before the target selections are read.
         get_impact_data(copied_TID, copied_impact, copied_FID)
         get_RF_parameters(copied_FID, copied_TID, copied_impact)
-        TID2 = DirectCast(ToolStripComboBox8.SelectedItem, ItemData).Value
-        s_type = DirectCast(ToolStripComboBox13.SelectedItem, ItemData).Value
+        TID2 = DirectCast(ToolStripComboBox8.SelectedItem, ItemData).s
+        s_type = DirectCast(ToolStripComboBox13.SelectedItem, ItemData).s
 
         If s_type = 2 Then 'copy
             ans = MsgBox("Copy RF class scores and save data", vbQuestion + vbYesNoCancel, "RF class scores")

@@ -307,8 +307,7 @@ Partial Public Class frmAdmin
         Dim strSQL As String
 
         uid = New System.Guid("00000100-0000-0010-8000-00AA006D2EA4")
-        ' The DAO engine is created from its COM class ID rather than with New.
-        DBEngine = CType(System.Activator.CreateInstance(System.Type.GetTypeFromCLSID(uid)), DAO.DBEngine)
+        DBEngine = New DAO.DBEngine
 
         ' The database is opened shared and writable.
         DB = DBEngine.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")

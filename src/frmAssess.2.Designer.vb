@@ -33,12 +33,12 @@ Partial Class frmAssess
     Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
     Friend WithEvents Flags As System.Windows.Forms.ImageList
-    Friend WithEvents WebBrowser1 As System.Windows.Forms.WebBrowser
-    Friend WithEvents WebBrowser2 As System.Windows.Forms.WebBrowser
+    Friend WithEvents WebBrowser1 As StandIns.WebBrowserStandIn
+    Friend WithEvents WebBrowser2 As StandIns.WebBrowserStandIn
     Friend WithEvents TargetProgressText As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents ToolStripStatusLabel2 As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents ToolStripButton6 As System.Windows.Forms.ToolStripButton
-    Friend WithEvents WebBrowser3 As System.Windows.Forms.WebBrowser
+    Friend WithEvents WebBrowser3 As StandIns.WebBrowserStandIn
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents TabControl2 As System.Windows.Forms.TabControl
     Friend WithEvents TabPage1 As System.Windows.Forms.TabPage

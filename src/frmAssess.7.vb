@@ -114,7 +114,7 @@ Partial Public Class frmAssess
                 For x = 0 To AlertList.Items.Count - 1
 
                     ' Every AlertList item must be an ItemData, or this cast throws.
-                    Dim itemValue = (CType(AlertList.Items(x), ItemData)).Value
+                    Dim itemValue = (CType(AlertList.Items(x), ItemData)).s
                     sw.WriteLine("<li>" & get_element_name(itemValue, 2) & ": " & AlertList.Items(x).ToString & "</li>")
                 Next
                 sw.WriteLine("</ul>")
@@ -153,7 +153,7 @@ Partial Public Class frmAssess
         If Not IsNothing(current_ranking_ID) Then
 
             Dim xnew As Guid = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
-            Dim dbe As DBEngine = System.Activator.CreateInstance(System.Type.GetTypeFromCLSID(xnew))
+            Dim dbe As DBEngine = New DAO.DBEngine
             Dim db As Database = dbe.OpenDatabase(current_fmdb)
 
             Dim sql = "SELECT * from [Ranking Settings] where [RID] = " & current_ranking_ID

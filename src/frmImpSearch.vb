@@ -140,7 +140,7 @@ Public Class frmImpSearch
                         DataGridView1.Rows(cols + r).Cells("DID").Value = rs.Fields(level_prefix & " Division ID").Value
                         DataGridView1.Rows(cols + r).Cells("Division").Value = rs.Fields(level_prefix & " name").Value
                         DataGridView1.Rows(cols + r).Cells("SID").Value = rs.Fields(level_prefix & " Section ID").Value
-                        DataGridView1.Rows(cols + r).Cells("Section").Value = impact_name_central(rs.Fields(level_prefix & " Section ID").Value, y, 1)
+                        DataGridView1.Rows(cols + r).Cells("Section").Value = get_impact_name_central(rs.Fields(level_prefix & " Section ID").Value, y, 1)
                     End If
 
                     If search_for_level = 3 Then
@@ -148,9 +148,9 @@ Public Class frmImpSearch
                         DataGridView1.Rows(cols + r).Cells("GID").Value = rs.Fields(level_prefix & " Group ID").Value
                         DataGridView1.Rows(cols + r).Cells("Group").Value = rs.Fields(level_prefix & " name").Value
                         DataGridView1.Rows(cols + r).Cells("DID").Value = rs.Fields(level_prefix & " Division ID").Value
-                        DataGridView1.Rows(cols + r).Cells("Division").Value = impact_name_central(rs.Fields(level_prefix & " Division ID").Value, y, 1)
+                        DataGridView1.Rows(cols + r).Cells("Division").Value = get_impact_name_central(rs.Fields(level_prefix & " Division ID").Value, y, 1)
                         DataGridView1.Rows(cols + r).Cells("SID").Value = rs.Fields(level_prefix & " Section ID").Value
-                        DataGridView1.Rows(cols + r).Cells("Section").Value = impact_name_central(rs.Fields(level_prefix & " Section ID").Value, y, 1)
+                        DataGridView1.Rows(cols + r).Cells("Section").Value = get_impact_name_central(rs.Fields(level_prefix & " Section ID").Value, y, 1)
                     End If
 
                     If search_for_level = 4 Then
@@ -158,11 +158,11 @@ Public Class frmImpSearch
                         DataGridView1.Rows(cols + r).Cells("CID").Value = rs.Fields(level_prefix & " Class ID").Value
                         DataGridView1.Rows(cols + r).Cells("Class").Value = rs.Fields(level_prefix & " name").Value
                         DataGridView1.Rows(cols + r).Cells("GID").Value = rs.Fields(level_prefix & " Group ID").Value
-                        DataGridView1.Rows(cols + r).Cells("Group").Value = impact_name_central(rs.Fields(level_prefix & " Group ID").Value, y, 1)
+                        DataGridView1.Rows(cols + r).Cells("Group").Value = get_impact_name_central(rs.Fields(level_prefix & " Group ID").Value, y, 1)
                         DataGridView1.Rows(cols + r).Cells("DID").Value = rs.Fields(level_prefix & " Division ID").Value
-                        DataGridView1.Rows(cols + r).Cells("Division").Value = impact_name_central(rs.Fields(level_prefix & " Division ID").Value, y, 1)
+                        DataGridView1.Rows(cols + r).Cells("Division").Value = get_impact_name_central(rs.Fields(level_prefix & " Division ID").Value, y, 1)
                         DataGridView1.Rows(cols + r).Cells("SID").Value = rs.Fields(level_prefix & " Section ID").Value
-                        DataGridView1.Rows(cols + r).Cells("Section").Value = impact_name_central(rs.Fields(level_prefix & " Section ID").Value, y, 1)
+                        DataGridView1.Rows(cols + r).Cells("Section").Value = get_impact_name_central(rs.Fields(level_prefix & " Section ID").Value, y, 1)
                     End If
 
                     If search_for_level = 5 Then
@@ -170,13 +170,13 @@ Public Class frmImpSearch
                         DataGridView1.Rows(cols + r).Cells("SCID").Value = rs.Fields(level_prefix & " Sub-Class ID").Value
                         DataGridView1.Rows(cols + r).Cells("Sub-Class").Value = rs.Fields(level_prefix & " name").Value
                         DataGridView1.Rows(cols + r).Cells("CID").Value = rs.Fields(level_prefix & " Class ID").Value
-                        DataGridView1.Rows(cols + r).Cells("Class").Value = impact_name_central(rs.Fields(level_prefix & " Class ID").Value, y, 1)
+                        DataGridView1.Rows(cols + r).Cells("Class").Value = get_impact_name_central(rs.Fields(level_prefix & " Class ID").Value, y, 1)
                         DataGridView1.Rows(cols + r).Cells("GID").Value = rs.Fields(level_prefix & " Group ID").Value
-                        DataGridView1.Rows(cols + r).Cells("Group").Value = impact_name_central(rs.Fields(level_prefix & " Group ID").Value, y, 1)
+                        DataGridView1.Rows(cols + r).Cells("Group").Value = get_impact_name_central(rs.Fields(level_prefix & " Group ID").Value, y, 1)
                         DataGridView1.Rows(cols + r).Cells("DID").Value = rs.Fields(level_prefix & " Division ID").Value
-                        DataGridView1.Rows(cols + r).Cells("Division").Value = impact_name_central(rs.Fields(level_prefix & " Division ID").Value, y, 1)
+                        DataGridView1.Rows(cols + r).Cells("Division").Value = get_impact_name_central(rs.Fields(level_prefix & " Division ID").Value, y, 1)
                         DataGridView1.Rows(cols + r).Cells("SID").Value = rs.Fields(level_prefix & " Section ID").Value
-                        DataGridView1.Rows(cols + r).Cells("Section").Value = impact_name_central(rs.Fields(level_prefix & " Section ID").Value, y, 1)
+                        DataGridView1.Rows(cols + r).Cells("Section").Value = get_impact_name_central(rs.Fields(level_prefix & " Section ID").Value, y, 1)
                     End If
 
                     rs.MoveNext()
@@ -297,7 +297,7 @@ Public Class frmImpSearch
                         DataGridView1.Rows(cols + r).Cells("DID").Value = rs.Fields(level_prefix & " Division ID").Value
                         DataGridView1.Rows(cols + r).Cells("Division").Value = rs.Fields(level_prefix & " Division name").Value
                         DataGridView1.Rows(cols + r).Cells("SID").Value = rs.Fields(level_prefix & " Section ID").Value
-                        DataGridView1.Rows(cols + r).Cells("Section").Value = ES_name(rs.Fields(level_prefix & " Section ID").Value, "Section", level_prefix)
+                        DataGridView1.Rows(cols + r).Cells("Section").Value = get_ES_name(rs.Fields(level_prefix & " Section ID").Value, "Section", level_prefix)
                     End If
 
                     If search_for_level = 3 Then
@@ -305,12 +305,12 @@ Public Class frmImpSearch
                         DataGridView1.Rows(cols + r).Cells("GID").Value = rs.Fields(level_prefix & " Group ID").Value
                         DataGridView1.Rows(cols + r).Cells("Group").Value = rs.Fields(level_prefix & " Group name").Value
                         DataGridView1.Rows(cols + r).Cells("DID").Value = rs.Fields(level_prefix & " Division ID").Value
-                        DataGridView1.Rows(cols + r).Cells("Division").Value = ES_name(rs.Fields(level_prefix & " Division ID").Value, "Division", level_prefix)
+                        DataGridView1.Rows(cols + r).Cells("Division").Value = get_ES_name(rs.Fields(level_prefix & " Division ID").Value, "Division", level_prefix)
                         ' A Group record here carries a Division ID but no Section ID, so the
                         ' Section is found from the Division.
-                        Dim SID As Object = Section_from_Division_ID(rs.Fields(level_prefix & " Division ID").Value, level_prefix)
+                        Dim SID As Object = get_Section_from_Division_ID(rs.Fields(level_prefix & " Division ID").Value, level_prefix)
                         DataGridView1.Rows(cols + r).Cells("SID").Value = SID
-                        DataGridView1.Rows(cols + r).Cells("Section").Value = ES_name(SID, "Section", level_prefix)
+                        DataGridView1.Rows(cols + r).Cells("Section").Value = get_ES_name(SID, "Section", level_prefix)
                     End If
 
                     If search_for_level = 4 Then
@@ -318,15 +318,15 @@ Public Class frmImpSearch
                         DataGridView1.Rows(cols + r).Cells("CID").Value = rs.Fields(level_prefix & " Class ID").Value
                         DataGridView1.Rows(cols + r).Cells("Class").Value = rs.Fields(level_prefix & " Class name").Value
                         DataGridView1.Rows(cols + r).Cells("GID").Value = rs.Fields(level_prefix & " Group ID").Value
-                        DataGridView1.Rows(cols + r).Cells("Group").Value = ES_name(rs.Fields(level_prefix & " Group ID").Value, "Group", level_prefix)
+                        DataGridView1.Rows(cols + r).Cells("Group").Value = get_ES_name(rs.Fields(level_prefix & " Group ID").Value, "Group", level_prefix)
                         ' Class rows climb from Group to Division to Section. Each step uses the
                         ' ID found by the step before it, so the order of these calls matters.
-                        Dim DID As Object = ES_Division_from_Group_ID(rs.Fields(level_prefix & " Group ID").Value)
+                        Dim DID As Object = get_ES_Division_from_Group_ID(rs.Fields(level_prefix & " Group ID").Value)
                         DataGridView1.Rows(cols + r).Cells("DID").Value = DID
-                        DataGridView1.Rows(cols + r).Cells("Division").Value = ES_name(DID, "Division", level_prefix)
-                        Dim SID As Object = Section_from_Division_ID(DID, level_prefix)
+                        DataGridView1.Rows(cols + r).Cells("Division").Value = get_ES_name(DID, "Division", level_prefix)
+                        Dim SID As Object = get_Section_from_Division_ID(DID, level_prefix)
                         DataGridView1.Rows(cols + r).Cells("SID").Value = SID
-                        DataGridView1.Rows(cols + r).Cells("Section").Value = ES_name(SID, "Section", level_prefix)
+                        DataGridView1.Rows(cols + r).Cells("Section").Value = get_ES_name(SID, "Section", level_prefix)
                     End If
 
                     If search_for_level = 5 Then
@@ -334,18 +334,18 @@ Public Class frmImpSearch
                         DataGridView1.Rows(cols + r).Cells("SCID").Value = rs.Fields(level_prefix & " Sub-Class ID").Value
                         DataGridView1.Rows(cols + r).Cells("Sub-Class").Value = rs.Fields(level_prefix & " Sub-Class name").Value
                         DataGridView1.Rows(cols + r).Cells("CID").Value = rs.Fields(level_prefix & " Class ID").Value
-                        DataGridView1.Rows(cols + r).Cells("Class").Value = ES_name(rs.Fields(level_prefix & " Class ID").Value, "Class", level_prefix)
+                        DataGridView1.Rows(cols + r).Cells("Class").Value = get_ES_name(rs.Fields(level_prefix & " Class ID").Value, "Class", level_prefix)
                         ' Sub-Class rows climb the full chain from Class to Group to Division to
                         ' Section, one lookup per step.
-                        Dim GID As Object = ES_Group_from_Class_ID(rs.Fields(level_prefix & " Class ID").Value)
+                        Dim GID As Object = get_ES_Group_from_Class_ID(rs.Fields(level_prefix & " Class ID").Value)
                         DataGridView1.Rows(cols + r).Cells("GID").Value = GID
-                        DataGridView1.Rows(cols + r).Cells("Group").Value = ES_name(GID, "Group", level_prefix)
-                        Dim DID As Object = ES_Division_from_Group_ID(GID)
+                        DataGridView1.Rows(cols + r).Cells("Group").Value = get_ES_name(GID, "Group", level_prefix)
+                        Dim DID As Object = get_ES_Division_from_Group_ID(GID)
                         DataGridView1.Rows(cols + r).Cells("DID").Value = DID
-                        DataGridView1.Rows(cols + r).Cells("Division").Value = ES_name(DID, "Division", level_prefix)
-                        Dim SID As Object = Section_from_Division_ID(DID, level_prefix)
+                        DataGridView1.Rows(cols + r).Cells("Division").Value = get_ES_name(DID, "Division", level_prefix)
+                        Dim SID As Object = get_Section_from_Division_ID(DID, level_prefix)
                         DataGridView1.Rows(cols + r).Cells("SID").Value = SID
-                        DataGridView1.Rows(cols + r).Cells("Section").Value = ES_name(SID, "Section", level_prefix)
+                        DataGridView1.Rows(cols + r).Cells("Section").Value = get_ES_name(SID, "Section", level_prefix)
                     End If
 
                     rs.MoveNext()

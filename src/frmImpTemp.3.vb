@@ -1,7 +1,6 @@
 Imports Microsoft.Office.Interop
 Imports System.Windows.Forms
 Imports System.Drawing
-Imports Microsoft.Office.Interop.Excel
 Imports System.Runtime.InteropServices.Marshal
 
 Partial Public Class frmImpTemp

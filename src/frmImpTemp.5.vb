@@ -79,10 +79,10 @@ set_invisible:
             If DGV_Options.Rows(ig).Cells("Option").Value = "Member State" Then
                 If DGV_Options.Rows(ig).Cells("Setting").Value = "All" Then
                     ' 0 stands for "All"; any other setting is turned into an ID by
-                    ' MSID_from_name.
+                    ' get_MSID_from_name.
                     Option_Member_State = 0
                 Else
-                    Option_Member_State = MSID_from_name(DGV_Options.Rows(ig).Cells("Setting").Value)
+                    Option_Member_State = get_MSID_from_name(DGV_Options.Rows(ig).Cells("Setting").Value)
                 End If
             End If
 

@@ -10,7 +10,7 @@ Partial Public Class frmImpTemp
     Friend WithEvents IncludeOSCARAdaptationVulnerabilityClassesInOutputToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents TwoInputFoldersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SplitContainer4 As System.Windows.Forms.SplitContainer
-    Friend WithEvents WebBrowser1 As System.Windows.Forms.WebBrowser
+    Friend WithEvents WebBrowser1 As StandIns.WebBrowserStandIn
     Friend WithEvents SaveAsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CalculateAreaIndexToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Label1 As System.Windows.Forms.Label

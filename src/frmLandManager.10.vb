@@ -187,7 +187,7 @@ Partial Public Class frmLandManager
 
         Dim EFADB As DAO.Database
         Dim workspace_efadb As DAO.DBEngine = New DAO.DBEngine
-        EFADB = workspace_efadb.OpenDatabase(efadb, False, False, "MS Access;PWD=DATABASE_PASSWORD_PLACEHOLDER")
+        EFADB = workspace_efadb.OpenDatabase(Module1.efadb, False, False, "MS Access;PWD=DATABASE_PASSWORD_PLACEHOLDER")
 
         Dim RS As DAO.Recordset
         sql = "SELECT * from [Data Items]"

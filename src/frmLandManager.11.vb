@@ -23,7 +23,7 @@ Partial Public Class frmLandManager
         Dim db As DAO.Database
         Dim search_recordset, rules_recordset As Recordset
         Dim owp As New System.Guid("00000100-0000-0010-8000-00AA006D2EA4")
-        dbe = Activator.CreateInstance(System.Type.GetTypeFromCLSID(owp))
+        dbe = New DAO.DBEngine
         ' The second and third arguments open the database shared and not read-only.
         db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=<password>")
         parameter_min = ""
@@ -189,7 +189,7 @@ close_db:
         Dim search_recordset As Recordset
         Dim counter, checker, number_of_elements As Object
         Dim owp As New System.Guid("00000100-0000-0010-8000-00AA006D2EA4")
-        dbe = Activator.CreateInstance(System.Type.GetTypeFromCLSID(owp))
+        dbe = New DAO.DBEngine
         db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=<password>")
 
         If TeltaFen_Mode < 2 Then
@@ -338,7 +338,7 @@ update_attributes:
                 End If
 
                 If BasicAdvanced = 0 Then
-                    p_value = parameter_BA(PID_E)
+                    p_value = get_parameter_BA(PID_E)
                     If p_value = 2 Then
                         GoTo disable_parameter
                     End If
@@ -379,7 +379,7 @@ disable_parameter:
         Dim search_recordset As Recordset
         '... find rows using counter
         Dim owp As New System.Guid("00000100-0000-0010-8000-00AA006D2EA4")
-        dbe = Activator.CreateInstance(System.Type.GetTypeFromCLSID(owp))
+        dbe = New DAO.DBEngine
         ' The farm database is opened without a password, unlike the rules database.
         db = dbe.OpenDatabase(current_fmdb, False, False)
 
@@ -403,7 +403,7 @@ disable_parameter:
             End If
             If PID_E = -3 Then
                 If Not IsDBNull(search_recordset.Fields("Value ID").Value) Then
-                    DGV_Single.Rows(counter).Cells(2).Value = feature_name(search_recordset.Fields("Value ID").Value)
+                    DGV_Single.Rows(counter).Cells(2).Value = get_feature_name(search_recordset.Fields("Value ID").Value)
                 End If
                 GoTo next_row
             End If
@@ -451,7 +451,7 @@ next_row:
         Dim search_recordset As Recordset
         '... open the dbe object
         Dim owp As New System.Guid("00000100-0000-0010-8000-00AA006D2EA4")
-        dbe = Activator.CreateInstance(System.Type.GetTypeFromCLSID(owp))
+        dbe = New DAO.DBEngine
         db = dbe.OpenDatabase(current_fmdb, False, False)
         '... add a new row to the ImpactGrid
         query = "SELECT * from [Impact] where [LID] = " & CLng(LID)

@@ -248,7 +248,7 @@ Partial Public Class frmLandManager
         ' Stays True for the whole rename, and every exit sets it back to False.
         skip_land_display = True
 
-        Select_TV_node("L" & GID)
+        Select_TV_node(TreeView, "L" & GID)
         ' The old name is taken from the tree node, so the cell can be restored when a check
         ' fails.
         Dim old_v As Object = TreeView.SelectedNode.Text 'old value
@@ -275,7 +275,7 @@ Partial Public Class frmLandManager
 
         ' The tree node is renamed only after the save succeeded.
         TreeView.SelectedNode.Text = DGV_Group.Rows(DGV_Group.CurrentRow.Index).Cells(DGV_Group.CurrentCell.ColumnIndex).Value
-        Select_TV_node("G" & tables)
+        Select_TV_node(TreeView, "G" & tables)
         skip_land_display = False
 
     End Sub

@@ -51,7 +51,7 @@ Partial Class frmLandManager
     Friend WithEvents TabControl3 As System.Windows.Forms.TabControl
     Friend WithEvents TabPage5 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage6 As System.Windows.Forms.TabPage
-    Friend WithEvents WebBrowser4 As System.Windows.Forms.WebBrowser
+    Friend WithEvents WebBrowser4 As StandIns.WebBrowserStandIn
     Friend WithEvents ToolStripStatusLabel11 As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents SoftwareModeLabel As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents ToolStripButton14 As System.Windows.Forms.ToolStripButton

@@ -28,7 +28,7 @@ Partial Public Class frmLandManager
         ' The flag stays True while the node is reselected, and every exit below sets it back to
         ' False, including the early returns.
         skip_land_display = True
-        Select_TV_node("L" & l)
+        Select_TV_node(TreeView, "L" & l)
         tree_name = TreeView.SelectedNode.Text
         new_name = DGV_Single.Rows(r).Cells.Item(c).Value()
         ' The tree node still holds the last saved name, so a rejected edit is undone by copying
@@ -53,7 +53,7 @@ Partial Public Class frmLandManager
 
         ' The tree text changes only after the save succeeds, which keeps tree and grid in step.
         TreeView.SelectedNode.Text = DGV_Single.Rows(r).Cells.Item(c).Value()
-        Select_TV_node("L" & l)
+        Select_TV_node(TreeView, "L" & l)
         skip_land_display = False
     End Sub
 

@@ -92,7 +92,7 @@ Partial Public Class frmLandManager
     Friend WithEvents ToolStripDropDownButton1 As System.Windows.Forms.ToolStripDropDownButton
     Friend WithEvents BySOLVAVOElementToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
-    Friend WithEvents WebBrowser1 As System.Windows.Forms.WebBrowser
+    Friend WithEvents WebBrowser1 As StandIns.WebBrowserStandIn
     Friend WithEvents InformationPanelToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents VerticalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents HorizontalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -111,7 +111,7 @@ Partial Public Class frmLandManager
     Friend WithEvents ToolStripButton7 As System.Windows.Forms.ToolStripButton
     Friend WithEvents TabControl2 As System.Windows.Forms.TabControl
     Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
-    Friend WithEvents WebBrowser2 As System.Windows.Forms.WebBrowser
+    Friend WithEvents WebBrowser2 As StandIns.WebBrowserStandIn
     Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
     Friend WithEvents IHGrid As System.Windows.Forms.DataGridView
     Friend WithEvents MSIDFlag As System.Windows.Forms.ToolStripStatusLabel
@@ -139,7 +139,7 @@ Partial Public Class frmLandManager
     Friend WithEvents ToolStripStatusLabel2 As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents ToolStripProgressBar1 As System.Windows.Forms.ToolStripProgressBar
     Friend WithEvents ByExistingNewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents WebBrowser3 As System.Windows.Forms.WebBrowser
+    Friend WithEvents WebBrowser3 As StandIns.WebBrowserStandIn
     Friend WithEvents WholeFarmParametersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ToolStripButton15 As System.Windows.Forms.ToolStripButton

@@ -45,7 +45,7 @@ Partial Public Class frmRankFeatures
             ToolStripStatusLabel2.Text = temp_text
             current_fmdb = temp_text
             ranking_list_toolstrip(ToolStripComboBox1, 0)
-            current_ranking_ID = CType(ToolStripComboBox1.SelectedItem, ItemData).Long_data
+            current_ranking_ID = CType(ToolStripComboBox1.SelectedItem, ItemData).s
             get_default_weightings()
             save_ranking_settings()
             save_ranking_weightings()

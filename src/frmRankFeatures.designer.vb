@@ -71,7 +71,7 @@ Partial Class frmRankFeatures
         Me.RankingGrid = New System.Windows.Forms.DataGridView()
         Me.SplitContainer2 = New System.Windows.Forms.SplitContainer()
         Me.ListBox4 = New System.Windows.Forms.ListBox()
-        Me.WebBrowser1 = New System.Windows.Forms.WebBrowser()
+        Me.WebBrowser1 = New StandIns.WebBrowserStandIn()
         Me.ToolStripContainer1 = New System.Windows.Forms.ToolStripContainer()
         Me.StatusStrip1 = New System.Windows.Forms.StatusStrip()
         Me.MSIDFlag = New System.Windows.Forms.ToolStripStatusLabel()

@@ -330,7 +330,7 @@ skipem:
         lastpath = Path.GetDirectoryName(filename)
         ' The folder is stored so that the next export dialog opens there.
         SaveSetting(Application.ProductName, "Settings", "lastpath", lastpath)
-        export_SNH_impact_data_to_excel(filename)
+        export_VELRAVIA_impact_data_to_excel(filename)
 
         Dim oProcess As New Process()
         Dim oStartInfo As New ProcessStartInfo(filename)

@@ -173,9 +173,9 @@ Partial Public Class frmTeltafenAdmin
         Dim ws As DAO.Recordset
         Dim DAOEngine As DAO.DBEngine
 
-        facid = CType(Me.ToolStripComboBox8.SelectedItem, ItemData).ID
-        iid = CType(Me.ToolStripComboBox9.SelectedItem, ItemData).ID
-        difid = CType(Me.ToolStripComboBox1.SelectedItem, ItemData).ID
+        facid = CType(Me.ToolStripComboBox8.SelectedItem, ItemData).s
+        iid = CType(Me.ToolStripComboBox9.SelectedItem, ItemData).s
+        difid = CType(Me.ToolStripComboBox1.SelectedItem, ItemData).s
 
         selected_impact_ID = iid
         If selected_impact_ID = 0 Then Exit Sub
@@ -185,7 +185,7 @@ Partial Public Class frmTeltafenAdmin
             Exit Sub
         End If
 
-        facid = CType(Me.ToolStripComboBox8.SelectedItem, ItemData).ID
+        facid = CType(Me.ToolStripComboBox8.SelectedItem, ItemData).s
 
         DAOEngine = New DAO.DBEngine
         MyDB = DAOEngine.OpenDatabase(efadb, False, False, "MS Access;PWD=<database-password>")
@@ -283,7 +283,7 @@ Partial Public Class frmTeltafenAdmin
 
         If TextBox2.Text = "" Then Exit Sub
         If Me.ListBox1.SelectedIndex = -1 Then Exit Sub
-        itemid = CType(Me.ListBox4.SelectedItem, ItemData).ID
+        itemid = CType(Me.ListBox4.SelectedItem, ItemData).s
         titem = Me.ListBox4.SelectedItem.ToString
 
         DAOEngine = New DAO.DBEngine
@@ -354,7 +354,7 @@ Partial Public Class frmTeltafenAdmin
     ''' </summary>
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim fid
-        fid = CInt(CType(Me.ListBox4.SelectedItem, ItemData).ID)
+        fid = CInt(CType(Me.ListBox4.SelectedItem, ItemData).s)
         EquationGrid.Rows.Add()
         Dim row_count
         row_count = EquationGrid.Rows.Count - 1
@@ -378,7 +378,7 @@ Partial Public Class frmTeltafenAdmin
         Dim ct
         Dim i
 
-        iid = CInt(CType(Me.ComboBox1.SelectedItem, ItemData).ID)
+        iid = CInt(CType(Me.ComboBox1.SelectedItem, ItemData).s)
 
         DAOEngine = New DAO.DBEngine
         MyDB = DAOEngine.OpenDatabase(efadb, False, False, "MS Access;PWD=<database-password>")

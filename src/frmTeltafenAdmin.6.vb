@@ -9,12 +9,12 @@ Partial Public Class frmTeltafenAdmin
     Private Sub Button14_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim indicator_id
         If ListBox7.SelectedItem Is Nothing Then Exit Sub
-        indicator_id = CType(ListBox7.SelectedItem, ItemData).ID
+        indicator_id = CType(ListBox7.SelectedItem, ItemData).s
         If IsNothing(indicator_id) Then Exit Sub 'nothing currently selected
         If ListBox6.Items.Count > 0 Then
             For t = 0 To ListBox6.Items.Count - 1
                 ' An indicator already in ListBox6 is not added a second time.
-                If CType(ListBox6.Items(t), ItemData).ID = indicator_id Then Exit Sub 'prevents duplication of indicators
+                If CType(ListBox6.Items(t), ItemData).s = indicator_id Then Exit Sub 'prevents duplication of indicators
             Next
         End If
 
@@ -31,7 +31,7 @@ Partial Public Class frmTeltafenAdmin
 
     Private Sub Button16_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim s$
-        Dim fid = CType(ListBox5.SelectedItem, ItemData).ID
+        Dim fid = CType(ListBox5.SelectedItem, ItemData).s
         If fid = Nothing Then Exit Sub
         Dim DBE As New DAO.DBEngine
         Dim DB As DAO.Database = DBE.OpenDatabase(Module1.efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
@@ -56,7 +56,7 @@ Partial Public Class frmTeltafenAdmin
             For i = 0 To ListBox6.Items.Count - 1
                 rs.AddNew()
                 rs("FID").Value = CInt(fid)
-                rs("IID").Value = CInt(CType(ListBox6.Items(i), ItemData).ID)
+                rs("IID").Value = CInt(CType(ListBox6.Items(i), ItemData).s)
                 rs.Update()
                 If i = ListBox6.Items.Count - 1 Then Exit For
 
@@ -102,8 +102,8 @@ Partial Public Class frmTeltafenAdmin
 
     Private Sub Button17_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim s$
-        Dim fid = CInt(CType(ListBox5.SelectedItem, ItemData).ID)
-        Dim biblio_id = CInt(CType(ListBox9.SelectedItem, ItemData).ID)
+        Dim fid = CInt(CType(ListBox5.SelectedItem, ItemData).s)
+        Dim biblio_id = CInt(CType(ListBox9.SelectedItem, ItemData).s)
 
         Dim DBE As New DAO.DBEngine
         Dim DB As DAO.Database = DBE.OpenDatabase(Module1.efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
@@ -129,8 +129,8 @@ ending:
 
     Private Sub Button18_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim s$
-        Dim fid = CInt(CType(ListBox5.SelectedItem, ItemData).ID)
-        Dim biblio_id = CInt(CType(ListBox9.SelectedItem, ItemData).ID)
+        Dim fid = CInt(CType(ListBox5.SelectedItem, ItemData).s)
+        Dim biblio_id = CInt(CType(ListBox9.SelectedItem, ItemData).s)
 
         Dim DBE As New DAO.DBEngine
         Dim DB As DAO.Database = DBE.OpenDatabase(Module1.efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
@@ -202,6 +202,7 @@ ending:
         Dim total_avg = 0
         Dim total_max = 0
         Dim min, max, weight
+        Dim avg As Double
 
         For i = 0 To ParameterWeightGrid.Rows.Count - 1
             ' The current cell is moved to row i before PWG_parameter_select is called, and

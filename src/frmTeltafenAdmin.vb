@@ -1,7 +1,12 @@
 Imports DAO
 
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class frmTeltafenAdmin
     Inherits System.Windows.Forms.Form
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
 
     Private skipflag As Integer
     Friend WithEvents TextBox2 As System.Windows.Forms.TextBox

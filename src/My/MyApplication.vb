@@ -12,7 +12,7 @@ Namespace My
 
             HQ_flag = 0
             HQ_install = 0
-            TeltaFen_Mode = CInt(GetSetting(Application.ProductName, "Settings", "TeltaFen_Mode", 0)) 'Default that TeltaFen is off
+            TeltaFen_Mode = CInt(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "TeltaFen_Mode", 0)) 'Default that TeltaFen is off
 
             'Default DB file locations
             current_userfile_version = 8
@@ -20,16 +20,16 @@ Namespace My
             If HQ_flag = 1 Then
                 If HQ_install = 0 Then
                     'First use HQ version. Point to the program files version of database. This can be changed to appdata after install, so is basically for initialisation only
-                    efadb = Application.StartupPath & "\dbases\SOLVAVO_db.mdb"
-                    nuts3db = Application.StartupPath & "\dbases\NUTS3_data.mdb"
-                    LAD_path = Application.StartupPath
+                    efadb = System.Windows.Forms.Application.StartupPath & "\dbases\SOLVAVO_db.mdb"
+                    nuts3db = System.Windows.Forms.Application.StartupPath & "\dbases\NUTS3_data.mdb"
+                    LAD_path = System.Windows.Forms.Application.StartupPath
                 Else
                     efadb = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\SOLVAVO Calculator\dbases\SOLVAVO_db.mdb"
                     nuts3db = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\SOLVAVO Calculator\dbases\NUTS3_data.mdb"
                     If Not File.Exists(efadb) Then 'if its not there, then change defaults to last known installation
-                        efadb = Application.StartupPath & "\dbases\SOLVAVO_db.mdb"
-                        nuts3db = Application.StartupPath & "\dbases\NUTS3_data.mdb"
-                        LAD_path = Application.StartupPath
+                        efadb = System.Windows.Forms.Application.StartupPath & "\dbases\SOLVAVO_db.mdb"
+                        nuts3db = System.Windows.Forms.Application.StartupPath & "\dbases\NUTS3_data.mdb"
+                        LAD_path = System.Windows.Forms.Application.StartupPath
                     Else
 
                         LAD_path = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\SOLVAVO Calculator"
@@ -42,9 +42,9 @@ Namespace My
                 efadb = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\SOLVAVO Calculator\dbases\SOLVAVO_db.mdb"
                 nuts3db = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\SOLVAVO Calculator\dbases\NUTS3_data.mdb"
                 If Not File.Exists(efadb) Then 'if its not there, then change defaults to last known installation
-                    efadb = Application.StartupPath & "\dbases\SOLVAVO_db.mdb"
-                    nuts3db = Application.StartupPath & "\dbases\NUTS3_data.mdb"
-                    LAD_path = Application.StartupPath
+                    efadb = System.Windows.Forms.Application.StartupPath & "\dbases\SOLVAVO_db.mdb"
+                    nuts3db = System.Windows.Forms.Application.StartupPath & "\dbases\NUTS3_data.mdb"
+                    LAD_path = System.Windows.Forms.Application.StartupPath
                 Else
 
                     ' LAD_path is set on every path here, always to the folder that holds the
@@ -55,7 +55,7 @@ Namespace My
             End If
 
 
-            lastpath = GetSetting(Application.ProductName, "Settings", "lastpath", "")
+            lastpath = GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "lastpath", "")
             ' A saved folder that no longer exists is reset to "", which means no remembered
             ' folder.
             If lastpath <> "" Then
@@ -65,8 +65,8 @@ Namespace My
             End If
             ' A missing setting gives 2015. Any saved setting that is not numeric or Boolean text
             ' makes its CInt, CDbl or CBool throw, and startup stops.
-            default_SOLVAVO_year = CInt(GetSetting(Application.ProductName, "Settings", "default_SOLVAVO_year", 2015))
-            current_SOLVAVO_year_ADMIN = CInt(GetSetting(Application.ProductName, "Settings", "current_SOLVAVO_year_ADMIN", 2015))
+            default_SOLVAVO_year = CInt(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "default_SOLVAVO_year", 2015))
+            current_SOLVAVO_year_ADMIN = CInt(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "current_SOLVAVO_year_ADMIN", 2015))
             latest_SOLVAVO_year = CInt(get_latest_SOLVAVO_year())
 
 
@@ -83,7 +83,7 @@ Namespace My
             Dim softwareversion, currentsoftwareversion
 
 
-            softwareversion = GetSetting(Application.ProductName, "Settings", "SoftwareVersion", "0")
+            softwareversion = GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "SoftwareVersion", "0")
             currentsoftwareversion = My.Application.Info.Version.ToString
 
             ' The default "0" makes an install that has never run count as a new version. A new
@@ -93,55 +93,55 @@ Namespace My
                 FirstUse = True
                 ShowSplash = True
 
-                SaveSetting(Application.ProductName, "Settings", "ShowSplash", CStr(True))
-                SaveSetting(Application.ProductName, "Settings", "FirstUse", CStr(True))
+                SaveSetting(System.Windows.Forms.Application.ProductName, "Settings", "ShowSplash", CStr(True))
+                SaveSetting(System.Windows.Forms.Application.ProductName, "Settings", "FirstUse", CStr(True))
             Else
-                FirstUse = GetSetting(Application.ProductName, "Settings", "FirstUse", CStr(True))
-                ShowSplash = GetSetting(Application.ProductName, "Settings", "ShowSplash", CStr(True))
+                FirstUse = GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "FirstUse", CStr(True))
+                ShowSplash = GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "ShowSplash", CStr(True))
             End If
 
 
-            ShowNavKey = CBool(GetSetting(Application.ProductName, "Settings", "ShowNavKey", "True"))
+            ShowNavKey = CBool(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "ShowNavKey", "True"))
 
             'palette weighting parameters
-            ForageRangePoll = CDbl(GetSetting(Application.ProductName, "TeltaFenSettings", "ForageRangePoll", "1500"))
-            ForageRangePCAerial = CDbl(GetSetting(Application.ProductName, "TeltaFenSettings", "ForageRangePCAerial", "500"))
-            ForageRangePCGround = CDbl(GetSetting(Application.ProductName, "TeltaFenSettings", "ForageRangePCGround", "60"))
+            ForageRangePoll = CDbl(GetSetting(System.Windows.Forms.Application.ProductName, "TeltaFenSettings", "ForageRangePoll", "1500"))
+            ForageRangePCAerial = CDbl(GetSetting(System.Windows.Forms.Application.ProductName, "TeltaFenSettings", "ForageRangePCAerial", "500"))
+            ForageRangePCGround = CDbl(GetSetting(System.Windows.Forms.Application.ProductName, "TeltaFenSettings", "ForageRangePCGround", "60"))
 
-            default_TeltaFen_SE_Baseline = CDbl(GetSetting(Application.ProductName, "TeltaFenSettings", "TeltaFen_SE_Baseline", "1"))
-            TeltaFen_CAP_pest_control = CBool(GetSetting(Application.ProductName, "TeltaFenSettings", "TeltaFen_CAP_pest_control", "True"))
-            TeltaFen_Cropland_in_hab_div = CBool(GetSetting(Application.ProductName, "TeltaFenSettings", "TeltaFen_Cropland_in_hab_div", "False"))
+            default_TeltaFen_SE_Baseline = CDbl(GetSetting(System.Windows.Forms.Application.ProductName, "TeltaFenSettings", "TeltaFen_SE_Baseline", "1"))
+            TeltaFen_CAP_pest_control = CBool(GetSetting(System.Windows.Forms.Application.ProductName, "TeltaFenSettings", "TeltaFen_CAP_pest_control", "True"))
+            TeltaFen_Cropland_in_hab_div = CBool(GetSetting(System.Windows.Forms.Application.ProductName, "TeltaFenSettings", "TeltaFen_Cropland_in_hab_div", "False"))
 
             TeltaFen_diversity_max = get_TeltaFen_diversity_max()
             TeltaFen_feature_diversity_max = get_TeltaFen_feature_diversity_max()
 
             load_TeltaFen_factor_attributes()
 
-            default_MSID = CInt(GetSetting(Application.ProductName, "Settings", "MemberState", "0"))
+            default_MSID = CInt(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "MemberState", "0"))
 
-            default_FullSOLVAVOList = CInt(GetSetting(Application.ProductName, "Settings", "FullSOLVAVOList", "0"))
-            default_BasicAdvanced = CInt(GetSetting(Application.ProductName, "Settings", "BasicAdvanced", "0"))
-            default_WorstBestCase = CInt(GetSetting(Application.ProductName, "Settings", "WorstBestCase", "0"))
-            UseMostRecentSOLVAVORules_Prompt = CBool(GetSetting(Application.ProductName, "Settings", "UseMostRecentSOLVAVORules_Prompt", "True"))
+            default_FullSOLVAVOList = CInt(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "FullSOLVAVOList", "0"))
+            default_BasicAdvanced = CInt(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "BasicAdvanced", "0"))
+            default_WorstBestCase = CInt(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "WorstBestCase", "0"))
+            UseMostRecentSOLVAVORules_Prompt = CBool(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "UseMostRecentSOLVAVORules_Prompt", "True"))
 
-            default_Aggregate = CInt(GetSetting(Application.ProductName, "Settings", "Aggregate", "0"))
-            show_all_WF_parameters = CBool(GetSetting(Application.ProductName, "Settings", "show_all_WF_parameters", "True"))
-            DataExpDisplay = CBool(GetSetting(Application.ProductName, "Settings", "DataExpDisplay", "True"))
-            DataExpFullImp = CBool(GetSetting(Application.ProductName, "Settings", "DataExpFullImp", "True"))
+            default_Aggregate = CInt(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "Aggregate", "0"))
+            show_all_WF_parameters = CBool(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "show_all_WF_parameters", "True"))
+            DataExpDisplay = CBool(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "DataExpDisplay", "True"))
+            DataExpFullImp = CBool(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "DataExpFullImp", "True"))
 
-            IconSize = CInt(GetSetting(Application.ProductName, "Settings", "IconSize", "48"))
-            IconDetail = CInt(GetSetting(Application.ProductName, "Settings", "IconDetail", "0"))
-            ToolStripSize = CInt(GetSetting(Application.ProductName, "Settings", "ToolStripSize", "32"))
+            IconSize = CInt(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "IconSize", "48"))
+            IconDetail = CInt(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "IconDetail", "0"))
+            ToolStripSize = CInt(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "ToolStripSize", "32"))
 
-            AutoSave = CBool(GetSetting(Application.ProductName, "Settings", "AutoSave", "False"))
-            ImpactLIDGrid_SortFlag = CInt(GetSetting(Application.ProductName, "Settings", "ImpactLIDGrid_SortFlag", "0"))
-            LTOP_criteria = CBool(GetSetting(Application.ProductName, "Settings", "LTOP_criteria", "False"))
-            FDI_criteria = CBool(GetSetting(Application.ProductName, "Settings", "FDI_criteria", "False"))
-            current_ranking_ID = CInt(GetSetting(Application.ProductName, "Settings", "current_ranking_ID", "0"))
+            AutoSave = CBool(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "AutoSave", "False"))
+            ImpactLIDGrid_SortFlag = CInt(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "ImpactLIDGrid_SortFlag", "0"))
+            LTOP_criteria = CBool(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "LTOP_criteria", "False"))
+            FDI_criteria = CBool(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "FDI_criteria", "False"))
+            current_ranking_ID = CInt(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "current_ranking_ID", "0"))
 
-            current_file_display_mode = CInt(GetSetting(Application.ProductName, "Settings", "current_file_display_mode", "1"))
+            current_file_display_mode = CInt(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "current_file_display_mode", "1"))
 
-            RecentFilesFullPath = CBool(GetSetting(Application.ProductName, "Settings", "RecentFilesFullPath", "True"))
+            RecentFilesFullPath = CBool(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "RecentFilesFullPath", "True"))
             ' The member state starts each session at the saved default.
             current_MSID = default_MSID
             dev_version = "Beta"

@@ -1,0 +1,26 @@
+''' <summary>
+''' Shows the rules of one SOLVAVO element. The caller puts the element ID in Label1 and stores the
+''' member state to show under Settings/local_MSID; the year is current_SOLVAVO_year.
+''' </summary>
+Public Class frmSOLVAVOExplore
+
+    Private Sub frmSOLVAVOExplore_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim EID As Object = CInt(Label1.Text)
+        Dim MSID As Object = CInt(GetSetting(Application.ProductName, "Settings", "local_MSID", default_MSID))
+        Dim fn As String = LAD_path & "\solvavo_explore.htm"
+
+        Using oWrite = New System.IO.StreamWriter(fn)
+            General_header(oWrite, "core")
+            solvavo_explore_header(oWrite, MSID, current_SOLVAVO_year)
+            solvavo_desc_html(oWrite, EID, MSID)
+            solvavo_dimensions_html(oWrite, MSID, EID, current_SOLVAVO_year)
+            solvavo_other_html(oWrite, MSID, EID, current_SOLVAVO_year)
+            solvavo_species_full_html(oWrite, MSID, EID, current_SOLVAVO_year)
+            solvavo_features_html(oWrite, MSID, EID, current_SOLVAVO_year)
+            solvavo_calc_details_html(oWrite, EID, MSID, current_SOLVAVO_year)
+            Endrep(oWrite)
+        End Using
+        WebBrowser1.Navigate(fn)
+    End Sub
+
+End Class
