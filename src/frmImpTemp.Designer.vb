@@ -59,8 +59,7 @@ Partial Class frmImpTemp
     Friend WithEvents ToolStripButton12 As System.Windows.Forms.ToolStripButton
     Friend WithEvents AnalysisOptionsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
-    'The first commit lost this procedure; it lays out the controls declared above and in
-    'frmImpTemp.vb as the code uses them.
+    'Lays out the controls declared above and in frmImpTemp.vb as the code uses them.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
