@@ -330,7 +330,7 @@ Partial Module Module4
         ' holds.
         If TeltaFen_Cropland_in_hab_div = False Then rcnt = rcnt - 1
         Dim a
-        Dim pi = 0
+        Dim pi As Double = 0
         Dim Pii
         a = 0
         Do
@@ -375,7 +375,7 @@ Partial Module Module4
             If a = rcnt Then Exit Do Else rst.MoveNext()
         Loop
         rst.Close()
-        Dim pi = 0
+        Dim pi As Double = 0
         Dim Pii
         a = 0
         Do

@@ -21,13 +21,17 @@ Partial Public Class frmAdmin
     End Sub
 
     ''' <summary>
-    ''' Lists the species groups of the member state (ToolStripComboBox2) and element; selecting the
-    ''' first group runs ToolStripComboBox12's handler, which lists the species.
+    ''' Lists the species groups of the member state (ToolStripComboBox2) and element, and the
+    ''' species of the first group.
     ''' </summary>
     Private Sub ToolStripComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox3.SelectedIndexChanged
         If skipflag = 1 Then Exit Sub
         Species_Grid.Rows.Clear()
+        ' skipflag keeps ToolStripComboBox12's handler quiet while the list is emptied and refilled.
+        skipflag = 1
         species_group_list_toolstrip(ToolStripComboBox12, CType(ToolStripComboBox2.SelectedItem, ItemData).s, CType(ToolStripComboBox3.SelectedItem, ItemData).s, current_SOLVAVO_year_ADMIN)
+        skipflag = 0
+        If ToolStripComboBox12.SelectedIndex <> -1 Then ToolStripComboBox12_SelectedIndexChanged(sender, New System.EventArgs)
     End Sub
 
     Private Sub ToolStripComboBox4_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox4.SelectedIndexChanged

@@ -62,7 +62,6 @@ Namespace Microsoft.Office.Interop.Excel
         Public ReadOnly Property ActiveWindow As New Window(Me)
         Public Property Visible As Boolean
         Public Property DisplayAlerts As Boolean = True
-        Public Property ScreenUpdating As Boolean = True
 
         Public ReadOnly Property ActiveSheet As Object
             Get
@@ -97,11 +96,6 @@ Namespace Microsoft.Office.Interop.Excel
         Public ReadOnly Property Rows As Range
             Get
                 Return Sheet.Rows
-            End Get
-        End Property
-        Public ReadOnly Property Columns As Range
-            Get
-                Return Sheet.Columns
             End Get
         End Property
         Public ReadOnly Property Range(Cell1 As Object, Optional Cell2 As Object = Nothing) As Range
@@ -199,10 +193,10 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        ' The new sheet gets the next free "SheetN" name and becomes the active sheet.
+        ' The new sheet (before the active one unless Before/After say) gets the next free "SheetN"
+        ' name and becomes the active sheet.
         Public Function Add(Optional Before As Object = Nothing, Optional After As Object = Nothing) As Object
-            Dim pos As Integer = If(After IsNot Nothing, Book.SheetList.IndexOf(After) + 1,
-                                 If(Before IsNot Nothing, Book.SheetList.IndexOf(Before), 0))
+            Dim pos As Integer = If(After IsNot Nothing, Book.SheetList.IndexOf(After) + 1, Book.SheetList.IndexOf(If(Before, Book.ActiveSheet)))
             Dim n As Integer = Count
             Do
                 n += 1
@@ -250,16 +244,16 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
         Public ReadOnly Property Rows As Range
             Get
-                Return New Range(Me, 1, 1, Excel.Range.MaxRow, Excel.Range.MaxCol, "R")
+                Return Cells
             End Get
         End Property
         Public ReadOnly Property Columns As Range
             Get
-                Return New Range(Me, 1, 1, Excel.Range.MaxRow, Excel.Range.MaxCol, "C")
+                Return Cells
             End Get
         End Property
 
-        ' Cell1 is an address ("A2", "A2:C9", "A:D", "15:19") or a Range; with Cell2 the range
+        ' Cell1 is an address ("A2", "A2:C9", "A:D", "A", "15:19") or a Range; with Cell2 the range
         ' spans both.
         Public ReadOnly Property Range(Cell1 As Object, Optional Cell2 As Object = Nothing) As Range
             Get
@@ -283,10 +277,9 @@ Namespace Microsoft.Office.Interop.Excel
         Friend Const MaxRow As Integer = 1048576, MaxCol As Integer = 16384
         Friend ReadOnly Sheet As Worksheet
         Friend ReadOnly R1, C1, R2, C2 As Integer
-        Private ReadOnly Kind As String ' "R" for a Rows collection, "C" for Columns, else cells
 
-        Friend Sub New(sheet As Worksheet, r1 As Integer, c1 As Integer, r2 As Integer, c2 As Integer, Optional kind As String = "")
-            Me.Sheet = sheet : Me.R1 = r1 : Me.C1 = c1 : Me.R2 = r2 : Me.C2 = c2 : Me.Kind = kind
+        Friend Sub New(sheet As Worksheet, r1 As Integer, c1 As Integer, r2 As Integer, c2 As Integer)
+            Me.Sheet = sheet : Me.R1 = r1 : Me.C1 = c1 : Me.R2 = r2 : Me.C2 = c2
         End Sub
 
         Friend Shared Function Parse(sheet As Worksheet, address As String) As Range
@@ -320,20 +313,12 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        ' Cells(row, column) counts from the range's top-left cell; Rows(n) / Columns(n) and
-        ' Rows("15:19") / Columns("A:D") pick whole rows or columns.
+        ' Cells(row, column) counts from the range's top-left cell; Rows("15:19") and
+        ' Columns("A:D") / Columns("A") pick whole rows or columns.
         Default Public Property Item(RowIndex As Object, Optional ColumnIndex As Object = Nothing) As Object
             Get
-                If TypeOf RowIndex Is String Then
-                    Dim s = CStr(RowIndex)
-                    If Kind = "C" AndAlso Not s.Contains(":") Then s &= ":" & s
-                    If Kind = "R" AndAlso Not s.Contains(":") Then s &= ":" & s
-                    Return Parse(Sheet, s)
-                End If
-                Dim n = CInt(RowIndex)
-                If Kind = "R" Then Return New Range(Sheet, n, 1, n, MaxCol)
-                If Kind = "C" Then Return New Range(Sheet, 1, n, MaxRow, n)
-                Dim r = R1 + n - 1, c = C1 + CInt(ColumnIndex) - 1
+                If TypeOf RowIndex Is String Then Return Parse(Sheet, CStr(RowIndex))
+                Dim r = R1 + CInt(RowIndex) - 1, c = C1 + CInt(ColumnIndex) - 1
                 Return New Range(Sheet, r, c, r, c)
             End Get
             Set(value As Object)
@@ -385,16 +370,6 @@ Namespace Microsoft.Office.Interop.Excel
         Public ReadOnly Property Row As Integer
             Get
                 Return R1
-            End Get
-        End Property
-        Public ReadOnly Property Column As Integer
-            Get
-                Return C1
-            End Get
-        End Property
-        Public ReadOnly Property Cells As Range
-            Get
-                Return New Range(Sheet, R1, C1, R2, C2)
             End Get
         End Property
         Public ReadOnly Property EntireColumn As Range
@@ -687,14 +662,13 @@ Namespace Microsoft.Office.Interop.Excel
     End Class
 
     Public Class Hyperlinks
-        ' An in-workbook link ("'Sheet'!A1" in SubAddress) or a web/file link (Address).
-        Public Function Add(Anchor As Object, Address As String, Optional SubAddress As Object = "",
-                            Optional ScreenTip As Object = "", Optional TextToDisplay As Object = Nothing) As Object
-            Dim cell = DirectCast(Anchor, Range).XL.FirstCell()
-            If TextToDisplay IsNot Nothing Then DirectCast(Anchor, Range).Value = TextToDisplay
-            cell.SetHyperlink(If(Address <> "", New ClosedXML.Excel.XLHyperlink(New Uri(Address, UriKind.RelativeOrAbsolute), CStr(ScreenTip)),
-                                 New ClosedXML.Excel.XLHyperlink(CStr(SubAddress), CStr(ScreenTip))))
-            Return cell.GetHyperlink()
+        ' A link to Address, or with Address "" to a place in the workbook ("'Sheet'!A1").
+        Public Function Add(Anchor As Range, Address As String, Optional SubAddress As String = "",
+                            Optional ScreenTip As String = "", Optional TextToDisplay As Object = Nothing) As Object
+            If TextToDisplay IsNot Nothing Then Anchor.Value = TextToDisplay
+            Dim link As New ClosedXML.Excel.XLHyperlink(If(Address <> "", Address, SubAddress), ScreenTip)
+            Anchor.XL.FirstCell().SetHyperlink(link)
+            Return link
         End Function
     End Class
 

@@ -183,6 +183,7 @@ CREATE TABLE [SNHs] (
 );
 INSERT INTO [SNHs] ([SNHID], [SNH Name]) VALUES (1, 'Example hedgerow habitat');
 INSERT INTO [SNHs] ([SNHID], [SNH Name]) VALUES (2, 'Example grassland habitat');
+INSERT INTO [SNHs] ([SNHID], [SNH Name]) VALUES (3, 'Example cropland');
 
 CREATE TABLE [Feature-SNH] (
   [FID] INTEGER,
