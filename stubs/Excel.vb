@@ -343,13 +343,13 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
             Set(value As Object)
                 Dim v As ClosedXML.Excel.XLCellValue, d As Double
-                If value Is Nothing OrElse TypeOf value Is DBNull OrElse (TypeOf value Is String AndAlso CStr(value) = "") Then
+                If value Is Nothing OrElse TypeOf value Is DBNull OrElse value.Equals("") Then
                     v = ClosedXML.Excel.Blank.Value
                 ElseIf TypeOf value Is String Then
                     Dim s = CStr(value)
                     If s.StartsWith("'") Then
                         v = s.Substring(1)
-                    ElseIf Double.TryParse(s, d) Then
+                    ElseIf Double.TryParse(s, Globalization.NumberStyles.Float, Nothing, d) AndAlso Not Double.IsNaN(d) AndAlso Not Double.IsInfinity(d) Then
                         v = d
                     Else
                         v = s
@@ -359,7 +359,8 @@ Namespace Microsoft.Office.Interop.Excel
                 ElseIf TypeOf value Is Date Then
                     v = CDate(value)
                 ElseIf IsNumeric(value) Then
-                    v = CDbl(value)
+                    d = CDbl(value)
+                    If Double.IsNaN(d) OrElse Double.IsInfinity(d) Then v = ClosedXML.Excel.XLError.NumberInvalid Else v = d
                 Else
                     v = value.ToString()
                 End If
@@ -484,7 +485,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
         Public WriteOnly Property ThemeColor As Object
             Set(value As Object)
-                Theme = CInt(value) - 1
+                Theme = CInt(value) - 1 ' Excel counts theme colours from 1 (xlThemeColorDark1 = background 1)
                 Apply()
             End Set
         End Property
