@@ -7,11 +7,10 @@ Public Class ReferenceDataTests
     <Fact>
     Public Sub Start_up_reads_return_the_shipped_values()
         Assert.Equal(2015, CInt(get_latest_SOLVAVO_year()))
-        For Each v In {"Impact data", "TeltaFen data"}
-            Assert.Equal("06/01/2015", CStr(get_database_version(v, 0)))
-        Next
-        Assert.Equal("06/01/2015", CStr(get_database_version("SOLVAVO data", 2015)))
-        Assert.Equal("06/01/2015", CStr(get_nuts3_database_version("NUTS3 data")))
+        Assert.Equal(#6/1/2018#, CDate(get_database_version("Impact data", 0)))
+        Assert.Equal(#6/1/2015#, CDate(get_database_version("TeltaFen data", 0)))
+        Assert.Equal(#6/1/2015#, CDate(get_database_version("SOLVAVO data", 2015)))
+        Assert.Equal(#6/1/2015#, CDate(get_nuts3_database_version("NUTS3 data")))
         ' three habitats, cropland left out: the largest Shannon diversity of two equal shares
         TeltaFen_Cropland_in_hab_div = False
         Assert.Equal(Math.Log(2), get_TeltaFen_diversity_max(), 6)

@@ -19,7 +19,7 @@ Public Class StartTests
             Assert.True(File.Exists(home), "no home page was written")
             Threading.Thread.Sleep(500)
             ' the page shows what start-up read from the shipped databases
-            Assert.Contains("Database version installed (SOLVAVO data): 06/01/2015", File.ReadAllText(home))
+            Assert.Contains("Database version installed (SOLVAVO data): " & #6/1/2015#.ToShortDateString, File.ReadAllText(home))
         Finally
             If Not p.HasExited Then p.Kill()
         End Try

@@ -17,6 +17,7 @@ Module TestSupport
         latest_SOLVAVO_year = get_latest_SOLVAVO_year()
         current_SOLVAVO_year = latest_SOLVAVO_year
         efadb_version = get_database_version("SOLVAVO data", default_SOLVAVO_year)
+        impactdb_version = get_database_version("Impact data", 0)
         TeltaFen_diversity_max = get_TeltaFen_diversity_max()
         TeltaFen_feature_diversity_max = get_TeltaFen_feature_diversity_max()
         load_TeltaFen_factor_attributes()
@@ -33,3 +34,49 @@ Module TestSupport
         Return f
     End Function
 End Module
+
+''' <summary>
+''' Answers the program's modal dialogs as a user would, in turn, while it is in use: a reply that
+''' is a path is typed into a file dialog and saved or opened; any other reply is the caption of the
+''' button to press (Yes, No, OK, Cancel ...).
+''' </summary>
+Class Answers
+    Implements IDisposable
+    Private ReadOnly replies As Queue(Of String)
+    Private WithEvents ticker As New Timer With {.Interval = 200}
+    Public ReadOnly Seen As New List(Of String)
+    Private ReadOnly Missed As New List(Of String)
+
+    Sub New(ParamArray replies As String())
+        Me.replies = New Queue(Of String)(replies)
+        ticker.Start()
+    End Sub
+
+    Private Shared Function All(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(All(x)))
+    End Function
+
+    Private Sub Answer() Handles ticker.Tick
+        Dim dlg = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal)
+        If dlg Is Nothing OrElse replies.Count = 0 Then Return
+        Dim reply = replies.Dequeue()
+        Seen.Add(dlg.Text & ": " & String.Join(" ", All(dlg).OfType(Of Label).Select(Function(l) l.Text)))
+        If reply.Contains("/") Then
+            For Each c In All(dlg).Where(Function(x) x.GetType Is GetType(ComboBox))
+                If CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = reply
+            Next
+            reply = If(All(dlg).OfType(Of Button).Any(Function(b) b.Text.Replace("&", "") = "Save"), "Save", "Open")
+        End If
+        Dim button = All(dlg).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = reply)
+        If button Is Nothing Then Missed.Add(reply) Else button.PerformClick()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ticker.Stop()
+    End Sub
+
+    ''' <summary>Every reply was used: each dialog the job was expected to show came up.</summary>
+    Public Sub AllAnswered()
+        Assert.True(replies.Count = 0 AndAlso Missed.Count = 0, "no such button: " & String.Join(", ", Missed) & "; " & "dialogs not shown: " & String.Join(", ", replies) & "; seen: " & String.Join(" / ", Seen))
+    End Sub
+End Class

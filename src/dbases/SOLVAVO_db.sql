@@ -10,7 +10,7 @@ CREATE TABLE [Version] (
   [SOLVAVO Year] INTEGER,
   [Version] DATETIME
 );
-INSERT INTO [Version] ([Version type], [SOLVAVO Year], [Version]) VALUES ('Impact data', NULL, '2015-06-01 00:00:00');
+INSERT INTO [Version] ([Version type], [SOLVAVO Year], [Version]) VALUES ('Impact data', NULL, '2018-06-01 00:00:00');
 INSERT INTO [Version] ([Version type], [SOLVAVO Year], [Version]) VALUES ('TeltaFen data', NULL, '2015-06-01 00:00:00');
 INSERT INTO [Version] ([Version type], [SOLVAVO Year], [Version]) VALUES ('SOLVAVO data', 2015, '2015-06-01 00:00:00');
 
