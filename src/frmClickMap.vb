@@ -17,7 +17,8 @@ Public Class frmClickMap
             Me.Text = get_map_name(current_Map)
             Dim f As String = LAD_path & "\graphics\maps\" & current_Map & ".png"
             If System.IO.File.Exists(f) Then
-                PictureBox1.Image = New Bitmap(f)
+                ' Read through System.IO (the image decoder does not take the program's \ paths under Mono).
+                PictureBox1.Image = New Bitmap(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(f)))
                 Label1.Text = "Click on the map to select a value."
             Else
                 Label1.Text = "The map image " & f & " is not available."

@@ -172,7 +172,7 @@ Namespace DAO
             If m.Success Then
                 For Each decl In m.Groups(1).Value.Split(","c)
                     Dim d = Regex.Match(decl.Trim(), "^(\[([^\]]*)\]|(\w+))\s*(.*)$")
-                    prms.list.Add(New Parameter With {.Name = d.Groups(2).Value & d.Groups(3).Value, .Type = d.Groups(4).Value})
+                    If prms.IndexOf(d.Groups(2).Value & d.Groups(3).Value) < 0 Then prms.list.Add(New Parameter With {.Name = d.Groups(2).Value & d.Groups(3).Value, .Type = d.Groups(4).Value})
                 Next
                 s = s.Substring(m.Length)
             End If
@@ -247,7 +247,9 @@ Namespace DAO
 
     Public Class QueryDef
         Private ReadOnly db As Database
-        Private ReadOnly sqliteSql As String
+        Private ReadOnly jetSql As String
+        Private sqliteSql As String
+        Private translatedWith As Integer
         Private ReadOnly likeParams As New HashSet(Of Integer)
         Private ReadOnly tableName As String
         Public ReadOnly Property Parameters As New Parameters
@@ -259,11 +261,19 @@ Namespace DAO
                 tableName = sql.Trim()
                 sql = "SELECT * FROM [" & tableName & "]"
             End If
+            jetSql = sql
             sqliteSql = Database.Translate(sql, Parameters, likeParams)
+            translatedWith = Parameters.Count
+            ' As in Jet, a name the query does not declare is a parameter too once it is given a value.
+            Parameters.Implicit = True
         End Sub
 
         Public Function OpenRecordset(Optional Type As Object = Nothing, Optional Options As Object = Nothing,
                                       Optional LockEdit As Object = Nothing) As Recordset
+            If Parameters.Count <> translatedWith Then
+                sqliteSql = Database.Translate(jetSql, Parameters, likeParams)
+                translatedWith = Parameters.Count
+            End If
             Dim cmd = db.Command(sqliteSql)
             For n = 0 To Parameters.Count - 1
                 Dim v = Parameters(n).Converted()
@@ -296,11 +306,16 @@ Namespace DAO
     Public Class Parameters
         Implements IEnumerable
         Friend ReadOnly list As New List(Of Parameter)
+        Friend Implicit As Boolean
 
         Default Public ReadOnly Property Item(Index As Object) As Parameter
             Get
                 If TypeOf Index Is String Then
                     Dim n = IndexOf(Index)
+                    If n < 0 AndAlso Implicit Then
+                        list.Add(New Parameter With {.Name = CStr(Index), .Type = ""})
+                        n = list.Count - 1
+                    End If
                     If n < 0 Then Throw New KeyNotFoundException("Item not found in this collection.")
                     Return list(n)
                 End If

@@ -17,6 +17,16 @@ Public Class ExcelTests
         Dim gid = get_group_ID_from_name("New Group 1")
         add_new_land_withname(gid, "Zeta strip", 1, 1)
         add_new_land_withname(gid, "Alpha strip", 1, 1)
+        ' the feature rows named as the land manager's grid saves them
+        Dim db = New DAO.DBEngine().OpenDatabase(current_fmdb)
+        Dim rs = db.OpenRecordset("SELECT * from [Data] where [Parameter ID] = -3")
+        Do While Not rs.EOF
+            rs.Edit()
+            rs.Fields("Parameter name").Value = "Feature"
+            rs.Update()
+            rs.MoveNext()
+        Loop
+        db.Close()
         Dim xlsx = Path.ChangeExtension(current_fmdb, ".xlsx")
         Using lfm As New frmLandManager, answers As New Answers(xlsx.Replace("\", "/"), "No", "OK")
             Click(lfm, "ExportDataToExcelToolStripMenuItem_Click")
@@ -30,5 +40,15 @@ Public Class ExcelTests
             Assert.Equal("Alpha strip", names.First)
             Assert.Equal("Zeta strip", names.Last)
         End Using
+
+        ' the exported workbook read back by the land manager's own import (as batch processing runs it), into another farm file
+        current_fmdb = NewFarmFile("imported")
+        Using lfm As New frmLandManager
+            lfm.excel_import(xlsx, 1, "")
+        End Using
+        For Each land In {"Alpha strip", "Zeta strip"}
+            Dim lid = get_land_ID_from_name(land)
+            Assert.Equal(1, CInt(get_land_feature_ID(lid)))
+        Next
     End Sub
 End Class

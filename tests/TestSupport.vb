@@ -31,6 +31,8 @@ Module TestSupport
         Directory.CreateDirectory(folder)
         Dim f = Path.Combine(folder, name & ".solvavo")
         CreateNewMDB(f, 64, 2)
+        store_file_settings(f)
+        set_SOLVAVO_data_version_for_assessments(f)
         Return f
     End Function
 End Module
