@@ -33,7 +33,7 @@ Partial Class frmWizard
         Me.DataGridView3 = New System.Windows.Forms.DataGridView()
         Me.DataGridView3_PID = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.DataGridView3_Parameter = New System.Windows.Forms.DataGridViewTextBoxColumn()
-        Me.DataGridView3_Value = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.DataGridView3_Value = New System.Windows.Forms.DataGridViewComboBoxColumn()
         Me.Button1 = New System.Windows.Forms.Button()
         Me.Button2 = New System.Windows.Forms.Button()
         Me.Button3 = New System.Windows.Forms.Button()
@@ -119,15 +119,15 @@ Partial Class frmWizard
         '
         'DataGridView3_PID
         '
-        Me.DataGridView3_PID.HeaderText = "PID"
-        Me.DataGridView3_PID.Name = "PID"
+        Me.DataGridView3_PID.HeaderText = "Parameter ID"
+        Me.DataGridView3_PID.Name = "Parameter ID"
         Me.DataGridView3_PID.ReadOnly = True
         Me.DataGridView3_PID.Visible = False
         '
         'DataGridView3_Parameter
         '
         Me.DataGridView3_Parameter.HeaderText = "Parameter"
-        Me.DataGridView3_Parameter.Name = "Parameter"
+        Me.DataGridView3_Parameter.Name = "Item"
         Me.DataGridView3_Parameter.ReadOnly = True
         Me.DataGridView3_Parameter.Width = 350
         '
@@ -220,7 +220,7 @@ Partial Class frmWizard
     Friend WithEvents DataGridView3 As System.Windows.Forms.DataGridView
     Friend WithEvents DataGridView3_PID As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents DataGridView3_Parameter As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents DataGridView3_Value As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridView3_Value As System.Windows.Forms.DataGridViewComboBoxColumn
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Button2 As System.Windows.Forms.Button
     Friend WithEvents Button3 As System.Windows.Forms.Button

@@ -51,16 +51,19 @@ Public Class frmWizard
     End Sub
 
     Private Sub add_option(ByVal name As String, ByVal tp As Integer, ByVal value As Object)
-        DataGridView1.Rows.Add(name)
-        Dim r As Integer = DataGridView1.Rows.Count - 1
+        ' The row is built with its cells, a drop-down where tp names a list of
+        ' pop_grid_combo_user_options.
+        Dim row As New DataGridViewRow
+        Dim cbo As New DataGridViewComboBoxCell
+        row.Cells.Add(New DataGridViewTextBoxCell With {.Value = name})
         If tp > 0 Then
-            Dim cbo As New DataGridViewComboBoxCell
             pop_grid_combo_user_options(cbo, tp)
-            DataGridView1.Rows(r).Cells(1) = cbo
             If cbo.Items.Contains(value) Then cbo.Value = value
+            row.Cells.Add(cbo)
         Else
-            DataGridView1.Rows(r).Cells(1).Value = value
+            row.Cells.Add(New DataGridViewTextBoxCell With {.Value = value})
         End If
+        DataGridView1.Rows.Add(row)
     End Sub
 
     Private Sub setup_options_grid()
@@ -105,9 +108,8 @@ Public Class frmWizard
         Do Until rs.EOF
             If rs.Fields("Parameter SEI").Value <> 3 And rs.Fields("Parameter ID").Value > 0 Then
                 DataGridView3.Rows.Add(rs.Fields("Parameter ID").Value, rs.Fields("Parameter name").Value)
-                cbo = New DataGridViewComboBoxCell
+                cbo = DataGridView3.Rows(DataGridView3.Rows.Count - 1).Cells("Value")
                 pop_grid_combo_parameter_classes(rs.Fields("Parameter ID").Value, cbo, current_SOLVAVO_year)
-                DataGridView3.Rows(DataGridView3.Rows.Count - 1).Cells("Value") = cbo
             End If
             rs.MoveNext()
         Loop
@@ -120,7 +122,7 @@ Public Class frmWizard
         Dim rs As DAO.Recordset = db.OpenRecordset("SELECT * from [Whole Farm Parameters]")
         Do Until rs.EOF
             For Each row As DataGridViewRow In DataGridView3.Rows
-                If row.Cells("PID").Value = rs.Fields("PID").Value Then
+                If row.Cells("Parameter ID").Value = rs.Fields("PID").Value Then
                     row.Cells("Value").Value = parameter_class_from_ID(rs.Fields("PID").Value, rs.Fields("CID").Value, 1)
                 End If
             Next
@@ -146,8 +148,8 @@ Public Class frmWizard
         For Each row As DataGridViewRow In DataGridView3.Rows
             If row.Cells("Value").Value & "" <> "" Then
                 rs.AddNew()
-                rs.Fields("PID").Value = row.Cells("PID").Value
-                rs.Fields("CID").Value = parameter_class_convert_toID(row.Cells("Value").Value, row.Cells("PID").Value)
+                rs.Fields("PID").Value = row.Cells("Parameter ID").Value
+                rs.Fields("CID").Value = parameter_class_convert_toID(row.Cells("Value").Value, row.Cells("Parameter ID").Value)
                 rs.Update()
             End If
         Next
@@ -160,17 +162,17 @@ Public Class frmWizard
                 For Each row As DataGridViewRow In DataGridView3.Rows
                     If row.Cells("Value").Value & "" <> "" Then
                         qd.Parameters("pLID").Value = land.Fields("Land ID").Value
-                        qd.Parameters("pPID").Value = row.Cells("PID").Value
+                        qd.Parameters("pPID").Value = row.Cells("Parameter ID").Value
                         rd = qd.OpenRecordset()
                         If rd.EOF Then
                             rd.AddNew()
                             rd.Fields("Land ID").Value = land.Fields("Land ID").Value
-                            rd.Fields("Parameter ID").Value = row.Cells("PID").Value
+                            rd.Fields("Parameter ID").Value = row.Cells("Parameter ID").Value
                         Else
                             rd.Edit()
                         End If
-                        rd.Fields("Parameter name").Value = row.Cells("Parameter").Value
-                        rd.Fields("Value ID").Value = parameter_class_convert_toID(row.Cells("Value").Value, row.Cells("PID").Value)
+                        rd.Fields("Parameter name").Value = row.Cells("Item").Value
+                        rd.Fields("Value ID").Value = parameter_class_convert_toID(row.Cells("Value").Value, row.Cells("Parameter ID").Value)
                         rd.Fields("Value").Value = row.Cells("Value").Value
                         rd.Update()
                         rd.Close()

@@ -11,7 +11,7 @@ Public Class ExcelTests
     End Sub
 
     <Fact>
-    Public Sub The_land_managers_data_export_is_sorted_by_feature_and_parameter()
+    Public Sub The_land_managers_data_export_is_sorted_and_reads_back_through_its_import()
         current_fmdb = NewFarmFile()
         add_new_group()
         Dim gid = get_group_ID_from_name("New Group 1")
