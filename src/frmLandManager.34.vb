@@ -72,7 +72,6 @@ Partial Public Class frmLandManager
                 es_impact_html(oWrite, get_aggregated_impact(id, tp, 1, 1, 0, 0), get_aggregated_impact(id, tp, 1, 1, 0, 1), size * 100)
                 bd_impact_html(oWrite, get_aggregated_impact(id, tp, 2, 2, 0, 0), get_aggregated_impact(id, tp, 2, 2, 0, 1), size * 100)
                 mgt_impact_html(oWrite, get_aggregated_impact(id, tp, 3, 3, 0, 0), get_aggregated_impact(id, tp, 3, 3, 0, 1), size * 100)
-                oWrite.WriteLine("<p><a href=icon.key>Click here to view icon key</a></p>")
                 Endrep(oWrite)
             End Using
             Using oWrite = New System.IO.StreamWriter(LAD_path & "\impact_icons.htm")
