@@ -69,49 +69,9 @@ Partial Public Class frmAssess
         Cursor.Current = Cursors.Default
     End Sub
 
-    ''' <summary>
-    ''' recent_files is read at indices 1 to 10; every item is hidden first so an entry cleared
-    ''' since the last rebuild does not stay visible.
-    ''' </summary>
     Public Sub recent_files_menu()
-        'sets up the file menu
-        File1ToolStripMenuItem.Visible = False
-        File2ToolStripMenuItem.Visible = False
-        File3ToolStripMenuItem.Visible = False
-        File4ToolStripMenuItem.Visible = False
-        File5ToolStripMenuItem.Visible = False
-        File6ToolStripMenuItem.Visible = False
-        File7ToolStripMenuItem.Visible = False
-        File8ToolStripMenuItem.Visible = False
-        File9ToolStripMenuItem.Visible = False
-        File10ToolStripMenuItem.Visible = False
-        File1ToolStripMenuItem.Text = recent_files(1)
-        File2ToolStripMenuItem.Text = recent_files(2)
-        File3ToolStripMenuItem.Text = recent_files(3)
-        File4ToolStripMenuItem.Text = recent_files(4)
-        File5ToolStripMenuItem.Text = recent_files(5)
-        File6ToolStripMenuItem.Text = recent_files(6)
-        File7ToolStripMenuItem.Text = recent_files(7)
-        File8ToolStripMenuItem.Text = recent_files(8)
-        File9ToolStripMenuItem.Text = recent_files(9)
-        File10ToolStripMenuItem.Text = recent_files(10)
-        ' A slot holding an empty string stays hidden.
-        If recent_files(1) <> "" Then File1ToolStripMenuItem.Visible = True
-        If recent_files(2) <> "" Then File2ToolStripMenuItem.Visible = True
-        If recent_files(3) <> "" Then File3ToolStripMenuItem.Visible = True
-        If recent_files(4) <> "" Then File4ToolStripMenuItem.Visible = True
-        If recent_files(5) <> "" Then File5ToolStripMenuItem.Visible = True
-        If recent_files(6) <> "" Then File6ToolStripMenuItem.Visible = True
-        If recent_files(7) <> "" Then File7ToolStripMenuItem.Visible = True
-        If recent_files(8) <> "" Then File8ToolStripMenuItem.Visible = True
-        If recent_files(9) <> "" Then File9ToolStripMenuItem.Visible = True
-        If recent_files(10) <> "" Then File10ToolStripMenuItem.Visible = True
-        ' When the first slot is empty its item is shown as "None" so the list has a visible
-        ' entry.
-        If recent_files(1) = "" Then
-            File1ToolStripMenuItem.Visible = True
-            File1ToolStripMenuItem.Text = "None"
-        End If
+        show_recent_files({File1ToolStripMenuItem, File2ToolStripMenuItem, File3ToolStripMenuItem, File4ToolStripMenuItem, File5ToolStripMenuItem, _
+                           File6ToolStripMenuItem, File7ToolStripMenuItem, File8ToolStripMenuItem, File9ToolStripMenuItem, File10ToolStripMenuItem})
     End Sub
 
     ''' <summary>

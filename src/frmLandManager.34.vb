@@ -181,44 +181,6 @@ Partial Public Class frmLandManager
     End Sub
 
     ''' <summary>
-    ''' Asks for a farm file name. tp 0 creates a new farm file there, tp 1 copies cfile there.
-    ''' Returns the path, or "" on cancel or when the copy would land on cfile itself.
-    ''' </summary>
-    Private Function saveasdialog(ByVal cfile As Object, ByVal tp As Object) As String
-        Dim ofile As String = "", spth
-        Dim sfd As New SaveFileDialog()
-
-        sfd.Filter = "SOLVAVO Calculator file|*.solvavo"
-        sfd.Title = "Save SOLVAVO Calculator file"
-
-        If lastpath = "" Then
-            sfd.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
-        Else
-            sfd.InitialDirectory = lastpath
-        End If
-
-        If sfd.ShowDialog = Windows.Forms.DialogResult.Cancel Or sfd.FileName = "" Then
-            Return ofile
-        End If
-        spth = sfd.FileName
-
-        If tp = 0 Then
-            If IO.File.Exists(spth) Then IO.File.Delete(spth)
-            CreateFile.CreateNewMDB(spth, 64, 2)
-        ElseIf tp = 1 Then
-            If spth = cfile Then Return ofile
-            If IO.File.Exists(spth) Then IO.File.Delete(spth)
-            System.IO.File.Copy(cfile, spth)
-        End If
-
-        lastpath = IO.Path.GetDirectoryName(spth)
-        SaveSetting(Application.ProductName, "Settings", "lastpath", (lastpath))
-
-        ofile = spth
-        Return ofile
-    End Function
-
-    ''' <summary>
     ''' Reverse of show_batch_processing_hub: hides the hub and brings back the menu.
     ''' </summary>
     Public Sub close_batch_processing_hub()

@@ -259,60 +259,9 @@ Public Class frmMain
         home_page()
     End Sub
 
-    ''' <summary>
-    ''' Asks for a farm file name. tp 0 creates a new farm file there, tp 1 copies cfile there.
-    ''' Returns the path, or "" on cancel or when the copy would land on cfile itself.
-    ''' </summary>
-    Private Function saveasdialog(ByVal cfile As Object, ByVal tp As Object) As String
-        Dim ofile As String = "", spth
-        Dim sfd As New SaveFileDialog()
-
-        sfd.Filter = "SOLVAVO Calculator file|*.solvavo"
-        sfd.Title = "Save SOLVAVO Calculator file"
-
-        If lastpath = "" Then
-            sfd.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
-        Else
-            sfd.InitialDirectory = lastpath
-        End If
-
-        If sfd.ShowDialog = Windows.Forms.DialogResult.Cancel Or sfd.FileName = "" Then
-            Return ofile
-        End If
-        spth = sfd.FileName
-
-        If tp = 0 Then
-            If IO.File.Exists(spth) Then IO.File.Delete(spth)
-            CreateFile.CreateNewMDB(spth, 64, 2)
-        ElseIf tp = 1 Then
-            If spth = cfile Then Return ofile
-            If IO.File.Exists(spth) Then IO.File.Delete(spth)
-            System.IO.File.Copy(cfile, spth)
-        End If
-
-        lastpath = IO.Path.GetDirectoryName(spth)
-        SaveSetting(Application.ProductName, "Settings", "lastpath", (lastpath))
-
-        ofile = spth
-        Return ofile
-    End Function
-
-    ''' <summary>
-    ''' recent_files is read at indices 1 to 10; an empty slot hides its item, and an empty first
-    ''' slot shows "None".
-    ''' </summary>
     Public Sub recent_files_menu()
-        'sets up the file menu
-        Dim items() As ToolStripMenuItem = {File1ToolStripMenuItem, File2ToolStripMenuItem, File3ToolStripMenuItem, File4ToolStripMenuItem, File5ToolStripMenuItem, _
-                                            File6ToolStripMenuItem, File7ToolStripMenuItem, File8ToolStripMenuItem, File9ToolStripMenuItem, File10ToolStripMenuItem}
-        For i = 1 To 10
-            items(i - 1).Text = recent_files(i)
-            items(i - 1).Visible = recent_files(i) <> ""
-        Next
-        If recent_files(1) = "" Then
-            File1ToolStripMenuItem.Visible = True
-            File1ToolStripMenuItem.Text = "None"
-        End If
+        show_recent_files({File1ToolStripMenuItem, File2ToolStripMenuItem, File3ToolStripMenuItem, File4ToolStripMenuItem, File5ToolStripMenuItem, _
+                           File6ToolStripMenuItem, File7ToolStripMenuItem, File8ToolStripMenuItem, File9ToolStripMenuItem, File10ToolStripMenuItem})
     End Sub
 
     Private Sub FileN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles File1ToolStripMenuItem.Click, File2ToolStripMenuItem.Click, File3ToolStripMenuItem.Click, _
