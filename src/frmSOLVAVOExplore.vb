@@ -1,6 +1,7 @@
 ''' <summary>
-''' Shows the rules of one SOLVAVO element. The caller puts the element ID in Label1 and stores the
-''' member state to show under Settings/local_MSID; the year is current_SOLVAVO_year.
+''' Shows the rules of one SOLVAVO element, or the list of elements when Label1 is left at 0. The
+''' caller puts the element ID in Label1 and stores the member state to show under
+''' Settings/local_MSID; the year is current_SOLVAVO_year.
 ''' </summary>
 Public Class frmSOLVAVOExplore
 
@@ -12,12 +13,17 @@ Public Class frmSOLVAVOExplore
         Using oWrite = New System.IO.StreamWriter(fn)
             General_header(oWrite, "core")
             solvavo_explore_header(oWrite, MSID, current_SOLVAVO_year)
-            solvavo_desc_html(oWrite, EID, MSID)
-            solvavo_dimensions_html(oWrite, MSID, EID, current_SOLVAVO_year)
-            solvavo_other_html(oWrite, MSID, EID, current_SOLVAVO_year)
-            solvavo_species_full_html(oWrite, MSID, EID, current_SOLVAVO_year)
-            solvavo_features_html(oWrite, MSID, EID, current_SOLVAVO_year)
-            solvavo_calc_details_html(oWrite, EID, MSID, current_SOLVAVO_year)
+            If EID = 0 Then
+                ' Opened from the main window without an element: the elements on offer.
+                solvavo_list_html(oWrite, current_SOLVAVO_year)
+            Else
+                solvavo_desc_html(oWrite, EID, MSID)
+                solvavo_dimensions_html(oWrite, MSID, EID, current_SOLVAVO_year)
+                solvavo_other_html(oWrite, MSID, EID, current_SOLVAVO_year)
+                solvavo_species_full_html(oWrite, MSID, EID, current_SOLVAVO_year)
+                solvavo_features_html(oWrite, MSID, EID, current_SOLVAVO_year)
+                solvavo_calc_details_html(oWrite, EID, MSID, current_SOLVAVO_year)
+            End If
             Endrep(oWrite)
         End Using
         WebBrowser1.Navigate(fn)

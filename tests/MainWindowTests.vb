@@ -73,3 +73,41 @@ Public Class MainWindowTests
         End Try
     End Sub
 End Class
+
+Public Class MainWindowLinkTests
+    Public Sub New()
+        UseShippedData()
+    End Sub
+
+    ''' <summary>Each window the home page links to opens on a farm file (and closes again).</summary>
+    <Theory>
+    <InlineData("lll", "Land and Feature Manager")>
+    <InlineData("aaa", "SOLVAVO Assessment")>
+    <InlineData("rrr", "Report")>
+    <InlineData("www", "Wizard")>
+    <InlineData("eee", "SOLVAVO element")>
+    <InlineData("msx", "Member State")>
+    Public Sub A_home_page_link_opens_its_window(link As String, title As String)
+        current_fmdb = NewFarmFile()
+        Using hub As New frmMain, answers As New Answers("Close")
+            hub.Show()
+            hub.WebBrowser1.ClickLink(link)
+            answers.AllAnswered()
+            Assert.Contains(title.ToLower, answers.Seen.Single.ToLower)
+        End Using
+    End Sub
+
+    ''' <summary>The Admin menu opens the two panels for the reference database.</summary>
+    <Theory>
+    <InlineData(0)>
+    <InlineData(1)>
+    Public Sub The_admin_menu_opens_its_panel(item As Integer)
+        Using hub As New frmMain, answers As New Answers("Close")
+            hub.Show()
+            Dim menuItem = {hub.SOLVAVOAdminToolStripMenuItem, hub.TeltaFenAdminToolStripMenuItem}(item)
+            menuItem.PerformClick()
+            answers.AllAnswered()
+            Assert.Contains(menuItem.Text, answers.Seen.Single)
+        End Using
+    End Sub
+End Class

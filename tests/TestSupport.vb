@@ -21,6 +21,7 @@ Module TestSupport
         TeltaFen_diversity_max = get_TeltaFen_diversity_max()
         TeltaFen_feature_diversity_max = get_TeltaFen_feature_diversity_max()
         load_TeltaFen_factor_attributes()
+        load_recent_files()
         decimal_sym = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
         decimal_sym_ascii = Asc(decimal_sym)
     End Sub
@@ -40,7 +41,7 @@ End Module
 ''' <summary>
 ''' Answers the program's modal dialogs as a user would, in turn, while it is in use: a reply that
 ''' is a path is typed into a file dialog and saved or opened; any other reply is the caption of the
-''' button to press (Yes, No, OK, Cancel ...).
+''' button to press (Yes, No, OK, Cancel ...); Close closes a window that has no such button.
 ''' </summary>
 Class Answers
     Implements IDisposable
@@ -70,7 +71,13 @@ Class Answers
             reply = If(All(dlg).OfType(Of Button).Any(Function(b) b.Text.Replace("&", "") = "Save"), "Save", "Open")
         End If
         Dim button = All(dlg).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = reply)
-        If button Is Nothing Then Missed.Add(reply) Else button.PerformClick()
+        If button IsNot Nothing Then
+            button.PerformClick()
+        ElseIf reply = "Close" Then
+            dlg.Close()
+        Else
+            Missed.Add(reply)
+        End If
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

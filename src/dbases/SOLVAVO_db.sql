@@ -43,10 +43,13 @@ CREATE TABLE [Elements] (
   [Element name long] VARCHAR(255) COLLATE NOCASE,
   [Desc] LONGTEXT COLLATE NOCASE,
   [Not in production] VARCHAR(1) COLLATE NOCASE,
-  [Arable Adjacent] VARCHAR(1) COLLATE NOCASE
+  [Arable Adjacent] VARCHAR(1) COLLATE NOCASE,
+  [Unit ID] INTEGER,
+  [Conversion] DOUBLE,
+  [Weighting] DOUBLE
 );
-INSERT INTO [Elements] ([Element ID], [Element name short], [Element name long], [Desc], [Not in production], [Arable Adjacent]) VALUES (12, 'Example buffer strip', 'Example buffer strip element', 'An illustrative strip element measured by length.', 'Y', 'N');
-INSERT INTO [Elements] ([Element ID], [Element name short], [Element name long], [Desc], [Not in production], [Arable Adjacent]) VALUES (19, 'Example nitrogen-fixing crop', 'Example nitrogen-fixing crop element', 'An illustrative crop element measured by area.', 'N', 'N');
+INSERT INTO [Elements] ([Element ID], [Element name short], [Element name long], [Desc], [Not in production], [Arable Adjacent], [Unit ID], [Conversion], [Weighting]) VALUES (12, 'Example buffer strip', 'Example buffer strip element', 'An illustrative strip element measured by length.', 'Y', 'N', 2, 6.0, 1.5);
+INSERT INTO [Elements] ([Element ID], [Element name short], [Element name long], [Desc], [Not in production], [Arable Adjacent], [Unit ID], [Conversion], [Weighting]) VALUES (19, 'Example nitrogen-fixing crop', 'Example nitrogen-fixing crop element', 'An illustrative crop element measured by area.', 'N', 'N', 1, 1.0, 0.7);
 
 CREATE TABLE [Element CW] (
   [Member State ID] INTEGER,
