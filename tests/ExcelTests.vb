@@ -51,4 +51,32 @@ Public Class ExcelTests
             Assert.Equal(1, CInt(get_land_feature_ID(lid)))
         Next
     End Sub
+
+    <Fact>
+    Public Sub The_input_template_offers_each_parameters_classes_and_is_read_back_by_the_import()
+        current_fmdb = NewFarmFile()
+        Dim xlsx = Path.ChangeExtension(current_fmdb, ".xlsx")
+        Using lfm As New frmLandManager, answers As New Answers(xlsx.Replace("\", "/"), "OK")
+            lfm.export_excel_proforma()
+            answers.AllAnswered()
+        End Using
+        Using wb As New XLWorkbook(xlsx)
+            Dim ws = wb.Worksheet(1)
+            Dim rows = ws.Rows(2, 100).TakeWhile(Function(r) Not r.Cell(1).IsEmpty()).ToList()
+            Assert.All(rows, Sub(r) Assert.Equal("Feature X", r.Cell(1).GetString()))
+            Dim soil = rows.Single(Function(r) r.Cell(2).GetString() = "Soil texture").Cell(3)
+            ' the data cell offers the parameter's classes; a user picks the last and saves the workbook
+            Dim classes = ws.Range(soil.GetDataValidation().Value).Cells().Select(Function(c) c.GetString()).ToList()
+            Assert.Equal({"Coarse", "Medium", "Fine"}, classes)
+            soil.Value = classes.Last
+            wb.Save()
+        End Using
+        Using lfm As New frmLandManager
+            lfm.excel_import(xlsx, 1, "")
+        End Using
+        Dim db = New DAO.DBEngine().OpenDatabase(current_fmdb)
+        Dim rs = db.OpenRecordset("SELECT * from [Data] where [Land ID] = " & get_land_ID_from_name("Feature X") & " and [Parameter ID] = 1")
+        Assert.Equal("Fine", rs.Fields("Value").Value)
+        db.Close()
+    End Sub
 End Class
