@@ -835,6 +835,26 @@ end_of_sub:
     End Sub
 
     ''' <summary>
+    ''' Reads into the globals what store_file_settings writes, and the file's rules year (a missing
+    ''' or zero year falls back to default_SOLVAVO_year) with its SOLVAVO data version.
+    ''' </summary>
+    Sub load_file_settings(sFile)
+        Call harmonise_decimal_sym()
+        current_MSID = get_current_MSID()
+        arable_area = get_arable_area()
+        TeltaFen_arable_area = get_TeltaFen_arable_area()
+        farm_area = get_farm_area()
+        FullSOLVAVOList = get_FullSOLVAVOList()
+        WorstBestCase = get_WorstBestCase()
+        BasicAdvanced = get_BasicAdvanced()
+        TeltaFen_SE_Baseline = get_TeltaFen_SE_Baseline()
+
+        current_SOLVAVO_year = get_SOLVAVO_data_version_for_assessments(sFile, -1998)
+        If current_SOLVAVO_year = 0 Then current_SOLVAVO_year = default_SOLVAVO_year
+        efadb_version = get_database_version("SOLVAVO data", current_SOLVAVO_year)
+    End Sub
+
+    ''' <summary>
     ''' This builds a single table holding one field of each data type. It has no Version table.
     ''' </summary>
     Sub create_dbstructure(sFile)

@@ -19,22 +19,8 @@ Partial Public Class frmAssess
 
         Cursor.Current = Cursors.WaitCursor
 
-        ' store_file_settings writes all of these back, so all are read here.
         current_fmdb = sfile
-        Call harmonise_decimal_sym()
-        current_MSID = get_current_MSID()
-        arable_area = get_arable_area()
-        TeltaFen_arable_area = get_TeltaFen_arable_area()
-        farm_area = get_farm_area()
-        FullSOLVAVOList = get_FullSOLVAVOList()
-        WorstBestCase = get_WorstBestCase()
-        BasicAdvanced = get_BasicAdvanced()
-        TeltaFen_SE_Baseline = get_TeltaFen_SE_Baseline()
-
-        ' A missing or zero year falls back to default_SOLVAVO_year.
-        current_SOLVAVO_year = get_SOLVAVO_data_version_for_assessments(sfile, -1998)
-        If current_SOLVAVO_year = 0 Then current_SOLVAVO_year = default_SOLVAVO_year
-        efadb_version = get_database_version("SOLVAVO data", current_SOLVAVO_year)
+        load_file_settings(sfile)
 
         If check_user_solvavo_db_version(sfile) = False Then
             current_fmdb = Nothing
