@@ -10,8 +10,6 @@ Partial Module Module4
         If IsNothing(GeoData) Then
             Exit Function
         End If
-
-        Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
         Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
@@ -82,8 +80,6 @@ Partial Module Module4
     End Function
     Public Function get_geo_data_for_PID(PID)
         ' gets the first GeoDataID for a PID
-
-        Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
         Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
@@ -113,8 +109,6 @@ Partial Module Module4
     End Function
     Public Function GeoDataID_from_MapID(MapID)
         ' gets the GeoDataID for a MapID
-
-        Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
         Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
@@ -140,8 +134,6 @@ Partial Module Module4
     End Function
     Public Function get_geo_data_details(GeoDataID, tp)
         ' tp = 1 - name, 2 - desc, 3 - table, 4 - field, 5 - ref id, 6 - map id
-
-        Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
         Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
@@ -183,8 +175,6 @@ Partial Module Module4
     End Function
     Public Function get_nuts3_code_from_nuts3_id(NUTS3_ID)
         ' gets the NUTS3 code for a NUTS3_ID
-
-        Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
         Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
@@ -210,8 +200,6 @@ Partial Module Module4
     End Function
     Public Function get_RVC_data(NUTS3_systemID, RVCID, tp)
         ' gets quess1 data based on NUTS3_systemID as in OSCAR
-
-        Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
         Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
@@ -247,8 +235,6 @@ Partial Module Module4
     Public Function get_RVC_data_dist(NUTS3_systemID, RVCID)
         ' gets quess1 data based on NUTS3_systemID as in OSCAR
         ' calls the function that returns the most likely RVC class based on the percentage of farms
-
-        Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
         Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
@@ -311,8 +297,6 @@ Partial Module Module4
     Public Function get_RVC_data_dist_trans(NUTS3_systemID, RVCID, NUTS0_ID)
         ' gets quess1 data based on NUTS3_systemID as in OSCAR
         ' calls the function that returns the most likely RVC class based on the percentage of farms
-
-        Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
         Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
@@ -381,8 +365,6 @@ Partial Module Module4
         ' uses the FSS 2010 table
         ' tp = 1 - NUTS3 area
         ' tp = 2 - utilised agricultural area
-
-        Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
         Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
@@ -419,8 +401,6 @@ Partial Module Module4
     End Function
     Public Function get_NUTS3_data_efadb(NUTS3_Code, tbn, fname)
         ' gets field fname of table tbn for a NUTS3 code
-
-        Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
         Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
@@ -457,7 +437,6 @@ Partial Module Module4
     Public Function get_latest_SOLVAVO_year()
         ' finds the latest SOLVAVO year as in SOLVAVO tables
         get_latest_SOLVAVO_year = Nothing
-        Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
         Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
@@ -483,8 +462,6 @@ Partial Module Module4
         ' tp = 3 - pub date
         ' tp = 4 - other authors
         ' tp = 5 - unique id
-
-        Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
         Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
@@ -527,8 +504,6 @@ Partial Module Module4
         ' for now only works on the open database
 
         convert_to_class = Nothing
-
-        Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
         Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
@@ -556,8 +531,6 @@ Partial Module Module4
         ' for now only works on the open database
 
         is_it_convert_to_class = Nothing
-
-        Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
         Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database
@@ -582,8 +555,6 @@ Partial Module Module4
     End Function
     Public Function get_map_tolerance(MapID)
         ' gets the tolerance as in Maps for specified MapID
-
-        Dim t As Type = Type.GetTypeFromCLSID(New Guid("00000100-0000-0010-8000-00AA006D2EA4"))
         Dim mydbe As DAO.DBEngine = New DAO.DBEngine
 
         Dim db As DAO.Database

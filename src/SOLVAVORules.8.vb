@@ -25,7 +25,6 @@ Partial Module SOLVAVORules
         Dim test_species_no
         ' Each call creates its own DAO engine and opens the farm database, which
         ' is closed again at the_end.
-        Dim jetEngine As Guid = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
         dbEngine2 = New DAO.DBEngine
         db2 = dbEngine2.OpenDatabase(current_fmdb, False, False)
 
@@ -138,10 +137,8 @@ the_end:
         Dim dbEngine1, dbEngine2 As DAO.DBEngine
         Dim arranged_assessment
         Dim db1, db2 As DAO.Database
-        Dim jetEngine As Guid = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
         dbEngine1 = New DAO.DBEngine
         db1 = dbEngine1.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
-        jetEngine = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
         dbEngine2 = New DAO.DBEngine
         db2 = dbEngine2.OpenDatabase(current_fmdb, False, False)
         ' Single quotes are doubled so the assessment name can sit inside a quoted SQL literal.
@@ -255,10 +252,8 @@ the_end:
         Dim rs1 As DAO.Recordset
         Dim dbEngine1, dbEngine2 As DAO.DBEngine
         Dim db1, db2 As DAO.Database
-        Dim jetEngine As Guid = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
         dbEngine1 = New DAO.DBEngine
         db1 = dbEngine1.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
-        jetEngine = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
         dbEngine2 = New DAO.DBEngine
         db2 = dbEngine2.OpenDatabase(current_fmdb, False, False)
 
@@ -333,7 +328,6 @@ the_end:
         Dim dbEngine3 As DAO.DBEngine
         Dim db3 As DAO.Database
         Dim arranged_assessment
-        Dim jetEngine As Guid = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
         dbEngine3 = New DAO.DBEngine
         db3 = dbEngine3.OpenDatabase(current_fmdb, False, False)
         arranged_assessment = Replace(current_assessment, "'", "''")
@@ -420,10 +414,8 @@ the_end:
         Dim rs1, rs2 As DAO.Recordset
         Dim dbEngine1, dbEngine2 As DAO.DBEngine
         Dim db1, db2 As DAO.Database
-        Dim jetEngine As Guid = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
         dbEngine1 = New DAO.DBEngine
         db1 = dbEngine1.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
-        jetEngine = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
         dbEngine2 = New DAO.DBEngine
         db2 = dbEngine2.OpenDatabase(current_fmdb, False, False)
 
@@ -513,8 +505,6 @@ the_end:
         Dim sqlstring As String
         Dim dbEngine As DAO.DBEngine
         Dim isvalid As Boolean = False
-
-        Dim jetEngine As Guid = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
         dbEngine = New DAO.DBEngine
         db = dbEngine.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
 
@@ -547,8 +537,6 @@ the_end:
         Dim sqlstring As String
         Dim dbEngine As DAO.DBEngine
         Dim isvalid As Boolean = False
-
-        Dim jetEngine As Guid = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
         dbEngine = New DAO.DBEngine
         db = dbEngine.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
 

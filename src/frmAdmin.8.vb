@@ -303,10 +303,7 @@ Partial Public Class frmAdmin
         Dim DBEngine As DAO.DBEngine
         Dim DB As DAO.Database
         Dim qdf As DAO.QueryDef
-        Dim uid As Guid
         Dim strSQL As String
-
-        uid = New System.Guid("00000100-0000-0010-8000-00AA006D2EA4")
         DBEngine = New DAO.DBEngine
 
         ' The database is opened shared and writable.

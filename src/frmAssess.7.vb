@@ -151,8 +151,6 @@ Partial Public Class frmAssess
 
 
         If Not IsNothing(current_ranking_ID) Then
-
-            Dim xnew As Guid = New Guid("00000100-0000-0010-8000-00AA006D2EA4")
             Dim dbe As DBEngine = New DAO.DBEngine
             Dim db As Database = dbe.OpenDatabase(current_fmdb)
 

@@ -22,7 +22,6 @@ Partial Public Class frmLandManager
         Dim dbe As DBEngine
         Dim db As DAO.Database
         Dim search_recordset, rules_recordset As Recordset
-        Dim owp As New System.Guid("00000100-0000-0010-8000-00AA006D2EA4")
         dbe = New DAO.DBEngine
         ' The second and third arguments open the database shared and not read-only.
         db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=<password>")
@@ -188,7 +187,6 @@ close_db:
         Dim db As DAO.Database
         Dim search_recordset As Recordset
         Dim counter, checker, number_of_elements As Object
-        Dim owp As New System.Guid("00000100-0000-0010-8000-00AA006D2EA4")
         dbe = New DAO.DBEngine
         db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=<password>")
 
@@ -378,7 +376,6 @@ disable_parameter:
         Dim db As DAO.Database
         Dim search_recordset As Recordset
         '... find rows using counter
-        Dim owp As New System.Guid("00000100-0000-0010-8000-00AA006D2EA4")
         dbe = New DAO.DBEngine
         ' The farm database is opened without a password, unlike the rules database.
         db = dbe.OpenDatabase(current_fmdb, False, False)
@@ -450,7 +447,6 @@ next_row:
         Dim db As DAO.Database
         Dim search_recordset As Recordset
         '... open the dbe object
-        Dim owp As New System.Guid("00000100-0000-0010-8000-00AA006D2EA4")
         dbe = New DAO.DBEngine
         db = dbe.OpenDatabase(current_fmdb, False, False)
         '... add a new row to the ImpactGrid

@@ -199,9 +199,6 @@ Partial Public Class frmLandManager
 
         objWorkBook = objExcel.Workbooks.Add
         Worksheet = objWorkBook.Worksheets(1)
-
-        ' Class ID of the DAO database engine.
-        Dim guid As New Guid("00000100-0000-0010-8000-00AA006D2EA4")
         ws = New DAO.DBEngine
 
         db = ws.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
