@@ -116,6 +116,11 @@ Public Class frmMain
                 Call MS_list_listbox(msgRec_frm.ListBox1, current_MSID)
                 msgRec_frm.ShowDialog()
                 home_page()
+            Case "sss"
+                e.Cancel = True
+                Dim settings As New frmSettings
+                settings.ShowDialog()
+                home_page()
             Case "def"
                 e.Cancel = True
                 definition_html(CInt(number))

@@ -36,6 +36,33 @@ Module TestSupport
         set_SOLVAVO_data_version_for_assessments(f)
         Return f
     End Function
+
+    ''' <summary>
+    ''' Starts the program as a user starts it (first-use and splash screens already seen), waits
+    ''' for the home page it writes and returns that page; the program is then ended.
+    ''' </summary>
+    Function StartProgramHomePage() As String
+        Dim product = "SOLVAVO Calculator"
+        Dim exe = TestDir & "/ZaldeNor.exe"
+        SaveSetting(product, "Settings", "SoftwareVersion", Reflection.AssemblyName.GetAssemblyName(exe).Version.ToString)
+        SaveSetting(product, "Settings", "FirstUse", "False")
+        SaveSetting(product, "Settings", "ShowSplash", "False")
+        Dim home = TestDir & "/home.htm"
+        If File.Exists(home) Then File.Delete(home)
+        Dim p = Process.Start(New ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False})
+        Try
+            Dim waited = 0
+            Do While Not File.Exists(home) AndAlso waited < 60000 AndAlso Not p.HasExited
+                Threading.Thread.Sleep(250) : waited += 250
+            Loop
+            Assert.False(p.HasExited, "the program ended during start-up")
+            Assert.True(File.Exists(home), "no home page was written")
+            Threading.Thread.Sleep(500)
+            Return File.ReadAllText(home)
+        Finally
+            If Not p.HasExited Then p.Kill()
+        End Try
+    End Function
 End Module
 
 ''' <summary>

@@ -26,6 +26,7 @@ CREATE TABLE [Member States] (
   [Member State Code] VARCHAR(10) COLLATE NOCASE
 );
 INSERT INTO [Member States] ([Member State ID], [Member State Name], [Member State Code]) VALUES (1, 'Exampleland', 'EX');
+INSERT INTO [Member States] ([Member State ID], [Member State Name], [Member State Code]) VALUES (2, 'Sampleland', 'SA');
 
 CREATE TABLE [Units] (
   [Unit ID] INTEGER,
