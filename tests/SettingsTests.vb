@@ -25,16 +25,17 @@ Public Class SettingsTests
         Assert.True(opened, "the link opened no settings window")
     End Sub
 
-    Private Shared Function Stored() As String
-        Return String.Join(";", From section In {"Settings", "TeltaFenSettings", "TopLevelRanking"}
-                                Let all = GetAllSettings(Product, section)
-                                Where all IsNot Nothing
-                                From i In Enumerable.Range(0, all.GetLength(0))
-                                Select section & "/" & all(i, 0) & "=" & all(i, 1))
+    ''' <summary>Every stored value of the sections the window writes, as {section, key, value}.</summary>
+    Private Shared Function Stored() As String()()
+        Return (From section In {"Settings", "TeltaFenSettings", "TopLevelRanking"}
+                Let all = GetAllSettings(Product, section) Where all IsNot Nothing
+                From i In Enumerable.Range(0, all.GetLength(0))
+                Select {section, all(i, 0), all(i, 1)}).ToArray
     End Function
 
     <Fact>
     Public Sub A_new_member_state_and_mode_are_saved_and_the_next_start_reads_them()
+        Dim before = Stored(), mode = TeltaFen_Mode, ms = default_MSID
         Try
             Using hub As New frmMain
                 hub.Show()
@@ -49,9 +50,12 @@ Public Class SettingsTests
             Assert.Equal({"2", "2"}, {GetSetting(Product, "Settings", "TeltaFen_Mode"), GetSetting(Product, "Settings", "MemberState")})
             Assert.Contains("Software mode: TeltaFen only", StartProgramHomePage())
         Finally
-            TeltaFen_Mode = 0 : default_MSID = 0
-            SaveSetting(Product, "Settings", "TeltaFen_Mode", "0")
-            SaveSetting(Product, "Settings", "MemberState", "0")
+            ' OK stored every setting: the user's own values come back
+            TeltaFen_Mode = mode : default_MSID = ms
+            For Each section In {"Settings", "TeltaFenSettings", "TopLevelRanking"}
+                If GetAllSettings(Product, section) IsNot Nothing Then DeleteSetting(Product, section)
+            Next
+            For Each v In before : SaveSetting(Product, v(0), v(1), v(2)) : Next
         End Try
     End Sub
 
