@@ -58,6 +58,8 @@ Partial Public Class frmAssess
         End If
 
 
+        ' The tree's own menu: open the manager, delete a land.
+        TreeView1.ContextMenuStrip = ContextMenuStrip1
         WebBrowser1.WebBrowserShortcutsEnabled = False
         WebBrowser2.WebBrowserShortcutsEnabled = False
         WebBrowser3.WebBrowserShortcutsEnabled = False

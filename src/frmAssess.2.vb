@@ -429,6 +429,9 @@ Partial Public Class frmAssess
 ' Both the GoTo jumps and normal fall-through land here, so every row updates the progress bar and
 ' the exit test.
 invalid:
+                ' Mono's DataGridViewCellCollection inserts a cell assigned by name instead of replacing
+                ' the old one, which then follows it: a warning cell put in above leaves one extra cell.
+                If DataGridView1.Rows(CInt(i)).Cells.Count > DataGridView1.Columns.Count Then DataGridView1.Rows(CInt(i)).Cells.RemoveAt(DataGridView1.Columns("SOLVAVO Size").Index + 1)
 
                 'update progress bar
                 ToolStripProgressBar1.Value = CInt(i)

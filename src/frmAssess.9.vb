@@ -179,6 +179,8 @@ Partial Public Class frmAssess
                 ' type the column holds.
                 Dim solvavo As New DataGridViewTextBoxCell
                 DataGridView1.Rows.Item(i).Cells("SOLVAVO Size") = solvavo
+                ' Mono's DataGridViewCellCollection inserts the cell instead of replacing the old one, which then follows it.
+                If DataGridView1.Rows.Item(i).Cells.Count > DataGridView1.Columns.Count Then DataGridView1.Rows.Item(i).Cells.RemoveAt(DataGridView1.Columns("SOLVAVO Size").Index + 1)
                 DataGridView1.Rows.Item(i).Cells("SOLVAVO Size").Value = output_size
             End If
             If i = DataGridView1.Rows.Count - 1 Then

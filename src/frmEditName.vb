@@ -81,6 +81,19 @@ Public Class frmEditName
                 Rs.Fields("Assessment name").Value = TextBox1.Text
                 Rs.Update()
                 Rs.Close()
+                ' The assessment's elements and their features are stored under its name too.
+                For Each t In {"Assessment EFAs", "Assessment SOLVAVO-Features"}
+                    Dim qd As DAO.QueryDef = ws.CreateQueryDef("", "PARAMETERS [pAssessment] Text ( 255 ); SELECT * from [" & t & "] where [Assessment name] = [pAssessment]")
+                    qd.Parameters("pAssessment").Value = current_assessment
+                    Rs = qd.OpenRecordset()
+                    Do Until Rs.EOF
+                        Rs.Edit()
+                        Rs.Fields("Assessment name").Value = TextBox1.Text
+                        Rs.Update()
+                        Rs.MoveNext()
+                    Loop
+                    Rs.Close()
+                Next
                 ws.Close()
             End If
             ' This runs even when the name is unchanged.

@@ -46,7 +46,7 @@ Public Class MainWindowTests
         Dim folder = Path.GetDirectoryName(NewFarmFile())
         Dim versions As New Dictionary(Of String, String) From {
             {"software_Beta", My.Application.Info.Version.ToString}, ' the test runner's version stands in
-            {"database_efadata_2015", CStr(efadb_version)}, {"database_impact", CStr(impactdb_version)},
+            {"database_efadata_2015", CStr(efadb_version)}, {"database_efadata_2014", CStr(get_database_version("SOLVAVO data", 2014))}, {"database_impact", CStr(impactdb_version)},
             {"database_teltafen", CStr(QuESSAdb_version)}, {"database_nuts3", CStr(NUTS3_version)}}
         Dim server = StandIns.UpdateServer.Start(folder, 0)
         Dim saved = Net.WebRequest.DefaultWebProxy

@@ -1,6 +1,7 @@
 -- efadb: reference database dbases/SOLVAVO_db.mdb, made by the build with sqlite3 when absent.
 -- Every table and column the program names in this database; the rows are a small illustrative set
--- (one member state and year) with which start-up and each job can run. Types follow the DAO stand-in:
+-- (one member state and year, and an earlier year with one element) with which start-up and each job
+-- can run. Types follow the DAO stand-in:
 -- INTEGER=Long, SMALLINT=Integer, DOUBLE=Double, BOOLEAN=Yes/No (-1/0), DATETIME=Date, VARCHAR(n)=Text(n),
 -- LONGTEXT=Memo, INTEGER PRIMARY KEY AUTOINCREMENT=AutoNumber.
 BEGIN TRANSACTION;
@@ -13,12 +14,14 @@ CREATE TABLE [Version] (
 INSERT INTO [Version] ([Version type], [SOLVAVO Year], [Version]) VALUES ('Impact data', NULL, '2018-06-01 00:00:00');
 INSERT INTO [Version] ([Version type], [SOLVAVO Year], [Version]) VALUES ('TeltaFen data', NULL, '2015-06-01 00:00:00');
 INSERT INTO [Version] ([Version type], [SOLVAVO Year], [Version]) VALUES ('SOLVAVO data', 2015, '2015-06-01 00:00:00');
+INSERT INTO [Version] ([Version type], [SOLVAVO Year], [Version]) VALUES ('SOLVAVO data', 2014, '2014-06-01 00:00:00');
 
 CREATE TABLE [SOLVAVO Years] (
   [SOLVAVO Year] INTEGER,
   [Latest] VARCHAR(1) COLLATE NOCASE
 );
 INSERT INTO [SOLVAVO Years] ([SOLVAVO Year], [Latest]) VALUES (2015, 'Y');
+INSERT INTO [SOLVAVO Years] ([SOLVAVO Year], [Latest]) VALUES (2014, 'N');
 
 CREATE TABLE [Member States] (
   [Member State ID] INTEGER,
@@ -65,6 +68,7 @@ INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Acti
 INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Activated], [Unit ID], [Conversion], [Weighting]) VALUES (0, 19, 2015, 'Y', 1, 1.0, 0.7);
 INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Activated], [Unit ID], [Conversion], [Weighting]) VALUES (1, 12, 2015, 'Y', 2, 6.0, 1.5);
 INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Activated], [Unit ID], [Conversion], [Weighting]) VALUES (1, 19, 2015, 'Y', 1, 1.0, 0.7);
+INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Activated], [Unit ID], [Conversion], [Weighting]) VALUES (1, 12, 2014, 'Y', 2, 6.0, 1.5);
 
 CREATE TABLE [Features] (
   [Feature ID] INTEGER,
@@ -89,6 +93,8 @@ INSERT INTO [Element-Features] ([MSID], [EID], [FID], [SOLVAVO Year], [Required]
 INSERT INTO [Element-Features] ([MSID], [EID], [FID], [SOLVAVO Year], [Required]) VALUES (0, 19, 2, 2015, 0);
 INSERT INTO [Element-Features] ([MSID], [EID], [FID], [SOLVAVO Year], [Required]) VALUES (1, 12, 1, 2015, 0);
 INSERT INTO [Element-Features] ([MSID], [EID], [FID], [SOLVAVO Year], [Required]) VALUES (1, 19, 2, 2015, 0);
+INSERT INTO [Element-Features] ([MSID], [EID], [FID], [SOLVAVO Year], [Required]) VALUES (1, 12, 2, 2015, 0);
+INSERT INTO [Element-Features] ([MSID], [EID], [FID], [SOLVAVO Year], [Required]) VALUES (1, 12, 1, 2014, 0);
 
 CREATE TABLE [Feature-Dimensions] (
   [MSID] INTEGER,
