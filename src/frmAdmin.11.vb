@@ -13,6 +13,7 @@ Partial Public Class frmAdmin
         If TabControl1.SelectedIndex = 7 Then ToolStripComboBox4_SelectedIndexChanged(sender, New System.EventArgs)
         If TabControl1.SelectedIndex = 8 Then ToolStripComboBox6_SelectedIndexChanged(sender, New System.EventArgs)
         If TabControl1.SelectedIndex = 9 Then ToolStripComboBox14_SelectedIndexChanged(sender, New System.EventArgs)
+        If TabControl1.SelectedIndex = 10 Then ComboBox1_SelectedIndexChanged(sender, New System.EventArgs)
     End Sub
 
     Private Sub ToolStripComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox1.SelectedIndexChanged
@@ -75,7 +76,10 @@ Partial Public Class frmAdmin
 
     Private Sub ToolStripComboBox14_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox14.SelectedIndexChanged
         If skipflag = 1 Then Exit Sub
+        skipflag = 1
         SOLVAVO_list(ListBox3, CType(ToolStripComboBox14.SelectedItem, ItemData).s, current_SOLVAVO_year_ADMIN)
+        skipflag = 0
+        ListBox3_SelectedIndexChanged(sender, New System.EventArgs)
     End Sub
 
     ''' <summary>
@@ -614,6 +618,639 @@ Partial Public Class frmAdmin
         Next
         rs.Close()
         qdf.Close()
+        db.Close()
+    End Sub
+
+    Private Sub ToolStripComboBox14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox14.Click
+
+    End Sub
+
+    ''' <summary>
+    ''' Shows the features of element ListBox3 for the member state ToolStripComboBox14 and the admin
+    ''' year: checked in CheckedListBox1 where [Element-Features] lists them and in CheckedListBox2
+    ''' where they are required, with their dimension rules in FeatureDimensionsGrid.
+    ''' </summary>
+    Private Sub ListBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox3.Click, ListBox3.SelectedIndexChanged
+        If skipflag = 1 Or ListBox3.SelectedIndex = -1 Then Exit Sub
+        Dim db As DAO.Database
+        Dim dbe As DAO.DBEngine
+        Dim qdf As DAO.QueryDef
+        Dim rs As DAO.Recordset
+        Dim i, col As Object
+        Dim MSID As Object = CType(ToolStripComboBox14.SelectedItem, ItemData).s
+        Dim EID As Object = CType(ListBox3.SelectedItem, ItemData).s
+        dbe = New DAO.DBEngine
+        db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
+        For i = 0 To CheckedListBox1.Items.Count - 1
+            qdf = db.CreateQueryDef("", "PARAMETERS pMSID Long, pEID Long, pFID Long, pYear Long; SELECT * from [Element-Features] where [MSID] = pMSID and [EID] = pEID and [FID] = pFID and [SOLVAVO Year] = pYear")
+            qdf.Parameters("pMSID").Value = MSID
+            qdf.Parameters("pEID").Value = EID
+            qdf.Parameters("pFID").Value = CType(CheckedListBox1.Items(i), ItemData).s
+            qdf.Parameters("pYear").Value = current_SOLVAVO_year_ADMIN
+            rs = qdf.OpenRecordset()
+            CheckedListBox1.SetItemChecked(i, Not rs.EOF)
+            CheckedListBox2.SetItemChecked(i, Not rs.EOF AndAlso Val(rs.Fields("Required").Value & "") = 1)
+            rs.Close()
+            qdf.Close()
+        Next
+        Set_Feature_DimensionsGrid(MSID, EID)
+        For i = 0 To FeatureDimensionsGrid.Rows.Count - 1
+            qdf = db.CreateQueryDef("", "PARAMETERS pMSID Long, pEID Long, pFID Long, pYear Long; SELECT * from [Rules - Dimensions - Features] where [Member State ID] = pMSID and [Element ID] = pEID and [Feature ID] = pFID and [SOLVAVO Year] = pYear")
+            qdf.Parameters("pMSID").Value = MSID
+            qdf.Parameters("pEID").Value = EID
+            qdf.Parameters("pFID").Value = FeatureDimensionsGrid.Rows(i).Cells("ID").Value
+            qdf.Parameters("pYear").Value = current_SOLVAVO_year_ADMIN
+            rs = qdf.OpenRecordset()
+            If Not rs.EOF Then
+                ' Columns 0 and 1 hold the feature's ID and name; the others are named as the fields.
+                For col = 2 To FeatureDimensionsGrid.Columns.Count - 1
+                    FeatureDimensionsGrid.Rows(i).Cells(col).Value = rs.Fields(FeatureDimensionsGrid.Columns(col).Name).Value
+                Next
+            End If
+            rs.Close()
+            qdf.Close()
+        Next
+        db.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Lists the elements and units of the feature chosen in CheckedListBox1 (ListBox4, ListBox5)
+    ''' and selects the unit [Feature-Dimensions] holds for it.
+    ''' </summary>
+    Private Sub CheckedListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckedListBox1.SelectedIndexChanged
+        If CheckedListBox1.SelectedIndex = -1 Then Exit Sub
+        Dim db As DAO.Database
+        Dim dbe As DAO.DBEngine
+        Dim qdf As DAO.QueryDef
+        Dim rs As DAO.Recordset
+        Dim i As Object
+        Dim MSID As Object = CType(ToolStripComboBox14.SelectedItem, ItemData).s
+        Dim FID As Object = CType(CheckedListBox1.SelectedItem, ItemData).s
+        SOLVAVO_Elements_from_feature(ListBox4, ListBox5, MSID, FID)
+        dbe = New DAO.DBEngine
+        db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
+        qdf = db.CreateQueryDef("", "PARAMETERS pMSID Long, pFID Long, pYear Long; SELECT * from [Feature-Dimensions] where [MSID] = pMSID and [FID] = pFID and [SOLVAVO Year] = pYear")
+        qdf.Parameters("pMSID").Value = MSID
+        qdf.Parameters("pFID").Value = FID
+        qdf.Parameters("pYear").Value = current_SOLVAVO_year_ADMIN
+        rs = qdf.OpenRecordset()
+        If Not rs.EOF Then
+            For i = 0 To ListBox5.Items.Count - 1
+                If CType(ListBox5.Items(i), ItemData).s = rs.Fields("Unit ID").Value Then ListBox5.SelectedIndex = i
+            Next
+        End If
+        rs.Close()
+        qdf.Close()
+        db.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Stores the unit selected in ListBox5 as the [Feature-Dimensions] unit of the feature chosen
+    ''' in CheckedListBox1, for the member state and the admin year.
+    ''' </summary>
+    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
+        If CheckedListBox1.SelectedIndex = -1 Or ListBox5.SelectedIndex = -1 Then Exit Sub
+        Dim db As DAO.Database
+        Dim dbe As DAO.DBEngine
+        Dim qdf As DAO.QueryDef
+        Dim rs As DAO.Recordset
+        dbe = New DAO.DBEngine
+        db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
+        qdf = db.CreateQueryDef("", "PARAMETERS pMSID Long, pFID Long, pYear Long; SELECT * from [Feature-Dimensions] where [MSID] = pMSID and [FID] = pFID and [SOLVAVO Year] = pYear")
+        qdf.Parameters("pMSID").Value = CType(ToolStripComboBox14.SelectedItem, ItemData).s
+        qdf.Parameters("pFID").Value = CType(CheckedListBox1.SelectedItem, ItemData).s
+        qdf.Parameters("pYear").Value = current_SOLVAVO_year_ADMIN
+        rs = qdf.OpenRecordset()
+        If rs.EOF Then
+            rs.AddNew()
+            rs.Fields("MSID").Value = CType(ToolStripComboBox14.SelectedItem, ItemData).s
+            rs.Fields("FID").Value = CType(CheckedListBox1.SelectedItem, ItemData).s
+            rs.Fields("SOLVAVO Year").Value = current_SOLVAVO_year_ADMIN
+        Else
+            rs.Edit()
+        End If
+        rs.Fields("Unit ID").Value = CType(ListBox5.SelectedItem, ItemData).s
+        rs.Update()
+        rs.Close()
+        qdf.Close()
+        db.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Rewrites the [Rules - Dimensions - Features] rows of element ListBox3 from FeatureDimensionsGrid;
+    ''' a feature with no limit filled in keeps no row.
+    ''' </summary>
+    Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
+        If ListBox3.SelectedIndex = -1 Then Exit Sub
+        Dim db As DAO.Database
+        Dim dbe As DAO.DBEngine
+        Dim qdf As DAO.QueryDef
+        Dim rs As DAO.Recordset
+        Dim i, col As Object
+        Dim added As Boolean
+        dbe = New DAO.DBEngine
+        db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
+        For i = 0 To FeatureDimensionsGrid.Rows.Count - 1
+            qdf = db.CreateQueryDef("", "PARAMETERS pMSID Long, pEID Long, pFID Long, pYear Long; SELECT * from [Rules - Dimensions - Features] where [Member State ID] = pMSID and [Element ID] = pEID and [Feature ID] = pFID and [SOLVAVO Year] = pYear")
+            qdf.Parameters("pMSID").Value = CType(ToolStripComboBox14.SelectedItem, ItemData).s
+            qdf.Parameters("pEID").Value = CType(ListBox3.SelectedItem, ItemData).s
+            qdf.Parameters("pFID").Value = FeatureDimensionsGrid.Rows(i).Cells("ID").Value
+            qdf.Parameters("pYear").Value = current_SOLVAVO_year_ADMIN
+            rs = qdf.OpenRecordset()
+            Do Until rs.EOF = True
+                rs.Delete()
+                rs.MoveNext()
+            Loop
+            added = False
+            For col = 2 To FeatureDimensionsGrid.Columns.Count - 1
+                If Trim(FeatureDimensionsGrid.Rows(i).Cells(col).Value & "") <> "" Then
+                    If Not added Then
+                        rs.AddNew()
+                        rs.Fields("Member State ID").Value = CType(ToolStripComboBox14.SelectedItem, ItemData).s
+                        rs.Fields("Element ID").Value = CType(ListBox3.SelectedItem, ItemData).s
+                        rs.Fields("Feature ID").Value = FeatureDimensionsGrid.Rows(i).Cells("ID").Value
+                        rs.Fields("SOLVAVO Year").Value = current_SOLVAVO_year_ADMIN
+                        added = True
+                    End If
+                    rs.Fields(FeatureDimensionsGrid.Columns(col).Name).Value = Val(FeatureDimensionsGrid.Rows(i).Cells(col).Value & "")
+                End If
+            Next
+            If added Then rs.Update()
+            rs.Close()
+            qdf.Close()
+        Next
+        db.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Rewrites the [Element-Features] rows of element ListBox3 for the member state and the admin
+    ''' year: one per feature checked in CheckedListBox1, Required 1 where CheckedListBox2 checks it.
+    ''' </summary>
+    Private Sub ToolStripButton18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton18.Click
+        If ListBox3.SelectedIndex = -1 Then Exit Sub
+        Dim db As DAO.Database
+        Dim dbe As DAO.DBEngine
+        Dim qdf As DAO.QueryDef
+        Dim rs As DAO.Recordset
+        Dim i As Object
+        dbe = New DAO.DBEngine
+        db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
+        qdf = db.CreateQueryDef("", "PARAMETERS pMSID Long, pEID Long, pYear Long; SELECT * from [Element-Features] where [MSID] = pMSID and [EID] = pEID and [SOLVAVO Year] = pYear")
+        qdf.Parameters("pMSID").Value = CType(ToolStripComboBox14.SelectedItem, ItemData).s
+        qdf.Parameters("pEID").Value = CType(ListBox3.SelectedItem, ItemData).s
+        qdf.Parameters("pYear").Value = current_SOLVAVO_year_ADMIN
+        rs = qdf.OpenRecordset()
+        Do Until rs.EOF = True
+            rs.Delete()
+            rs.MoveNext()
+        Loop
+        ' Both checklists hold the same features in the same order.
+        For i = 0 To CheckedListBox1.Items.Count - 1
+            If CheckedListBox1.GetItemChecked(i) Then
+                rs.AddNew()
+                rs.Fields("MSID").Value = CType(ToolStripComboBox14.SelectedItem, ItemData).s
+                rs.Fields("EID").Value = CType(ListBox3.SelectedItem, ItemData).s
+                rs.Fields("FID").Value = CType(CheckedListBox1.Items(i), ItemData).s
+                rs.Fields("SOLVAVO Year").Value = current_SOLVAVO_year_ADMIN
+                rs.Fields("Required").Value = IIf(CheckedListBox2.GetItemChecked(i), 1, 0)
+                rs.Update()
+            End If
+        Next
+        rs.Close()
+        qdf.Close()
+        db.Close()
+    End Sub
+
+    ' Rules - Invalid Parameters: member state, element, feature, parameter and class, each list
+    ' filled from the choice above it.
+    Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
+        If skipflag = 1 Or ComboBox1.SelectedIndex = -1 Then Exit Sub
+        SOLVAVO_list_combobox(ComboBox2, CType(ComboBox1.SelectedItem, ItemData).s, current_SOLVAVO_year_ADMIN)
+    End Sub
+
+    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
+        If skipflag = 1 Or ComboBox2.SelectedIndex = -1 Then Exit Sub
+        feature_list_by_element(ComboBox3, CType(ComboBox1.SelectedItem, ItemData).s, CType(ComboBox2.SelectedItem, ItemData).s, current_SOLVAVO_year_ADMIN)
+    End Sub
+
+    Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
+        If skipflag = 1 Or ComboBox3.SelectedIndex = -1 Then Exit Sub
+        parameters_by_feature(ComboBox4, CType(ComboBox3.SelectedItem, ItemData).s)
+    End Sub
+
+    Private Sub ComboBox4_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox4.SelectedIndexChanged
+        If skipflag = 1 Or ComboBox4.SelectedIndex = -1 Then Exit Sub
+        parameter_classes_combobox(ComboBox5, CType(ComboBox4.SelectedItem, ItemData).s)
+    End Sub
+
+    ''' <summary>
+    ''' Adds the rule chosen in the five lists, with the message in TextBox10, to ParamRulesGrid.
+    ''' </summary>
+    Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click
+        If ComboBox1.SelectedIndex = -1 Or ComboBox2.SelectedIndex = -1 Or ComboBox3.SelectedIndex = -1 Or ComboBox4.SelectedIndex = -1 Or ComboBox5.SelectedIndex = -1 Then Exit Sub
+        Dim row As Object = ParamRulesGrid.Rows.Add()
+        ParamRulesGrid.Rows(row).Cells("MSID").Value = CType(ComboBox1.SelectedItem, ItemData).s
+        ParamRulesGrid.Rows(row).Cells("EID").Value = CType(ComboBox2.SelectedItem, ItemData).s
+        ParamRulesGrid.Rows(row).Cells("FID").Value = CType(ComboBox3.SelectedItem, ItemData).s
+        ParamRulesGrid.Rows(row).Cells("PID").Value = CType(ComboBox4.SelectedItem, ItemData).s
+        ParamRulesGrid.Rows(row).Cells("CID").Value = CType(ComboBox5.SelectedItem, ItemData).s
+        ParamRulesGrid.Rows(row).Cells("Message").Value = TextBox10.Text
+    End Sub
+
+    ''' <summary>
+    ''' Replaces the admin year's [Rules - Invalid Parameters] rows, which load_paramrules listed,
+    ''' with the rows of ParamRulesGrid.
+    ''' </summary>
+    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
+        Dim db As DAO.Database
+        Dim dbe As DAO.DBEngine
+        Dim qdf As DAO.QueryDef
+        Dim rs As DAO.Recordset
+        Dim row, col As Object
+        dbe = New DAO.DBEngine
+        db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
+        qdf = db.CreateQueryDef("", "PARAMETERS pYear Long; SELECT * from [Rules - Invalid Parameters] where [SOLVAVO Year] = pYear")
+        qdf.Parameters("pYear").Value = current_SOLVAVO_year_ADMIN
+        rs = qdf.OpenRecordset()
+        Do Until rs.EOF = True
+            rs.Delete()
+            rs.MoveNext()
+        Loop
+        For row = 0 To ParamRulesGrid.Rows.Count - 1
+            rs.AddNew()
+            For col = 0 To ParamRulesGrid.Columns.Count - 1
+                rs.Fields(ParamRulesGrid.Columns(col).Name).Value = ParamRulesGrid.Rows(row).Cells(col).Value
+            Next
+            rs.Fields("SOLVAVO Year").Value = current_SOLVAVO_year_ADMIN
+            rs.Update()
+        Next
+        rs.Close()
+        qdf.Close()
+        db.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Rebuilds [Feature-Impact-All-Levels]: for each [Feature-Impact] row, the impact and each
+    ''' impact above it (the section, division, group and class IDs of its list row), once each.
+    ''' </summary>
+    Private Sub Button15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button15.Click
+        Dim db As DAO.Database
+        Dim dbe As DAO.DBEngine
+        Dim qdf As DAO.QueryDef
+        Dim rs, rsImpact, rsAll As DAO.Recordset
+        Dim prefix, level, key As Object
+        Dim added As New List(Of String)
+        Cursor.Current = Cursors.WaitCursor
+        dbe = New DAO.DBEngine
+        db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
+        rsAll = db.OpenRecordset("SELECT * from [Feature-Impact-All-Levels]")
+        Do Until rsAll.EOF = True
+            rsAll.Delete()
+            rsAll.MoveNext()
+        Loop
+        rs = db.OpenRecordset("SELECT * from [Feature-Impact]")
+        Do Until rs.EOF = True
+            prefix = Choose(rs.Fields("Top impact ID").Value, "ES", "BD", "MG")
+            qdf = db.CreateQueryDef("", "PARAMETERS pIID Long; SELECT * from [" & prefix & " List] where [" & prefix & " ID] = pIID")
+            qdf.Parameters("pIID").Value = rs.Fields("Impact ID").Value
+            rsImpact = qdf.OpenRecordset()
+            If Not rsImpact.EOF Then
+                For Each level In New String() {"Section", "Division", "Group", "Class", "Sub-Class"}
+                    If Not IsDBNull(rsImpact.Fields(prefix & " " & level & " ID").Value) Then
+                        key = rs.Fields("Feature ID").Value & "-" & rs.Fields("Top impact ID").Value & "-" & rsImpact.Fields(prefix & " " & level & " ID").Value
+                        If Not added.Contains(key) Then
+                            added.Add(key)
+                            rsAll.AddNew()
+                            rsAll.Fields("FID").Value = rs.Fields("Feature ID").Value
+                            rsAll.Fields("TID").Value = rs.Fields("Top impact ID").Value
+                            rsAll.Fields("IID").Value = rsImpact.Fields(prefix & " " & level & " ID").Value
+                            rsAll.Update()
+                        End If
+                    End If
+                Next
+            End If
+            rsImpact.Close()
+            qdf.Close()
+            rs.MoveNext()
+        Loop
+        rs.Close()
+        rsAll.Close()
+        db.Close()
+        Cursor.Current = Cursors.Default
+        MsgBox("Done")
+    End Sub
+
+    Private Sub Button22_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button22.Click
+        TeltaFenVersion.Text = Date.Today
+    End Sub
+
+    ''' <summary>
+    ''' Shows the child impacts of the node chosen in the tree, with their default weights, in
+    ''' Impact_Grid (keys are the level letter and the ID, as impact_tree makes them).
+    ''' </summary>
+    Private Sub TreeView1_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
+        ES_Grid(Microsoft.VisualBasic.Left(e.Node.Name, 1), Mid(e.Node.Name, 2), CType(ToolStripComboBox7.SelectedItem, ItemData).s)
+    End Sub
+
+    ''' <summary>
+    ''' Loads the impact chosen in ToolStripComboBox9 for editing: its values, and its risk-factor
+    ''' parameters and weights.
+    ''' </summary>
+    Private Sub ToolStripComboBox9_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox9.SelectedIndexChanged
+        If skipflag = 1 Then Exit Sub
+        reset_ClassScoreGrid()
+        RichTextBox1.Text = ""
+        ' A feature with no impact under this top impact leaves nothing to edit or save.
+        If ToolStripComboBox9.SelectedIndex = -1 Then
+            selected_impact_ID = 0
+            ImpactGrid.Rows.Clear()
+            ImpactGrid.Columns.Clear()
+            reset_ParameterWeightGrid()
+            Exit Sub
+        End If
+        selected_impact_ID = CType(ToolStripComboBox9.SelectedItem, ItemData).s
+        get_impact_data(CType(ToolStripComboBox11.SelectedItem, ItemData).s, selected_impact_ID, CType(ToolStripComboBox8.SelectedItem, ItemData).s)
+        get_RF_parameters(CType(ToolStripComboBox8.SelectedItem, ItemData).s, CType(ToolStripComboBox11.SelectedItem, ItemData).s, selected_impact_ID)
+    End Sub
+
+    ''' <summary>
+    ''' Finds an impact of the chosen top impact with frmImpSearch and chooses it in
+    ''' ToolStripComboBox9, adding it there when the feature has no data for it yet.
+    ''' </summary>
+    Private Sub ToolStripButton7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton7.Click
+        Dim i As Object
+        selected_top_impact_ID = CType(ToolStripComboBox11.SelectedItem, ItemData).s
+        Dim search As New frmImpSearch
+        search.ShowDialog()
+        If selected_impact_ID = 0 Then Exit Sub
+        For i = 0 To ToolStripComboBox9.Items.Count - 1
+            If CType(ToolStripComboBox9.Items(i), ItemData).s = selected_impact_ID Then
+                ToolStripComboBox9.SelectedIndex = i
+                Exit Sub
+            End If
+        Next
+        ToolStripComboBox9.SelectedIndex = ToolStripComboBox9.Items.Add(New ItemData(get_impact_name_central(selected_impact_ID, selected_top_impact_ID, 1), selected_impact_ID))
+    End Sub
+
+    ''' <summary>
+    ''' Adds the parameter chosen in ToolStripComboBox10: its classes to ImpactGrid on the variable
+    ''' impact tab, or a row to ParameterWeightGrid on the risk factor tab.
+    ''' </summary>
+    Private Sub ToolStripButton9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton9.Click
+        If ToolStripComboBox10.SelectedIndex = -1 Then Exit Sub
+        Dim PID As Object = CType(ToolStripComboBox10.SelectedItem, ItemData).s
+        Dim row As Object
+        If TabControl2.SelectedIndex = 0 Then
+            ' A parameter already in the grid is not added twice.
+            If ImpactGrid.Columns.Contains(CStr(PID)) Then Exit Sub
+            add_normal_parameter_classes(ToolStripComboBox10.SelectedItem.ToString, PID)
+        ElseIf TabControl2.SelectedIndex = 2 Then
+            For row = 0 To ParameterWeightGrid.Rows.Count - 1
+                If ParameterWeightGrid.Rows(row).Cells("PID").Value = PID Then Exit Sub
+            Next
+            row = ParameterWeightGrid.Rows.Add()
+            ParameterWeightGrid.Rows(row).Cells("PID").Value = PID
+            ParameterWeightGrid.Rows(row).Cells("Pname").Value = ToolStripComboBox10.SelectedItem.ToString
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows each class of a parameter column as its name instead of its ID. Yellow marks a cell
+    ''' already shown by name, so each cell is changed once.
+    ''' </summary>
+    Private Sub ToolStripButton19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton19.Click
+        Dim row, col As Object
+        Cursor.Current = Cursors.WaitCursor
+        For col = 0 To ImpactGrid.Columns.Count - 1
+            If ImpactGrid.Columns(col).Name <> "Value" Then
+                For row = 0 To ImpactGrid.Rows.Count - 1
+                    If ImpactGrid.Item(col, row).Style.BackColor <> Color.Yellow Then
+                        ImpactGrid.Rows(row).Cells(col).Value = parameter_class_from_ID(CInt(ImpactGrid.Columns(col).Name), ImpactGrid.Rows(row).Cells(col).Value, 1)
+                        ImpactGrid.Item(col, row).Style.BackColor = Color.Yellow
+                    End If
+                Next
+            End If
+        Next
+        Cursor.Current = Cursors.Default
+    End Sub
+
+    ''' <summary>
+    ''' Remembers the feature impact being edited for ToolStripButton17 to paste.
+    ''' </summary>
+    Private Sub ToolStripButton16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton16.Click
+        copied_FID = CType(ToolStripComboBox8.SelectedItem, ItemData).s
+        copied_TID = CType(ToolStripComboBox11.SelectedItem, ItemData).s
+        copied_impact = selected_impact_ID
+    End Sub
+
+    ''' <summary>
+    ''' Shows the class scores of the risk-factor parameter clicked in ParameterWeightGrid, every
+    ''' class of it with its stored score (0 where none), and its guidance in RichTextBox1.
+    ''' ClassScoreGrid.Tag keeps the parameter for ToolStripButton20.
+    ''' </summary>
+    Private Sub ParameterWeightGrid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ParameterWeightGrid.Click
+        If ParameterWeightGrid.CurrentRow Is Nothing Then Exit Sub
+        Dim db As DAO.Database
+        Dim dbe As DAO.DBEngine
+        Dim qdf As DAO.QueryDef
+        Dim rs As DAO.Recordset
+        Dim row As Object
+        Dim FID As Object = CType(ToolStripComboBox8.SelectedItem, ItemData).s
+        Dim TID As Object = CType(ToolStripComboBox11.SelectedItem, ItemData).s
+        Dim PID As Object = ParameterWeightGrid.CurrentRow.Cells("PID").Value
+        reset_ClassScoreGrid()
+        ClassScoreGrid.Tag = PID
+        RichTextBox1.Text = ""
+        dbe = New DAO.DBEngine
+        db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
+        qdf = db.CreateQueryDef("", "PARAMETERS pPID Long; SELECT * from [Parameter classes] where [Parameter ID] = pPID")
+        qdf.Parameters("pPID").Value = PID
+        rs = qdf.OpenRecordset()
+        Do Until rs.EOF = True
+            row = ClassScoreGrid.Rows.Add()
+            ClassScoreGrid.Rows(row).Cells("CID").Value = rs.Fields("Class ID").Value
+            ClassScoreGrid.Rows(row).Cells("Cname").Value = rs.Fields("Class name").Value
+            ClassScoreGrid.Rows(row).Cells("Score").Value = get_RF_Class_Score(FID, TID, selected_impact_ID, PID, rs.Fields("Class ID").Value)
+            rs.MoveNext()
+        Loop
+        rs.Close()
+        qdf.Close()
+        qdf = db.CreateQueryDef("", "PARAMETERS pTID Long, pFID Long, pIID Long, pPID Long; SELECT * from [Feature-Impact-Parameter-Guidance] where [TID] = pTID and [FID] = pFID and [IID] = pIID and [PID] = pPID")
+        qdf.Parameters("pTID").Value = TID
+        qdf.Parameters("pFID").Value = FID
+        qdf.Parameters("pIID").Value = selected_impact_ID
+        qdf.Parameters("pPID").Value = PID
+        rs = qdf.OpenRecordset()
+        If Not rs.EOF Then RichTextBox1.Text = rs.Fields("Guidance").Value & ""
+        rs.Close()
+        qdf.Close()
+        db.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Saves the risk-factor weights of the impact being edited (ParameterWeightGrid) and the class
+    ''' scores shown in ClassScoreGrid, replacing the stored ones.
+    ''' </summary>
+    Private Sub ToolStripButton20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton20.Click
+        If selected_impact_ID = 0 Then Exit Sub
+        Dim db As DAO.Database
+        Dim dbe As DAO.DBEngine
+        Dim qdf As DAO.QueryDef
+        Dim rs As DAO.Recordset
+        Dim row As Object
+        Dim FID As Object = CType(ToolStripComboBox8.SelectedItem, ItemData).s
+        Dim TID As Object = CType(ToolStripComboBox11.SelectedItem, ItemData).s
+        dbe = New DAO.DBEngine
+        db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
+        qdf = db.CreateQueryDef("", "PARAMETERS pTID Long, pFID Long, pIID Long; SELECT * from [Feature-Impact-Parameter-Weights] where [TID] = pTID and [FID] = pFID and [IID] = pIID")
+        qdf.Parameters("pTID").Value = TID
+        qdf.Parameters("pFID").Value = FID
+        qdf.Parameters("pIID").Value = selected_impact_ID
+        rs = qdf.OpenRecordset()
+        Do Until rs.EOF = True
+            rs.Delete()
+            rs.MoveNext()
+        Loop
+        For row = 0 To ParameterWeightGrid.Rows.Count - 1
+            rs.AddNew()
+            rs.Fields("TID").Value = TID
+            rs.Fields("FID").Value = FID
+            rs.Fields("IID").Value = selected_impact_ID
+            rs.Fields("PID").Value = ParameterWeightGrid.Rows(row).Cells("PID").Value
+            rs.Fields("Weight").Value = Val(ParameterWeightGrid.Rows(row).Cells("Weight").Value & "")
+            rs.Update()
+        Next
+        rs.Close()
+        qdf.Close()
+        If ClassScoreGrid.Tag IsNot Nothing Then
+            qdf = db.CreateQueryDef("", "PARAMETERS pTID Long, pFID Long, pIID Long, pPID Long; SELECT * from [Feature-Impact-Parameter-Class-Scores] where [TID] = pTID and [FID] = pFID and [IID] = pIID and [PID] = pPID")
+            qdf.Parameters("pTID").Value = TID
+            qdf.Parameters("pFID").Value = FID
+            qdf.Parameters("pIID").Value = selected_impact_ID
+            qdf.Parameters("pPID").Value = ClassScoreGrid.Tag
+            rs = qdf.OpenRecordset()
+            Do Until rs.EOF = True
+                rs.Delete()
+                rs.MoveNext()
+            Loop
+            For row = 0 To ClassScoreGrid.Rows.Count - 1
+                rs.AddNew()
+                rs.Fields("TID").Value = TID
+                rs.Fields("FID").Value = FID
+                rs.Fields("IID").Value = selected_impact_ID
+                rs.Fields("PID").Value = ClassScoreGrid.Tag
+                rs.Fields("CID").Value = ClassScoreGrid.Rows(row).Cells("CID").Value
+                rs.Fields("Score").Value = Val(ClassScoreGrid.Rows(row).Cells("Score").Value & "")
+                rs.Update()
+            Next
+            rs.Close()
+            qdf.Close()
+        End If
+        db.Close()
+    End Sub
+
+    ' Param Order: ToolStripButton26 moves the chosen parameter up and ToolStripButton27 down by the
+    ' number of places in ToolStripTextBox3; ToolStripButton28 saves the order.
+    Private Sub ToolStripButton26_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton26.Click
+        move_ParamGrid_row(-Val(ToolStripTextBox3.Text))
+    End Sub
+
+    Private Sub ToolStripButton27_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton27.Click
+        move_ParamGrid_row(Val(ToolStripTextBox3.Text))
+    End Sub
+
+    Private Sub move_ParamGrid_row(ByVal places As Object)
+        If ParamGrid.CurrentRow Is Nothing Then Exit Sub
+        Dim row As DataGridViewRow = ParamGrid.CurrentRow
+        Dim new_index As Integer = row.Index + CInt(places)
+        Dim i As Object
+        If new_index < 0 Then new_index = 0
+        If new_index > ParamGrid.Rows.Count - 1 Then new_index = ParamGrid.Rows.Count - 1
+        ParamGrid.Rows.Remove(row)
+        ParamGrid.Rows.Insert(new_index, row)
+        For i = 0 To ParamGrid.Rows.Count - 1
+            ParamGrid.Rows(i).Cells("Order").Value = i + 1
+        Next
+        ParamGrid.CurrentCell = ParamGrid.Rows(new_index).Cells(0)
+    End Sub
+
+    ''' <summary>
+    ''' Saves each parameter's place in ParamGrid as its [Parameters].[Order], 1 to N.
+    ''' </summary>
+    Private Sub ToolStripButton28_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton28.Click
+        Dim db As DAO.Database
+        Dim dbe As DAO.DBEngine
+        Dim qdf As DAO.QueryDef
+        Dim rs As DAO.Recordset
+        Dim i As Object
+        dbe = New DAO.DBEngine
+        db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
+        For i = 0 To ParamGrid.Rows.Count - 1
+            qdf = db.CreateQueryDef("", "PARAMETERS pPID Long; SELECT * from [Parameters] where [Parameter ID] = pPID")
+            qdf.Parameters("pPID").Value = ParamGrid.Rows(i).Cells("PID").Value
+            rs = qdf.OpenRecordset()
+            If Not rs.EOF Then
+                rs.Edit()
+                rs.Fields("Order").Value = i + 1
+                rs.Update()
+            End If
+            rs.Close()
+            qdf.Close()
+        Next
+        db.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Rebuilds [TeltaFen Feature-Data Items], as the TeltaFen panel's Data Items button does: the
+    ''' fixed features with data item -9, then each feature of an impact whose equation names a data
+    ''' item's handle, once per feature and data item.
+    ''' </summary>
+    Private Sub Button23_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button23.Click
+        Dim db As DAO.Database
+        Dim dbe As DAO.DBEngine
+        Dim qdf As DAO.QueryDef
+        Dim rs, rsItems, rsEquations, rsFeatures As DAO.Recordset
+        Dim FID As Object
+        dbe = New DAO.DBEngine
+        db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
+        rs = db.OpenRecordset("SELECT * from [TeltaFen Feature-Data Items]")
+        Do Until rs.EOF = True
+            rs.Delete()
+            rs.MoveNext()
+        Loop
+        For Each FID In New Integer() {3, 4, 5, 7, 9, 13, 17, 18, 19, 25, 26}
+            rs.AddNew()
+            rs.Fields("FID").Value = FID
+            rs.Fields("DID").Value = -9
+            rs.Update()
+        Next
+        rs.Close()
+        rsItems = db.OpenRecordset("SELECT * from [Data Items]")
+        Do Until rsItems.EOF = True
+            qdf = db.CreateQueryDef("", "PARAMETERS pHandle Text; SELECT * from [TeltaFen Equations] where [Equation] like '*' & pHandle & '*'")
+            qdf.Parameters("pHandle").Value = rsItems.Fields("Data Handle").Value & ""
+            rsEquations = qdf.OpenRecordset()
+            Do Until rsEquations.EOF = True
+                rsFeatures = db.OpenRecordset("SELECT * from [TeltaFen Feature-Impact] where [IID] = " & CLng(rsEquations.Fields("IID").Value))
+                Do Until rsFeatures.EOF = True
+                    rs = db.OpenRecordset("SELECT * from [TeltaFen Feature-Data Items] where [FID] = " & CLng(rsFeatures.Fields("FID").Value) & " and [DID] = " & CLng(rsItems.Fields("DID").Value))
+                    If rs.EOF Then
+                        rs.AddNew()
+                        rs.Fields("FID").Value = rsFeatures.Fields("FID").Value
+                        rs.Fields("DID").Value = rsItems.Fields("DID").Value
+                        rs.Update()
+                    End If
+                    rs.Close()
+                    rsFeatures.MoveNext()
+                Loop
+                rsFeatures.Close()
+                rsEquations.MoveNext()
+            Loop
+            rsEquations.Close()
+            qdf.Close()
+            rsItems.MoveNext()
+        Loop
+        rsItems.Close()
         db.Close()
     End Sub
 

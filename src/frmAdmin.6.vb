@@ -168,6 +168,8 @@ restartcheck:
 
     Private Sub ToolStripComboBox13_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox13.SelectedIndexChanged
         'check if abioitic parameter and force to be category
+        ' Apply RF works on risk-factor impacts (type 2, A2a: RF auto) only.
+        ToolStripButton21.Enabled = (CType(ToolStripComboBox13.SelectedItem, ItemData).s = 2)
         If skipflag = 1 Then Exit Sub
         Dim tid
         tid = CType(ToolStripComboBox13.SelectedItem, ItemData).s
