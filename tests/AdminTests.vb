@@ -52,6 +52,8 @@ Public Class AdminTests
 
     <Fact>
     Public Sub Saving_element_features_writes_the_checked_features_with_required()
+        Dim others = "SELECT * FROM [Element-Features] WHERE NOT ([MSID] = 1 AND [EID] = 19 AND [SOLVAVO Year] = 2015) ORDER BY 1, 2, 3, 4"
+        Dim others_before = Rows(others)
         Using admin As New frmAdmin
             admin.Show()
             admin.TabControl1.SelectedIndex = 9
@@ -66,7 +68,7 @@ Public Class AdminTests
             admin.ToolStripButton18.PerformClick()
         End Using
         Assert.Equal({"2|1", "3|0"}, Rows("SELECT [FID], [Required] FROM [Element-Features] WHERE [MSID] = 1 AND [EID] = 19 AND [SOLVAVO Year] = 2015 ORDER BY [FID]"))
-        Assert.Equal(3, Rows("SELECT * FROM [Element-Features] WHERE NOT ([MSID] = 1 AND [EID] = 19)").Count)
+        Assert.Equal(others_before, Rows(others))
     End Sub
 
     <Fact>
