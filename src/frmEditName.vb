@@ -112,7 +112,7 @@ Public Class frmEditName
             Q_Name = "SELECT * from [Ranking List] where [Ranking name] = '" & myname & "'"
             Rs = ws.OpenRecordset(Q_Name)
             If Not Rs.EOF Then
-                MsgBox("That name already exists, please enter a different name.", vbCritical, "Invalid Assessment Name")
+                MsgBox("That name already exists, please enter a different name.", vbCritical, "Invalid Ranking Name")
                 TextBox1.Select()
                 Rs.Close()
                 ws.Close()
@@ -142,7 +142,7 @@ Public Class frmEditName
                 Q_Name = "SELECT * from [Ranking List] where [Ranking name] = '" & myname & "'"
                 Rs = ws.OpenRecordset(Q_Name)
                 If Not Rs.EOF Then
-                    MsgBox("That name already exists, please enter a different name.", vbCritical, "Invalid Assessment Name")
+                    MsgBox("That name already exists, please enter a different name.", vbCritical, "Invalid Ranking Name")
                     TextBox1.Select()
                     Rs.Close()
                     ws.Close()

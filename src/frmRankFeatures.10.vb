@@ -280,4 +280,86 @@ Partial Public Class frmRankFeatures
     Private Sub ToolStripComboBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox1.Click
 
     End Sub
+
+    ''' <summary>
+    ''' The selected saved ranking becomes the current one and is loaded with its criteria,
+    ''' settings and results (also while the form loads, so a calculation uses the ranking shown).
+    ''' </summary>
+    Private Sub ToolStripComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox1.SelectedIndexChanged
+        If IsNothing(ToolStripComboBox1.SelectedItem) Then Exit Sub
+        current_ranking = ToolStripComboBox1.SelectedItem.ToString
+        current_ranking_ID = CType(ToolStripComboBox1.SelectedItem, ItemData).s
+        SaveSetting(Application.ProductName, "Settings", "current_ranking_ID", current_ranking_ID)
+        load_ranking()
+    End Sub
+
+    Private Sub ToolStripButton3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton3.Click
+        'add a ranking: frmEditName stores the name and makes it current
+        frmEditName_flag = 2
+        Dim en As New frmEditName
+        en.Text = ToolStripButton3.ToolTipText : en.Label1.Text = "Name of the new ranking:"
+        If en.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
+        current_ranking_ID = get_rank_ID_from_name(current_ranking)
+        setup_default_criteria(2)
+        Call get_default_weightings()
+        ranking_list_toolstrip(ToolStripComboBox1, current_ranking_ID)
+    End Sub
+
+    Private Sub ToolStripButton6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton6.Click
+        'rename the current ranking
+        frmEditName_flag = 4
+        Dim en As New frmEditName
+        en.Text = ToolStripButton6.ToolTipText : en.Label1.Text = "New name of the ranking:" : en.TextBox1.Text = current_ranking
+        If en.ShowDialog() = System.Windows.Forms.DialogResult.OK Then ranking_list_toolstrip(ToolStripComboBox1, current_ranking_ID)
+    End Sub
+
+    Private Sub ToolStripButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton2.Click
+        'delete the current ranking with its criteria, settings and results
+        If MsgBox("Are you sure you want to delete the ranking " & current_ranking & "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Delete") <> MsgBoxResult.Yes Then Exit Sub
+        delete_ranking_rows({"Ranking List", "Criteria", "Ranking Settings", "Ranking"})
+        ranking_list_toolstrip(ToolStripComboBox1, 0)
+        'Create a ranking if none are left
+        If ToolStripComboBox1.Items.Count = 0 Then
+            create_initial_ranking()
+            setup_default_criteria(2)
+            Call get_default_weightings()
+            ranking_list_toolstrip(ToolStripComboBox1, current_ranking_ID)
+        End If
+    End Sub
+
+    Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click
+        'clear the list of criteria
+        delete_ranking_rows({"Criteria"})
+        Call criteria_list(ListBox2)
+        ranking_done = False
+        recalculate_report()        'prompt to rerank
+    End Sub
+
+    ''' <summary>Deletes the rows of the current ranking from each of the farm file's tables named.</summary>
+    Sub delete_ranking_rows(ByVal tables As String())
+        Dim DAODBEngine As New DAO.DBEngine
+        Dim db As DAO.Database = DAODBEngine.OpenDatabase(current_fmdb, False, False)
+        For Each t In tables
+            Dim qdf As DAO.QueryDef = db.CreateQueryDef("", "SELECT * from [" & t & "] where [RID] = [pRID]")
+            qdf.Parameters("pRID").Value = current_ranking_ID
+            Dim rs As DAO.Recordset = qdf.OpenRecordset()
+            Do Until rs.EOF
+                rs.Delete()
+                rs.MoveNext()
+            Loop
+            rs.Close()
+        Next
+        db.Close()
+    End Sub
+
+    Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
+        'list the criteria of the type chosen
+        If skipflag = 1 Then Exit Sub
+        Button1_Click(sender, e)
+    End Sub
+
+    Private Sub ToolStripLabel1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripLabel1.Click
+        'collapse or expand the criteria and options panel
+        If ToolStripButton4.Visible Then ToolStripButton4_Click(sender, e) Else ToolStripButton5_Click(sender, e)
+    End Sub
 End Class

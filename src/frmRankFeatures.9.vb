@@ -181,7 +181,7 @@ Partial Public Class frmRankFeatures
         Call Sizecontrols()
     End Sub
 
-    Private Sub ToolStripButton11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton11.Click
+    Private Sub ToolStripButton11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton11.Click, ListBox1.DoubleClick
 
         'add criteria to list
 

@@ -116,4 +116,35 @@ Partial Public Class frmRankFeatures
         recalc_shown = True
     End Sub
 
+    Private Sub WebBrowser1_DocumentCompleted(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
+        AddHandler WebBrowser1.Document.ContextMenuShowing, AddressOf WebContextMenuShowing
+    End Sub
+
+    Private Sub WebContextMenuShowing(sender As System.Object, e As System.Windows.Forms.HtmlElementEventArgs)
+        e.ReturnValue = False
+    End Sub
+
+    Private Sub WebBrowser1_Navigating(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserNavigatingEventArgs) Handles WebBrowser1.Navigating
+        ' capture which link has been clicked: the link code is the last three characters, a
+        ' number before it (e.g. "2.fff") is the file name without its extension.
+        Dim direct As String = e.Url.ToString
+        Dim number As Object = Path.GetFileNameWithoutExtension(direct)
+
+        Select Case direct.Substring(direct.Length - 3)
+            Case "rcc"
+                e.Cancel = True
+                working_report()
+                display_ranking(True)
+            Case "fff"
+                ' A ranked feature is added to the farm as a new feature in the group "New", to be
+                ' edited in the land and feature manager.
+                e.Cancel = True
+                If Not does_group_exist("New") Then add_new_group_withname("New") : save_group_level(get_new_group_details(1), 1, 0)
+                Dim k = 1
+                Do While does_featurename_exist(get_feature_name(CInt(number)) & " " & k) : k += 1 : Loop
+                add_new_land_withname(get_group_ID_from_name("New"), get_feature_name(CInt(number)) & " " & k, CInt(number), 2)
+                MsgBox(get_feature_name(CInt(number)) & " " & k & " has been added as a new feature. Edit its details in the land and feature manager.", MsgBoxStyle.Information, "New feature")
+        End Select
+    End Sub
+
 End Class

@@ -67,8 +67,9 @@ End Module
 
 ''' <summary>
 ''' Answers the program's modal dialogs as a user would, in turn, while it is in use: a reply that
-''' is a path is typed into a file dialog and saved or opened; any other reply is the caption of the
-''' button to press (Yes, No, OK, Cancel ...); Close closes a window that has no such button.
+''' is a path is typed into a file dialog and saved or opened; "text|button" types the text into the
+''' dialog's text box, then presses the button; any other reply is the caption of the button to press
+''' (Yes, No, OK, Cancel ...); Close closes a window that has no such button.
 ''' </summary>
 Class Answers
     Implements IDisposable
@@ -91,7 +92,10 @@ Class Answers
         If dlg Is Nothing OrElse replies.Count = 0 Then Return
         Dim reply = replies.Dequeue()
         Seen.Add(dlg.Text & ": " & String.Join(" ", All(dlg).OfType(Of Label).Select(Function(l) l.Text)))
-        If reply.Contains("/") Then
+        If reply.Contains("|") Then
+            All(dlg).OfType(Of TextBox).First().Text = reply.Split("|"c)(0)
+            reply = reply.Split("|"c)(1)
+        ElseIf reply.Contains("/") Then
             For Each c In All(dlg).Where(Function(x) x.GetType Is GetType(ComboBox))
                 If CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = reply
             Next
@@ -99,7 +103,9 @@ Class Answers
         End If
         Dim button = All(dlg).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = reply)
         If button IsNot Nothing Then
-            button.PerformClick()
+            ' After this tick returns: Mono's timer does not tick again while its handler runs, so a
+            ' dialog that the click opens could not be answered from inside it.
+            dlg.BeginInvoke(New Action(AddressOf button.PerformClick))
         ElseIf reply = "Close" Then
             dlg.Close()
         Else
