@@ -88,6 +88,7 @@ Public Class MainWindowLinkTests
     <InlineData("eee", "SOLVAVO element")>
     <InlineData("msx", "Member State")>
     Public Sub A_home_page_link_opens_its_window(link As String, title As String)
+        farm_area = 10 : arable_area = 8 ' set, so no window asks for them
         current_fmdb = NewFarmFile()
         Using hub As New frmMain, answers As New Answers("Close")
             hub.Show()
