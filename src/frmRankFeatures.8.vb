@@ -611,6 +611,9 @@ Partial Public Class frmRankFeatures
         SplitContainer2.SplitterDistance = SplitContainer2.Width - 32
         ToolStripButton5.Visible = True
         ToolStripButton4.Visible = False
+        ' Mono lays this vertical strip's items out side by side after a Visible change, which
+        ' leaves the label outside the collapsed panel, until it is laid out again.
+        ToolStrip2.PerformLayout()
     End Sub
 
     Private Sub ToolStripButton5_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripButton5.Click
