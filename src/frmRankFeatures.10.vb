@@ -300,6 +300,7 @@ Partial Public Class frmRankFeatures
         en.Text = ToolStripButton3.ToolTipText : en.Label1.Text = "Name of the new ranking:"
         If en.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
         current_ranking_ID = get_rank_ID_from_name(current_ranking)
+        local_LTOP = LTOP_criteria : local_FD = FDI_criteria
         setup_default_criteria(2)
         Call get_default_weightings()
         ranking_list_toolstrip(ToolStripComboBox1, current_ranking_ID)
@@ -321,6 +322,7 @@ Partial Public Class frmRankFeatures
         'Create a ranking if none are left
         If ToolStripComboBox1.Items.Count = 0 Then
             create_initial_ranking()
+            local_LTOP = LTOP_criteria : local_FD = FDI_criteria
             setup_default_criteria(2)
             Call get_default_weightings()
             ranking_list_toolstrip(ToolStripComboBox1, current_ranking_ID)
