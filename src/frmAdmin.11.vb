@@ -9,6 +9,7 @@ Partial Public Class frmAdmin
         If skipflag = 1 Then Exit Sub
         SaveSetting(Application.ProductName, "Settings", "LastAdminTab", TabControl1.SelectedIndex)
         If TabControl1.SelectedIndex = 1 Then ToolStripComboBox1_SelectedIndexChanged(sender, New System.EventArgs)
+        If TabControl1.SelectedIndex = 5 Then ToolStripComboBox8_SelectedIndexChanged(sender, New System.EventArgs)
         If TabControl1.SelectedIndex = 6 Then ToolStripComboBox3_SelectedIndexChanged(sender, New System.EventArgs)
         If TabControl1.SelectedIndex = 7 Then ToolStripComboBox4_SelectedIndexChanged(sender, New System.EventArgs)
         If TabControl1.SelectedIndex = 8 Then ToolStripComboBox6_SelectedIndexChanged(sender, New System.EventArgs)
@@ -88,6 +89,8 @@ Partial Public Class frmAdmin
     Private Sub ToolStripComboBox8_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox8.SelectedIndexChanged
         If skipflag = 1 Then Exit Sub
         SOLVAVO_Impact_list_Toolstrip(ToolStripComboBox9, CType(ToolStripComboBox8.SelectedItem, ItemData).s, CType(ToolStripComboBox11.SelectedItem, ItemData).s, 0)
+        ' An emptied list raises no change of its own: the last impact's data is cleared here.
+        If ToolStripComboBox9.SelectedIndex = -1 Then ToolStripComboBox9_SelectedIndexChanged(sender, New System.EventArgs)
     End Sub
 
     ''' <summary>

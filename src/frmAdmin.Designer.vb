@@ -1904,6 +1904,8 @@ Partial Class frmAdmin
         '
         Me.CFCWeight.Name = "CFCWeight"
         Me.CFCWeight.Size = New System.Drawing.Size(50, 23)
+        ' Mono lays a ToolStripTextBox out as wide as its text (0 while empty) whatever its Size: a minimum width keeps it in view
+        Me.CFCWeight.TextBox.MinimumSize = New System.Drawing.Size(50, 0)
         '
         'ToolStrip7
         '
@@ -2060,6 +2062,8 @@ Partial Class frmAdmin
         '
         Me.ToolStripTextBox1.Name = "ToolStripTextBox1"
         Me.ToolStripTextBox1.Size = New System.Drawing.Size(100, 25)
+        ' Mono lays a ToolStripTextBox out as wide as its text (0 while empty) whatever its Size: a minimum width keeps it in view
+        Me.ToolStripTextBox1.TextBox.MinimumSize = New System.Drawing.Size(100, 0)
         '
         'ToolStripButton14
         '

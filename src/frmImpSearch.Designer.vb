@@ -89,6 +89,8 @@ Partial Class frmImpSearch
         '
         Me.ToolStripTextBox1.Name = "ToolStripTextBox1"
         Me.ToolStripTextBox1.Size = New System.Drawing.Size(100, 25)
+        ' Mono lays a ToolStripTextBox out as wide as its text (0 while empty) whatever its Size: a minimum width keeps it in view
+        Me.ToolStripTextBox1.TextBox.MinimumSize = New System.Drawing.Size(100, 0)
         '
         'ToolStripButton1
         '
