@@ -8,6 +8,11 @@ Partial Public Class frmImpTemp
         e.ReturnValue = False
     End Sub
 
+    Private Sub WebBrowser1_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
+        'context menu
+        AddHandler WebBrowser1.Document.ContextMenuShowing, AddressOf WebContextMenuShowing
+    End Sub
+
 
     ''' <summary>
     ''' Returns the chosen path, or "" on cancel, on an empty file name, or when a copy would land
@@ -192,6 +197,19 @@ Partial Public Class frmImpTemp
 
         End If
 
+    End Sub
+
+    Private Sub SaveAsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveAsToolStripMenuItem.Click
+        ' A copy of the current file is made under the new name, which then becomes the current file.
+        If routine_running Then
+            MsgBox("Please wait for the current process to complete.", MsgBoxStyle.Critical, "Cannot proceed")
+        Else
+            Dim ofile = saveasdialog(current_ecit, 1)
+            If ofile = "" Then Exit Sub
+            current_ecit = ofile
+            ToolStripStatusLabel1.Text = ofile
+            save_DGV_Options()
+        End If
     End Sub
 
     ''' <summary>

@@ -231,9 +231,12 @@ Partial Public Class frmImpTemp
         col = Me.DGV_Options.CurrentCell.ColumnIndex
         row = Me.DGV_Options.CurrentCell.RowIndex
         Dim option1 = Me.DGV_Options.Rows(row).Cells(0).Value
+        Dim oldtext = Me.DGV_Options.Rows(row).Cells(1).Value
 
         ' Column 0 holds the option name, so no choice list is put in it.
         If col = 0 Then Exit Sub
+        ' The cell is a choice list already, as when the edit is begun again on it for Mono below.
+        If TypeOf Me.DGV_Options.CurrentCell Is DataGridViewComboBoxCell Then Exit Sub
 
         ' The text cell is swapped for a combo box before editing starts. Options not listed
         ' below, such as the sizes and number of farms, are edited as plain text.
@@ -308,10 +311,17 @@ reps:
         ' With no drop-down button drawn, the cell looks like plain text until it is edited.
         ck.DisplayStyle = DataGridViewComboBoxDisplayStyle.Nothing
         Me.DGV_Options.Item(col, row) = ck
+        ' Mono's cell collection inserts the new cell in front of the old one instead of replacing it, and Mono's
+        ' BeginEdit goes on with the old cell: make the new cell current and begin the edit again on it.
+        If Me.DGV_Options.Rows(row).Cells.Count > Me.DGV_Options.Columns.Count Then
+            Me.DGV_Options.CurrentCell = ck
+            e.Cancel = True
+            Me.BeginInvoke(New MethodInvoker(Sub() Me.DGV_Options.BeginEdit(True)))
+        End If
 
         items = Me.DGV_Options.Rows(row).Cells.Item(col)
         For i = 0 To items.Items.Count - 1
-            If items.Items(i).ToString = option1 Then
+            If items.Items(i).ToString = oldtext Then
                 items.Value = items.Items(i).ToString
                 Exit Sub
             End If
@@ -321,6 +331,17 @@ reps:
         items.Value = items.Items(0).ToString
     End Sub
     Private Sub DGV_Options_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DGV_Options.CellClick
+        Me.DGV_Options_cell_selected()
+    End Sub
+    Private Sub DGV_Options_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DGV_Options.CurrentCellChanged
+        ' The grid is being rebuilt while skipflag is 1.
+        If Me.skipflag = 1 Then Exit Sub
+        Me.DGV_Options_cell_selected()
+    End Sub
+    Private Sub DGV_Options_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DGV_Options.CellEndEdit
+        ' A changed setting can show or hide other options and the lists below the grid.
+        Me.saveflag = 1
+        Me.adapt_DGV_options()
         Me.DGV_Options_cell_selected()
     End Sub
     Public Sub DGV_Options_cell_selected()

@@ -254,6 +254,47 @@ Partial Public Class frmImpTemp
         myADOdb.Close()
         myADOdb = Nothing
     End Sub
+    ''' <summary>
+    ''' Adds the items that the import spreadsheets fill from the NUTS3 data: the parameters that
+    ''' have geo data, and the rainfall erosivity data item.
+    ''' </summary>
+    Private Sub ToolStripButton13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton13.Click
+        If routine_running = True Then
+            MsgBox("Please wait for the current process to complete.", MsgBoxStyle.Critical, "Cannot proceed")
+            Exit Sub
+        End If
+
+        Dim option1 = DGV_Options.Rows(DGV_Options.CurrentCell.RowIndex).Cells("Option").Value
+        For i3 = 0 To ListBox1.Items.Count - 1
+            Dim i1 = CType(ListBox1.Items(i3), ItemData).s
+            Dim nuts3_item As Boolean = False
+            If option1 = "Parameters" Then nuts3_item = Not IsNothing(get_geo_data_for_PID(i1))
+            If option1 = "Data items" Then nuts3_item = (ListBox1.Items(i3).ToString = "Rainfall erosivity")
+            If nuts3_item And Not ListBox2.Items.Cast(Of ItemData).Any(Function(x) x.s = i1) Then ListBox2.Items.Add(New ItemData(ListBox1.Items(i3).ToString, i1))
+        Next
+        save_list()
+    End Sub
+    ''' <summary>
+    ''' Shows what the item picked in the list of available items is.
+    ''' </summary>
+    Private Sub ListBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
+        If IsNothing(ListBox1.SelectedItem) Or IsNothing(DGV_Options.CurrentCell) Then Exit Sub
+        Dim id = CType(ListBox1.SelectedItem, ItemData).s
+        Dim option1 = DGV_Options.Rows(DGV_Options.CurrentCell.RowIndex).Cells("Option").Value
+        Dim quick_report_file As String = LAD_path & "\parameterisation_options_rep.htm"
+        Using outputfile As New System.IO.StreamWriter(quick_report_file)
+            Call General_header(outputfile, "core")
+            outputfile.WriteLine("<h1>" & option1 & "</h1>")
+            If option1 = "Parameters" Then
+                parameter_desc_html(outputfile, id, current_SOLVAVO_year)
+            Else
+                outputfile.WriteLine("<h2>" & ListBox1.SelectedItem.ToString & "</h2>")
+                If option1 = "Data items" Then outputfile.WriteLine("<p>" & get_data_item_details(id, 2) & "</p>")
+            End If
+            Call Endrep(outputfile)
+        End Using
+        WebBrowser1.Navigate(quick_report_file)
+    End Sub
     Private Sub ListBox1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.DoubleClick
         ' Goes through the button handler so the same checks apply. It does nothing while the
         ' button is disabled.

@@ -21,7 +21,9 @@ Partial Public Class frmImpTemp
         Dim fi As IO.FileInfo
         OutListBox.Items.Clear()
         For Each fi In aryFi
-            OutListBox.Items.Add(fi)
+            ' Mono's FileInfo.ToString gives the full path where .NET Framework's gives the name found, which the
+            ' readers join to the folder: the list holds the name.
+            OutListBox.Items.Add(fi.Name)
         Next
         ToolStripStatusLabel1.Text = "Number of files: " & OutListBox.Items.Count
     End Sub
@@ -55,6 +57,34 @@ Partial Public Class frmImpTemp
                 Loop Until dummy = CheckedListBox1.Items.Count - 1
             End If
         End If
+    End Sub
+    Private Sub ToolStripButton12_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripButton12.Click
+        'clears all checklist items
+        If routine_running Then
+            MsgBox("Please wait for the current process to complete.", MsgBoxStyle.Critical, "Cannot proceed")
+        Else
+            For dummy = 0 To CheckedListBox1.Items.Count - 1
+                CheckedListBox1.SetItemCheckState(dummy, CheckState.Unchecked)
+            Next
+        End If
+    End Sub
+    ''' <summary>
+    ''' The analysis options are check items kept in the registry under their own names, as Load
+    ''' reads them.
+    ''' </summary>
+    Private Sub CalculateAreaIndexToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles CalculateAreaIndexToolStripMenuItem.Click
+        CalculateAreaIndexToolStripMenuItem.Checked = Not CalculateAreaIndexToolStripMenuItem.Checked
+        SaveSetting(Application.ProductName, "Settings", "CalculateAreaIndexToolStripMenuItem", CStr(CalculateAreaIndexToolStripMenuItem.Checked))
+    End Sub
+    Private Sub IncludeOSCARAdaptationVulnerabilityClassesInOutputToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles IncludeOSCARAdaptationVulnerabilityClassesInOutputToolStripMenuItem.Click
+        IncludeOSCARAdaptationVulnerabilityClassesInOutputToolStripMenuItem.Checked = Not IncludeOSCARAdaptationVulnerabilityClassesInOutputToolStripMenuItem.Checked
+        SaveSetting(Application.ProductName, "Settings", "IncludeOSCARAdaptationVulnerabilityClassesInOutputToolStripMenuItem", CStr(IncludeOSCARAdaptationVulnerabilityClassesInOutputToolStripMenuItem.Checked))
+    End Sub
+    Private Sub TwoInputFoldersToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles TwoInputFoldersToolStripMenuItem.Click
+        TwoInputFoldersToolStripMenuItem.Checked = Not TwoInputFoldersToolStripMenuItem.Checked
+        SaveSetting(Application.ProductName, "Settings", "TwoInputFoldersToolStripMenuItem", CStr(TwoInputFoldersToolStripMenuItem.Checked))
+        ' The second folder bar is shown only when two input folders are enabled.
+        StatusStrip2.Visible = TwoInputFoldersToolStripMenuItem.Checked
     End Sub
     Private Sub ToolStripStatusLabel4_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripStatusLabel4.Click
         'choose file1 analysis folder

@@ -139,6 +139,7 @@ Partial Class frmImpTemp
         Me.OpenToolStripMenuItem.Text = "Open"
         Me.SaveToolStripMenuItem.Text = "Save"
         Me.SaveAsToolStripMenuItem.Text = "Save as"
+        Me.SaveAsToolStripMenuItem.Enabled = False
         Me.CloseToolStripMenuItem.Text = "Close"
         Me.AnalysisOptionsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CalculateAreaIndexToolStripMenuItem, Me.IncludeOSCARAdaptationVulnerabilityClassesInOutputToolStripMenuItem, Me.TwoInputFoldersToolStripMenuItem})
         Me.AnalysisOptionsToolStripMenuItem.Text = "Analysis options"

@@ -1,0 +1,157 @@
+Imports ClosedXML.Excel
+
+''' <summary>
+''' The import templates and batch analysis window, opened as the land manager's batch hub opens it:
+''' the import button removes the analysis tab, the analysis button the import tab.
+''' </summary>
+Public Class ImpTempTests
+    Public Sub New()
+        UseShippedData()
+    End Sub
+
+    Private Shared Function Window(import As Boolean) As frmImpTemp
+        Dim frm As New frmImpTemp
+        frm.TabControl1.TabPages.RemoveAt(If(import, 1, 0))
+        frm.Show()
+        Return frm
+    End Function
+
+    Private Shared Sub Click(form As Object, handler As String)
+        form.GetType().GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form, {Nothing, EventArgs.Empty})
+    End Sub
+
+    Private Shared Function OptionRow(frm As frmImpTemp, name As String) As DataGridViewRow
+        Return frm.DGV_Options.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("Option").Value = name)
+    End Function
+
+    ''' <summary>Picks a setting from the option's list, as a user edits the cell.</summary>
+    Private Shared Sub Choose(frm As frmImpTemp, name As String, setting As String)
+        frm.DGV_Options.CurrentCell = OptionRow(frm, name).Cells("Setting")
+        frm.DGV_Options.BeginEdit(True)
+        Application.DoEvents()
+        CType(frm.DGV_Options.EditingControl, ComboBox).SelectedItem = setting
+        frm.DGV_Options.EndEdit()
+    End Sub
+
+    Private Shared Function Listed(lst As ListBox) As String()
+        Return lst.Items.Cast(Of ItemData).Select(Function(i) i.ToString).ToArray
+    End Function
+
+    <Fact>
+    Public Sub An_options_file_saved_and_reopened_keeps_its_settings_and_selected_lists()
+        Dim folder = Path.GetDirectoryName(NewFarmFile())
+        Dim ecpo = Path.Combine(folder, "options.ecpo"), copy = Path.Combine(folder, "copy.ecpo")
+        Dim features, data, parameters As String()
+        Using frm = Window(True), answers As New Answers(ecpo, copy)
+            Click(frm, "ToolStripButton1_Click")
+            Choose(frm, "Single file", "Yes")
+            Choose(frm, "Features", "Selected")
+            frm.ListBox1.SelectedIndex = 1
+            Click(frm, "ListBox1_DoubleClick")
+            Choose(frm, "Data items", "Selected")
+            Click(frm, "ToolStripButton13_Click")
+            Choose(frm, "Parameters", "Selected")
+            Click(frm, "ToolStripButton7_Click")
+            frm.ListBox2.SelectedIndex = 0
+            frm.ListBox1.SelectedIndex = frm.ListBox1.Items.Count - 1
+            Click(frm, "ToolStripButton3_Click")
+            parameters = Listed(frm.ListBox2)
+            Click(frm, "ToolStripButton5_Click")
+            Click(frm, "SaveAsToolStripMenuItem_Click")
+            answers.AllAnswered()
+            frm.DGV_Options.CurrentCell = OptionRow(frm, "Features").Cells(0)
+            features = Listed(frm.ListBox2)
+            frm.DGV_Options.CurrentCell = OptionRow(frm, "Data items").Cells(0)
+            data = Listed(frm.ListBox2)
+        End Using
+        Assert.Equal({"Feature", "Area (m²)", "Rainfall erosivity"}, data)
+        Assert.Equal({"Annual rainfall", "Nitrogen-fixing species", "Buffer strip context"}, parameters)
+
+        For Each f In {ecpo, copy}
+            Using frm = Window(True), answers As New Answers(f)
+                Click(frm, "ToolStripButton4_Click")
+                answers.AllAnswered()
+                Assert.Equal("Yes", OptionRow(frm, "Single file").Cells("Setting").Value)
+                frm.DGV_Options.CurrentCell = OptionRow(frm, "Features").Cells(0)
+                Assert.Equal(features, Listed(frm.ListBox2))
+                Assert.Equal(1, features.Length)
+                frm.DGV_Options.CurrentCell = OptionRow(frm, "Data items").Cells(0)
+                Assert.Equal(data, Listed(frm.ListBox2))
+                frm.DGV_Options.CurrentCell = OptionRow(frm, "Parameters").Cells(0)
+                Assert.Equal(parameters, Listed(frm.ListBox2))
+            End Using
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Import_spreadsheets_for_the_NUTS3_regions_carry_their_areas_and_geodata_parameters()
+        Dim folder = Path.GetDirectoryName(NewFarmFile())
+        Using frm = Window(True), answers As New Answers(Path.Combine(folder, "options.ecpo"), "Yes", "OK")
+            Click(frm, "ToolStripButton1_Click")
+            ' the folder a user picks in the output folder's dialog
+            OptionRow(frm, "Output folder").Cells("Setting").Value = folder
+            Click(frm, "ToolStripButton6_Click")
+            answers.AllAnswered()
+        End Using
+        For Each region In {("EX001", 250000, 120000, "Coarse", "Up to 600 mm"), ("EX002", 180000, 90000, "Fine", "Over 600 mm")}
+            Using wb As New XLWorkbook(Path.Combine(folder, region.Item1 & ".xlsx"))
+                Dim rows = wb.Worksheet(1).RangeUsed().Rows().Skip(1).ToDictionary(Function(r) r.Cell(1).GetString() & "/" & r.Cell(2).GetString(), Function(r) r.Cell(3).GetString())
+                Assert.Equal(CStr(region.Item2), rows("0 Farm Data/Farm area"))
+                Assert.Equal(CStr(region.Item3), rows("0 Farm Data/Arable area"))
+                Assert.Equal(region.Item4, rows("Example buffer strip/Soil texture"))
+                Assert.Equal(region.Item5, rows("Example buffer strip/Annual rainfall"))
+                Assert.Equal(CStr(region.Item3 * 10000 * 0.05), rows("Example buffer strip/Area (m²)"))
+            End Using
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A farm file named after its region with one strip and its ecosystem-service impacts (as the
+    ''' land manager stores them), exported by the land manager's batch processing.
+    ''' </summary>
+    Private Shared Sub BatchOutput(folder As String, region As String, sneg As Double, spos As Double)
+        current_fmdb = NewFarmFile(region)
+        add_new_group()
+        add_new_land_withname(get_group_ID_from_name("New Group 1"), "Strip", 1, 1)
+        Dim lid = get_land_ID_from_name("Strip")
+        Dim db = New DAO.DBEngine().OpenDatabase(current_fmdb)
+        Dim rs = db.OpenRecordset("SELECT * from [Data]")
+        rs.AddNew() : rs.Fields("Land ID").Value = lid : rs.Fields("Parameter ID").Value = -4 : rs.Fields("Value").Value = 1 : rs.Update()
+        rs = db.OpenRecordset("SELECT * from [Impact (aggregated)]")
+        For Each level In {0, 1}
+            rs.AddNew() : rs.Fields("LID").Value = lid : rs.Fields("Level").Value = level : rs.Fields("TID").Value = 1 : rs.Fields("IID").Value = 1
+            rs.Fields("Sneg").Value = sneg : rs.Fields("Spos").Value = spos : rs.Update()
+        Next
+        db.Close()
+        aggregate_impacts_into_groups(0, 0)
+        Using lfm As New frmLandManager
+            IconDetail = 3
+            Export_icon_report_table_view_ALL_impacts(lfm.ExportGrid, 0, 2, lfm.ListBox2)
+            lfm.batch_excel_export(folder & "\" & region & ".xlsx", 10)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub The_analysis_of_a_folder_of_batch_output_gives_a_row_per_file_with_its_values_and_exports_them()
+        Dim folder = Path.GetDirectoryName(NewFarmFile())
+        BatchOutput(folder, "EX001", -2, 3)
+        BatchOutput(folder, "EX002", -4, 6)
+        Dim xlsx = Path.Combine(Path.GetDirectoryName(NewFarmFile()), "analysis.xlsx")
+        Using frm = Window(False), answers As New Answers("OK", xlsx, "OK")
+            ' the tool, the input folder (as its dialog sets it) and the first impact
+            frm.ToolStripComboBox1.SelectedIndex = 0
+            analysis_Folder_1 = folder
+            frm.CheckedListBox1.SetItemChecked(0, True)
+            Click(frm, "ToolStripButton9_Click")
+            ' NUTS3, feature area, negative and positive score of the impact
+            Dim rows = frm.DGV_Analysis.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(" ", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))).OrderBy(Function(r) r)
+            Assert.Equal({"EX001 6000 -2 3", "EX002 4500 -4 6"}, rows)
+            Click(frm, "ToolStripButton10_Click")
+            answers.AllAnswered()
+        End Using
+        Using wb As New XLWorkbook(xlsx)
+            Dim rows = wb.Worksheet(1).Rows(2, 3).Select(Function(r) String.Join(" ", r.Cells(1, 4).Select(Function(c) c.GetString()))).OrderBy(Function(r) r)
+            Assert.Equal({"EX001 6000 -2 3", "EX002 4500 -4 6"}, rows)
+        End Using
+    End Sub
+End Class
