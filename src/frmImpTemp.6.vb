@@ -615,19 +615,19 @@ endparameters:
 
                 ' With a farm column the keys are farm, feature, parameter. Without it they are
                 ' feature, parameter.
-                excelapp.ActiveSheet.Sort.SortFields.Add(Key:=excelapp.Range("A2:A" & nq_line), SortOn:=Excel.XlSortOn.xlSortOnValues, Order:= _
+                excelapp.ActiveSheet.Sort.SortFields.Add(Key:=excelapp.Range("A2:A" & nq_line + 1), SortOn:=Excel.XlSortOn.xlSortOnValues, Order:= _
                 Excel.XlSortOrder.xlAscending, DataOption:=Excel.XlSortDataOption.xlSortNormal)
 
-                excelapp.ActiveSheet.Sort.SortFields.Add(Key:=excelapp.Range("B2:B" & nq_line), SortOn:=Excel.XlSortOn.xlSortOnValues, Order:= _
+                excelapp.ActiveSheet.Sort.SortFields.Add(Key:=excelapp.Range("B2:B" & nq_line + 1), SortOn:=Excel.XlSortOn.xlSortOnValues, Order:= _
                 Excel.XlSortOrder.xlAscending, DataOption:=Excel.XlSortDataOption.xlSortNormal)
 
-                If nq_header = 1 Then excelapp.ActiveSheet.Sort.SortFields.Add(Key:=excelapp.Range("C2:C" & nq_line), SortOn:=Excel.XlSortOn.xlSortOnValues, Order:= _
+                If nq_header = 1 Then excelapp.ActiveSheet.Sort.SortFields.Add(Key:=excelapp.Range("C2:C" & nq_line + 1), SortOn:=Excel.XlSortOn.xlSortOnValues, Order:= _
                     Excel.XlSortOrder.xlAscending, DataOption:=Excel.XlSortDataOption.xlSortNormal)
 
                 If nq_header = 1 Then
-                    excelapp.ActiveSheet.Sort.SetRange(excelapp.Range("A1:D" & nq_line))
+                    excelapp.ActiveSheet.Sort.SetRange(excelapp.Range("A1:D" & nq_line + 1))
                 Else
-                    excelapp.ActiveSheet.Sort.SetRange(excelapp.Range("A1:C" & nq_line))
+                    excelapp.ActiveSheet.Sort.SetRange(excelapp.Range("A1:C" & nq_line + 1))
                 End If
 
                 ' The sort range starts at row 1, so Header = xlYes keeps the header row out of
@@ -685,19 +685,19 @@ skiptostartdelete:
 
             excelapp.ActiveSheet.Sort.SortFields.Clear
 
-            excelapp.ActiveSheet.Sort.SortFields.Add(Key:=excelapp.Range("A2:A" & nq_line), SortOn:=Excel.XlSortOn.xlSortOnValues, Order:= _
+            excelapp.ActiveSheet.Sort.SortFields.Add(Key:=excelapp.Range("A2:A" & nq_line + 1), SortOn:=Excel.XlSortOn.xlSortOnValues, Order:= _
                 Excel.XlSortOrder.xlAscending, DataOption:=Excel.XlSortDataOption.xlSortNormal)
 
-            excelapp.ActiveSheet.Sort.SortFields.Add(Key:=excelapp.Range("B2:B" & nq_line), SortOn:=Excel.XlSortOn.xlSortOnValues, Order:= _
+            excelapp.ActiveSheet.Sort.SortFields.Add(Key:=excelapp.Range("B2:B" & nq_line + 1), SortOn:=Excel.XlSortOn.xlSortOnValues, Order:= _
                     Excel.XlSortOrder.xlAscending, DataOption:=Excel.XlSortDataOption.xlSortNormal)
 
-            If nq_header = 1 Then excelapp.ActiveSheet.Sort.SortFields.Add(Key:=excelapp.Range("C2:C" & nq_line), SortOn:=Excel.XlSortOn.xlSortOnValues, Order:= _
+            If nq_header = 1 Then excelapp.ActiveSheet.Sort.SortFields.Add(Key:=excelapp.Range("C2:C" & nq_line + 1), SortOn:=Excel.XlSortOn.xlSortOnValues, Order:= _
                 Excel.XlSortOrder.xlAscending, DataOption:=Excel.XlSortDataOption.xlSortNormal)
 
             If nq_header = 1 Then
-                excelapp.ActiveSheet.Sort.SetRange(excelapp.Range("A1:D" & nq_line))
+                excelapp.ActiveSheet.Sort.SetRange(excelapp.Range("A1:D" & nq_line + 1))
             Else
-                excelapp.ActiveSheet.Sort.SetRange(excelapp.Range("A1:C" & nq_line))
+                excelapp.ActiveSheet.Sort.SetRange(excelapp.Range("A1:C" & nq_line + 1))
             End If
 
             excelapp.ActiveSheet.Sort.Header = Excel.XlYesNoGuess.xlYes
