@@ -121,9 +121,12 @@ A:
                         SOLVAVO_A = is_SOLVAVO_element_activated(rs_B3.Fields("SOLVAVO ID").Value, current_MSID, current_SOLVAVO_year)
                         If SOLVAVO_A = False Then
 
-                            database_B3 = "SELECT * from " & "[Assessment SOLVAVO-Features]" & " where " & "[SEID]" & " = " & CLng(rs_B3.Fields("SEID").Value)
+                            ' SEIDs are numbered within each assessment, so its features are those of this assessment.
+                            database_B3 = "PARAMETERS p_assessment Text ( 255 ); SELECT * from " & "[Assessment SOLVAVO-Features]" & " where " & "[SEID]" & " = " & CLng(rs_B3.Fields("SEID").Value) & " and [Assessment name] = p_assessment"
 
-                            rs_B32 = db_H.OpenRecordset(database_B3)
+                            qd_B3 = db_H.CreateQueryDef("", database_B3)
+                            qd_B3.Parameters(0).Value = rs_B.Fields("Assessment name").Value
+                            rs_B32 = qd_B3.OpenRecordset()
                             If rs_B32.EOF = True Then
                                 rs_B32.Close()
                             Else
@@ -157,9 +160,11 @@ A:
                             GoTo A
                         End If
 
-                        database_B3 = "SELECT * from " & "[Assessment SOLVAVO-Features]" & " where " & "[SEID]" & " = " & CLng(rs_B3.Fields("SEID").Value)
+                        database_B3 = "PARAMETERS p_assessment Text ( 255 ); SELECT * from " & "[Assessment SOLVAVO-Features]" & " where " & "[SEID]" & " = " & CLng(rs_B3.Fields("SEID").Value) & " and [Assessment name] = p_assessment"
 
-                        rs_B32 = db_H.OpenRecordset(database_B3)
+                        qd_B3 = db_H.CreateQueryDef("", database_B3)
+                        qd_B3.Parameters(0).Value = rs_B.Fields("Assessment name").Value
+                        rs_B32 = qd_B3.OpenRecordset()
 
                         SOLVAVO_size = 0
 

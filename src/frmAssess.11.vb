@@ -60,6 +60,9 @@ Partial Public Class frmAssess
 
         ' The tree's own menu: open the manager, delete a land.
         TreeView1.ContextMenuStrip = ContextMenuStrip1
+        ' Mono's side ToolStripPanels leave their toolstrips laid out across, where .NET stacks them.
+        ToolStrip2.LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow
+        ToolStrip3.LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow
         WebBrowser1.WebBrowserShortcutsEnabled = False
         WebBrowser2.WebBrowserShortcutsEnabled = False
         WebBrowser3.WebBrowserShortcutsEnabled = False

@@ -464,6 +464,8 @@ Partial Public Class frmAssess
     Private Sub FarmSizeText_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FarmSizeText.Click
         If current_fmdb = "" Then Exit Sub
         enter_arable_area()
+        ' Reloaded first, as a tab is, so no warning cell of the last run stands in for a size.
+        load_assessment()
         SOLVAVO_Target_Assess()
     End Sub
 

@@ -198,6 +198,7 @@ Public Class frmMain
         BasicAdvanced = default_BasicAdvanced
         TeltaFen_SE_Baseline = default_TeltaFen_SE_Baseline
         current_SOLVAVO_year = latest_SOLVAVO_year
+        efadb_version = get_database_version("SOLVAVO data", current_SOLVAVO_year)
         store_file_settings(f)
         set_SOLVAVO_data_version_for_assessments(f)
         open_file(f)

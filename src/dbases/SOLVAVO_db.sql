@@ -68,8 +68,11 @@ INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Acti
 INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Activated], [Unit ID], [Conversion], [Weighting]) VALUES (0, 19, 2015, 'Y', 1, 1.0, 0.7);
 INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Activated], [Unit ID], [Conversion], [Weighting]) VALUES (1, 12, 2015, 'Y', 2, 6.0, 1.5);
 INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Activated], [Unit ID], [Conversion], [Weighting]) VALUES (1, 19, 2015, 'Y', 1, 1.0, 0.7);
+INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Activated], [Unit ID], [Conversion], [Weighting]) VALUES (0, 12, 2014, 'Y', 2, 6.0, 1.5);
+INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Activated], [Unit ID], [Conversion], [Weighting]) VALUES (0, 19, 2014, 'N', 1, 1.0, 0.7);
 INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Activated], [Unit ID], [Conversion], [Weighting]) VALUES (1, 12, 2014, 'Y', 2, 6.0, 1.5);
 INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Activated], [Unit ID], [Conversion], [Weighting]) VALUES (2, 19, 2015, 'N', 1, 1.0, 0.7);
+INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Activated], [Unit ID], [Conversion], [Weighting]) VALUES (1, 19, 2014, 'N', 1, 1.0, 0.7);
 
 CREATE TABLE [Features] (
   [Feature ID] INTEGER,
