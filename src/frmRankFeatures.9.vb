@@ -456,10 +456,11 @@ Partial Public Class frmRankFeatures
         If ranking_done = False Then
 
             SetupRankingGrid() 'creates DGV
-            PopulateRankingGrid()
-            ' get_default_weightings must run before save_ranking_weightings, which copies
-            ' top_criteria_weights into the Criteria table.
+            ' get_default_weightings must run before PopulateRankingGrid, which weighs the overall
+            ' scores with top_criteria_weights, and save_ranking_weightings, which copies them into
+            ' the Criteria table.
             Call get_default_weightings()
+            PopulateRankingGrid()
             If rank_option = 0 Then save_ranking_weightings()
             ranking_done = True
 

@@ -37,10 +37,15 @@ Public Class RankFeaturesTests
     ''' <summary>
     ''' Overall (average case) is the sum, over the three top-level impacts, of the rounded mean of a
     ''' feature's lowest and highest impact values: feature 1 2 + 1 + 2, feature 3 0 + 0 + 2; feature
-    ''' 2 scores 0 on a flat farm (no slope data). A feature's link adds it to the farm as new.
+    ''' 2 scores 0 on a flat farm (no slope data). A feature's link adds it to the farm as new. The
+    ''' ranking was made by an earlier use of the tool, before the program started again.
     ''' </summary>
     <Fact>
     Public Sub Calculating_ranks_the_shipped_features_by_their_impact_values()
+        Using tool As New frmRankFeatures
+            tool.Show()
+        End Using
+        Array.Clear(top_criteria_weights, 0, top_criteria_weights.Length)
         Using tool As New frmRankFeatures, answers As New Answers("OK")
             tool.Show()
             tool.WebBrowser1.ClickLink("calculate.rcc")
