@@ -49,14 +49,7 @@ Public Class FarmFileTests
     <Fact>
     Public Sub An_older_farm_file_is_brought_up_to_the_current_structure()
         Dim f = NewFarmFile()
-        ' make it a version 7 file: [Whole Farm Parameters] without the Value field that version 8 added
-        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & f)
-            c.Open()
-            Using cmd = c.CreateCommand()
-                cmd.CommandText = "ALTER TABLE [Whole Farm Parameters] DROP COLUMN [Value]; UPDATE [Version] SET [Version] = 7"
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        MakeVersion7(f)
         Assert.Equal(7, CInt(get_version(f)))
         file_structure_update(f, get_version(f))
         Assert.Equal(8, CInt(get_version(f)))

@@ -63,6 +63,17 @@ Module TestSupport
             If Not p.HasExited Then p.Kill()
         End Try
     End Function
+
+    ''' <summary>Makes a farm file one of version 7: [Whole Farm Parameters] without the Value field that version 8 added.</summary>
+    Sub MakeVersion7(f As String)
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & f)
+            c.Open()
+            Using cmd = c.CreateCommand()
+                cmd.CommandText = "ALTER TABLE [Whole Farm Parameters] DROP COLUMN [Value]; UPDATE [Version] SET [Version] = 7"
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
 End Module
 
 ''' <summary>
