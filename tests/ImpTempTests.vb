@@ -64,6 +64,7 @@ Public Class ImpTempTests
             frm.DGV_Options.CurrentCell = OptionRow(frm, "Data items").Cells(0)
             data = Listed(frm.ListBox2)
         End Using
+        Assert.Equal({"Example nitrogen-fixing crop"}, features)
         Assert.Equal({"Feature", "Area (m²)", "Rainfall erosivity"}, data)
         Assert.Equal({"Annual rainfall", "Nitrogen-fixing species", "Buffer strip context"}, parameters)
 
@@ -74,7 +75,6 @@ Public Class ImpTempTests
                 Assert.Equal("Yes", OptionRow(frm, "Single file").Cells("Setting").Value)
                 frm.DGV_Options.CurrentCell = OptionRow(frm, "Features").Cells(0)
                 Assert.Equal(features, Listed(frm.ListBox2))
-                Assert.Equal(1, features.Length)
                 frm.DGV_Options.CurrentCell = OptionRow(frm, "Data items").Cells(0)
                 Assert.Equal(data, Listed(frm.ListBox2))
                 frm.DGV_Options.CurrentCell = OptionRow(frm, "Parameters").Cells(0)
@@ -141,17 +141,21 @@ Public Class ImpTempTests
             ' the tool, the input folder (as its dialog sets it) and the first impact
             frm.ToolStripComboBox1.SelectedIndex = 0
             analysis_Folder_1 = folder
+            ' the analysis options, whatever was stored last: the area index only
+            frm.CalculateAreaIndexToolStripMenuItem.Checked = True
+            frm.IncludeOSCARAdaptationVulnerabilityClassesInOutputToolStripMenuItem.Checked = False
+            frm.TwoInputFoldersToolStripMenuItem.Checked = False
             frm.CheckedListBox1.SetItemChecked(0, True)
             Click(frm, "ToolStripButton9_Click")
-            ' NUTS3, feature area, negative and positive score of the impact
+            ' NUTS3, feature area, area index (the largest feature area is 100), negative and positive score of the impact
             Dim rows = frm.DGV_Analysis.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(" ", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))).OrderBy(Function(r) r)
-            Assert.Equal({"EX001 6000 -2 3", "EX002 4500 -4 6"}, rows)
+            Assert.Equal({"EX001 6000 100 -2 3", "EX002 4500 75 -4 6"}, rows)
             Click(frm, "ToolStripButton10_Click")
             answers.AllAnswered()
         End Using
         Using wb As New XLWorkbook(xlsx)
-            Dim rows = wb.Worksheet(1).Rows(2, 3).Select(Function(r) String.Join(" ", r.Cells(1, 4).Select(Function(c) c.GetString()))).OrderBy(Function(r) r)
-            Assert.Equal({"EX001 6000 -2 3", "EX002 4500 -4 6"}, rows)
+            Dim rows = wb.Worksheet(1).Rows(2, 3).Select(Function(r) String.Join(" ", r.Cells(1, 5).Select(Function(c) c.GetString()))).OrderBy(Function(r) r)
+            Assert.Equal({"EX001 6000 100 -2 3", "EX002 4500 75 -4 6"}, rows)
         End Using
     End Sub
 End Class
