@@ -144,6 +144,12 @@ Partial Public Class frmRankFeatures
                 Do While does_featurename_exist(get_feature_name(CInt(number)) & " " & k) : k += 1 : Loop
                 add_new_land_withname(get_group_ID_from_name("New"), get_feature_name(CInt(number)) & " " & k, CInt(number), 2)
                 MsgBox(get_feature_name(CInt(number)) & " " & k & " has been added as a new feature. Edit its details in the land and feature manager.", MsgBoxStyle.Information, "New feature")
+            Case "sss"
+                ' The settings hold the top-level weightings and criteria; the page is shown again.
+                e.Cancel = True
+                Dim settings As New frmSettings
+                settings.ShowDialog()
+                WebBrowser1.Navigate(WebBrowser1.Url.ToString)
         End Select
     End Sub
 

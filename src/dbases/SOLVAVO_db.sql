@@ -73,6 +73,7 @@ INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Acti
 INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Activated], [Unit ID], [Conversion], [Weighting]) VALUES (1, 12, 2014, 'Y', 2, 6.0, 1.5);
 INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Activated], [Unit ID], [Conversion], [Weighting]) VALUES (2, 19, 2015, 'N', 1, 1.0, 0.7);
 INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Activated], [Unit ID], [Conversion], [Weighting]) VALUES (1, 19, 2014, 'N', 1, 1.0, 0.7);
+INSERT INTO [Element CW] ([Member State ID], [Element ID], [SOLVAVO Year], [Activated], [Unit ID], [Conversion], [Weighting]) VALUES (2, 12, 2015, 'Y', 2, 6.0, 1.5);
 
 CREATE TABLE [Features] (
   [Feature ID] INTEGER,
@@ -99,6 +100,7 @@ INSERT INTO [Element-Features] ([MSID], [EID], [FID], [SOLVAVO Year], [Required]
 INSERT INTO [Element-Features] ([MSID], [EID], [FID], [SOLVAVO Year], [Required]) VALUES (1, 19, 2, 2015, 0);
 INSERT INTO [Element-Features] ([MSID], [EID], [FID], [SOLVAVO Year], [Required]) VALUES (1, 12, 2, 2015, 0);
 INSERT INTO [Element-Features] ([MSID], [EID], [FID], [SOLVAVO Year], [Required]) VALUES (1, 12, 1, 2014, 0);
+INSERT INTO [Element-Features] ([MSID], [EID], [FID], [SOLVAVO Year], [Required]) VALUES (2, 12, 1, 2015, 0);
 INSERT INTO [Element-Features] ([MSID], [EID], [FID], [SOLVAVO Year], [Required]) VALUES (2, 19, 2, 2015, 0);
 
 CREATE TABLE [Feature-Dimensions] (
