@@ -87,6 +87,8 @@ Class Answers
     Private ReadOnly replies As Queue(Of String)
     Private WithEvents ticker As New Timer With {.Interval = 200}
     Public ReadOnly Seen As New List(Of String)
+    ''' <summary>The text of each dialog answered that is a message box.</summary>
+    Public ReadOnly Messages As New List(Of String)
     Private ReadOnly Missed As New List(Of String)
 
     Sub New(ParamArray replies As String())
@@ -103,6 +105,8 @@ Class Answers
         If dlg Is Nothing OrElse replies.Count = 0 Then Return
         Dim reply = replies.Dequeue()
         Seen.Add(dlg.Text & ": " & String.Join(" ", All(dlg).OfType(Of Label).Select(Function(l) l.Text)))
+        ' Mono's message box paints its text (msgbox_text) instead of showing it in a Label.
+        Messages.Add(dlg.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(dlg))
         If reply.Contains("|") Then
             All(dlg).OfType(Of TextBox).First().Text = reply.Split("|"c)(0)
             reply = reply.Split("|"c)(1)

@@ -582,11 +582,14 @@ CREATE TABLE [Biblio] (
   [Date last accessed] DATETIME,
   [DOI] VARCHAR(255) COLLATE NOCASE
 );
+INSERT INTO [Biblio] ([RID], [Document type], [Main author], [Other authors], [Publication date], [Unique ID], [Title], [Journal]) VALUES (1, 'Journal article', 'Example, A.', 'Sample, B., Other, C.', '2014', 'a', 'An example study of field margins', 'Example Journal');
+INSERT INTO [Biblio] ([RID], [Document type], [Main author], [Other authors], [Publication date], [Unique ID], [Title], [Journal]) VALUES (2, 'Report', 'Writer, D.', NULL, '2012', '', 'An example report on farm habitats', NULL);
 
 CREATE TABLE [Feature-Biblio] (
   [FID] INTEGER,
   [RID] INTEGER
 );
+INSERT INTO [Feature-Biblio] ([FID], [RID]) VALUES (1, 1);
 
 CREATE TABLE [Maps] (
   [MapID] INTEGER,
@@ -594,6 +597,7 @@ CREATE TABLE [Maps] (
   [Data type] INTEGER,
   [Tolerance] INTEGER
 );
+INSERT INTO [Maps] ([MapID], [Map name], [Data type], [Tolerance]) VALUES (1, 'Example soil texture map', 2, 10);
 
 CREATE TABLE [Map classes] (
   [MapID] INTEGER,
@@ -603,6 +607,7 @@ CREATE TABLE [Map classes] (
   [Number value] DOUBLE,
   [Text value] VARCHAR(255) COLLATE NOCASE
 );
+INSERT INTO [Map classes] ([MapID], [Rval], [Gval], [Bval], [Number value], [Text value]) VALUES (1, 255, 255, 255, NULL, 'Medium');
 
 CREATE TABLE [Map-Refs] (
   [MapID] INTEGER,
@@ -815,7 +820,7 @@ CREATE TABLE [TeltaFen Equations] (
   [Equation] LONGTEXT COLLATE NOCASE,
   [Notes] LONGTEXT COLLATE NOCASE
 );
-INSERT INTO [TeltaFen Equations] ([IID], [Equation], [Notes]) VALUES (5, 'LookupOne + ScoreTwo', 'Example equation.');
+INSERT INTO [TeltaFen Equations] ([IID], [Equation], [Notes]) VALUES (5, 'F1 + F2', 'Example equation.');
 
 CREATE TABLE [TeltaFen Equation Factors] (
   [FactorID] INTEGER PRIMARY KEY AUTOINCREMENT,
@@ -834,8 +839,8 @@ CREATE TABLE [TeltaFen Calc Factors] (
   [Factor handle] VARCHAR(50) COLLATE NOCASE,
   [Source] SMALLINT
 );
-INSERT INTO [TeltaFen Calc Factors] ([IID], [Factor type], [Factor name], [System ID], [Factor handle], [Source]) VALUES (5, 1, 'Example lookup factor', 1, 'LookupOne', 2);
-INSERT INTO [TeltaFen Calc Factors] ([IID], [Factor type], [Factor name], [System ID], [Factor handle], [Source]) VALUES (5, 1, 'Example score factor', 2, 'ScoreTwo', 1);
+INSERT INTO [TeltaFen Calc Factors] ([IID], [Factor type], [Factor name], [System ID], [Factor handle], [Source]) VALUES (5, 1, 'Example lookup factor', 1, 'F1', 2);
+INSERT INTO [TeltaFen Calc Factors] ([IID], [Factor type], [Factor name], [System ID], [Factor handle], [Source]) VALUES (5, 1, 'Example score factor', 2, 'F2', 1);
 
 CREATE TABLE [TeltaFen Feature-Impact] (
   [FID] INTEGER,
