@@ -11,7 +11,7 @@ Partial Public Class frmTeltafenAdmin
     ''' Each feature keeps at most one SNH link: an existing row for the FID is removed before the
     ''' new pair is added.
     ''' </summary>
-    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         'set snh to feature.
 
         If ListBox2.SelectedIndex = -1 Then
@@ -51,7 +51,7 @@ Partial Public Class frmTeltafenAdmin
         Database = Nothing
 
     End Sub
-    Private Sub ToolStripButton9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton9.Click
         'add a lookup or factor
 
         If ToolStripComboBox10.SelectedIndex = -1 Then
@@ -201,7 +201,7 @@ Partial Public Class frmTeltafenAdmin
     ''' Yellow marks a cell whose class ID has already been swapped for its class name, so each cell
     ''' is converted once. Every column except "Value" must have a numeric name.
     ''' </summary>
-    Private Sub ToolStripButton19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton19.Click
         'highlight the cells that share a class with a cell that is not yellow yet
 
         If ImpactGrid.Columns.Count = 0 OrElse ImpactGrid.Rows.Count = 0 Then
@@ -289,7 +289,7 @@ skipem:
         Cursor.Current = Cursors.Default
 
     End Sub
-    Private Sub ToolStripButton8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton8.Click
         'save the impact grid (feature lookup factor data ()
 
         'if the impact grid has no items in it , cant save.
@@ -299,7 +299,7 @@ skipem:
         End If
         save_feature_lookup_factor_data()
     End Sub
-    Private Sub ToolStripComboBox9_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripComboBox9_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripComboBox9.SelectedIndexChanged
         'show the feature with the combo selected... if the places combo has a parameter saved, load the parameters into the datagrid.
         If skipflag = 1 Then
             Exit Sub
@@ -307,7 +307,7 @@ skipem:
         get_feature_lookup_factor_data_hub()
     End Sub
 
-    Private Sub ToolStripButton11_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton11_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripButton11.Click
         'export the datagridview.
         Dim x As New SaveFileDialog
         Dim filename

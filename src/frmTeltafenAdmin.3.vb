@@ -115,7 +115,7 @@ Partial Public Class frmTeltafenAdmin
     ''' export layout, with the header in row 1, so grid row i comes from sheet row i + 2. Other
     ''' columns and extra sheet rows are not read.
     ''' </summary>
-    Private Sub ToolStripButton12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton12.Click
         Dim OpenFileDialog1File_Name
         Dim oExcelApp As Excel.Application
         Dim oExcelWkBk As Excel.Workbook
@@ -163,7 +163,7 @@ Partial Public Class frmTeltafenAdmin
     ''' Deletes the lookup parameter and value rows for the chosen feature, impact and factor, after
     ''' the user confirms.
     ''' </summary>
-    Private Sub ToolStripButton10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton10.Click
         Dim sql As String
         Dim facid, iid
         Dim difid
@@ -233,7 +233,7 @@ Partial Public Class frmTeltafenAdmin
     ''' Adds a factor named from TextBox4 only if no factor has that name, with best case direction
     ''' 1, then refreshes ListBox4.
     ''' </summary>
-    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         Dim iid
         Dim sql As String
         Dim MyDB As DAO.Database
@@ -271,7 +271,7 @@ Partial Public Class frmTeltafenAdmin
     ''' Saves changes to the factor selected in ListBox4. It stops if a factor with another FactorID
     ''' already has the name being checked.
     ''' </summary>
-    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Dim itemid
         Dim sql As String
         Dim MyDB As DAO.Database
@@ -281,14 +281,14 @@ Partial Public Class frmTeltafenAdmin
         Dim item
         Dim titem
 
-        If TextBox2.Text = "" Then Exit Sub
-        If Me.ListBox1.SelectedIndex = -1 Then Exit Sub
+        If TextBox3.Text = "" Then Exit Sub
+        If Me.ListBox4.SelectedIndex = -1 Then Exit Sub
         itemid = CType(Me.ListBox4.SelectedItem, ItemData).s
         titem = Me.ListBox4.SelectedItem.ToString
 
         DAOEngine = New DAO.DBEngine
         MyDB = DAOEngine.OpenDatabase(efadb, False, False, "MS Access;PWD=<database-password>")
-        sql = "SELECT * from [TeltaFen Equation Factors] where [Factor name] = '" & Replace(TextBox4.Text, "'", "''") & "'"
+        sql = "SELECT * from [TeltaFen Equation Factors] where [Factor name] = '" & Replace(TextBox3.Text, "'", "''") & "'"
         ws = MyDB.OpenRecordset(sql)
         If ws.EOF = False Then
             ws.MoveLast()
@@ -333,7 +333,7 @@ Partial Public Class frmTeltafenAdmin
         ws = Nothing
         MyDB.Close()
         MyDB = Nothing
-        Call Factor_list(Me.ListBox4, TextBox4.Text)
+        Call Factor_list(Me.ListBox4, TextBox3.Text)
     End Sub
     ''' <summary>
     ''' Button8_Click and Button9_Click find cells by these column names, so a rename here must be
@@ -352,7 +352,7 @@ Partial Public Class frmTeltafenAdmin
     ''' Adds the factor selected in ListBox4 to EquationGrid, with factor type 1, source 1 and an
     ''' empty handle.
     ''' </summary>
-    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
         Dim fid
         fid = CInt(CType(Me.ListBox4.SelectedItem, ItemData).s)
         EquationGrid.Rows.Add()
@@ -369,7 +369,7 @@ Partial Public Class frmTeltafenAdmin
     ''' IID, or adds one if none exists. It then replaces every Calc Factors row for that IID with
     ''' the rows in EquationGrid.
     ''' </summary>
-    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
         Dim sql As String
         Dim iid
         Dim MyDB As DAO.Database

@@ -26,7 +26,7 @@ Partial Public Class frmTeltafenAdmin
 
 #Region "Tab4"
 
-    Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
 
 
         setup_EquationGrid()
@@ -134,7 +134,7 @@ Partial Public Class frmTeltafenAdmin
 
     End Sub
 
-    Private Sub Button10_Click(sender As Object, e As EventArgs)
+    Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click
 
         Dim mystring As Object
 
@@ -156,16 +156,16 @@ Partial Public Class frmTeltafenAdmin
 
     End Sub
 
-    Private Sub ToolStripComboBox9_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripComboBox9_Click(sender As Object, e As EventArgs) Handles ToolStripComboBox9.Click
 
     End Sub
 
 
-    Private Sub ToolStripComboBox1_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripComboBox1_Click(sender As Object, e As EventArgs) Handles ToolStripComboBox1.Click
 
     End Sub
 
-    Private Sub ToolStripComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ToolStripComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ToolStripComboBox1.SelectedIndexChanged
 
 
         If skipflag = 1 Then
@@ -178,7 +178,7 @@ Partial Public Class frmTeltafenAdmin
     End Sub
 
 
-    Private Sub ListBox4_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ListBox4_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox4.SelectedIndexChanged
 
 
         '========================================================================================================
@@ -248,7 +248,7 @@ Partial Public Class frmTeltafenAdmin
     ''' <summary>
     ''' Resets the impact grid to one "Single value" column with one empty row for a single entry.
     ''' </summary>
-    Private Sub ToolStripButton2_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripButton2_Click(sender As Object, e As EventArgs) Handles ToolStripButton2.Click
         'feature dataset button
         ImpactGrid.Rows.Clear()
         ImpactGrid.Columns.Clear()
@@ -257,7 +257,7 @@ Partial Public Class frmTeltafenAdmin
     End Sub
 
 
-    Private Sub ToolStripComboBox8_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ToolStripComboBox8_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ToolStripComboBox8.SelectedIndexChanged
 
 
         If skipflag = 1 Then
@@ -292,7 +292,7 @@ Partial Public Class frmTeltafenAdmin
 
     End Sub
 
-    Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs) Handles ToolStripButton1.Click
 
 
         selected_impact_ID = CType(ToolStripComboBox9.SelectedItem, ItemData).s
@@ -319,7 +319,7 @@ Partial Public Class frmTeltafenAdmin
         copied_FactorID = FactorID
     End Sub
 
-    Private Sub ToolStripButton3_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripButton3_Click(sender As Object, e As EventArgs) Handles ToolStripButton3.Click
 
         '=====================paste data
         If copied_selected_impact_ID = 0 Then
@@ -336,7 +336,7 @@ Partial Public Class frmTeltafenAdmin
 
     End Sub
 
-    Private Sub ListBox2_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ListBox2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox2.SelectedIndexChanged
 
         ' A cleared selection also raises this event, and there is no item to read then.
         If ListBox2.SelectedIndex = -1 Then
@@ -400,7 +400,7 @@ Partial Public Class frmTeltafenAdmin
 
     End Sub
 
-    Private Sub Button11_Click(sender As Object, e As EventArgs)
+    Private Sub Button11_Click(sender As Object, e As EventArgs) Handles Button11.Click
 
         '========================================================================================================
         '==== delete record button
@@ -465,10 +465,10 @@ Partial Public Class frmTeltafenAdmin
 
     End Sub
 
-    Private Sub ToolStripButton13_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripButton13_Click(sender As Object, e As EventArgs) Handles ToolStripButton13.Click
     End Sub
 
-    Private Sub Button12_Click(sender As Object, e As EventArgs)
+    Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
 
         Dim odb As DAO.Database
         Dim sql As String
@@ -811,7 +811,7 @@ Partial Public Class frmTeltafenAdmin
 
     End Sub
 
-    Private Sub ToolStripComboBox2_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ToolStripComboBox2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ToolStripComboBox2.SelectedIndexChanged, ToolStripComboBox3.SelectedIndexChanged, ToolStripComboBox4.SelectedIndexChanged
 
 
         If skipflag = 1 Then

@@ -219,7 +219,7 @@ next_link:
         End If
 
     End Sub
-    Private Sub ToolStripButton17_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub ToolStripButton17_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripButton17.Click
         Dim t As Object
         Dim s As Object
         Dim response As Object
@@ -274,7 +274,7 @@ next_link:
 
     End Sub
 
-    Private Sub ToolStripButton28_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub ToolStripButton28_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripButton28.Click
         Dim scr As String
         Dim r As Object
         Dim i As Object
@@ -305,12 +305,12 @@ next_link:
                 x = x + 1
                 r = -1
 
-                Do While True
+                ' An empty grid (a parameter with no scores yet) gets every class.
+                Do While r < ClassScoreGrid.Rows.Count - 1
 
                     r = r + 1
                     ' Rows added on earlier passes are also checked, so a class ID appearing twice
-                    ' in the table is added once. The scan reads row 0 first, so the grid must
-                    ' already hold a row.
+                    ' in the table is added once.
                     If ClassScoreGrid.Rows(r).Cells("CID").Value = rst.Fields("Class ID").Value Then
                         GoTo no_needy
                     End If
@@ -339,7 +339,7 @@ no_needy:
 
     End Sub
 
-    Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click
         current_Map = (CType(ComboBox7.SelectedItem, ItemData)).s
         ' Set the cursor to the WaitCursor.
         Cursor.Current = Cursors.WaitCursor
@@ -350,7 +350,7 @@ no_needy:
         Cursor.Current = Cursors.Default
     End Sub
 
-    Private Sub ToolStripButton5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton5.Click
         'Delete impact assoc with a factor
         Dim FID As Object
         Dim IID As Object
@@ -436,7 +436,7 @@ no_needy:
 
     End Sub
 
-    Private Sub ListBox5_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ListBox5_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox5.SelectedIndexChanged
 
         Dim scr As String
         Dim FID As Object

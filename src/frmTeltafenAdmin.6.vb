@@ -6,7 +6,7 @@ Partial Public Class frmTeltafenAdmin
     Friend WithEvents ListBox9 As System.Windows.Forms.ListBox
 
 
-    Private Sub Button14_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button14_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button14.Click
         Dim indicator_id
         If ListBox7.SelectedItem Is Nothing Then Exit Sub
         indicator_id = CType(ListBox7.SelectedItem, ItemData).s
@@ -23,13 +23,13 @@ Partial Public Class frmTeltafenAdmin
 
     End Sub
 
-    Private Sub Button15_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button15_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button15.Click
         ' This needs a selected item, because SelectedIndex is -1 when nothing is selected.
         Dim i = ListBox6.SelectedIndex
         ListBox6.Items.RemoveAt(i)
     End Sub
 
-    Private Sub Button16_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button16_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button16.Click
         Dim s$
         Dim fid = CType(ListBox5.SelectedItem, ItemData).s
         If fid = Nothing Then Exit Sub
@@ -69,38 +69,38 @@ Partial Public Class frmTeltafenAdmin
         DB = Nothing
     End Sub
 
-    Private Sub ListBox7_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ListBox7_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox7.DoubleClick
         ' A double-click behaves the same as Button14.
         Button14_Click(sender, New System.EventArgs)
     End Sub
 
-    Private Sub ToolStripComboBox2_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripComboBox2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripComboBox2.Click
 
     End Sub
 
-    Private Sub ToolStripComboBox3_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripComboBox3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripComboBox3.Click
 
     End Sub
 
-    Private Sub ToolStripComboBox8_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripComboBox8_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripComboBox8.Click
 
     End Sub
 
-    Private Sub ImpactGrid_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub ImpactGrid_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ImpactGrid.KeyDown
         ' Ctrl+V pastes clipboard data into ImpactGrid.
         If e.Control And e.KeyCode = Keys.V Then
             PasteData(ImpactGrid)
         End If
     End Sub
 
-    Private Sub Button19_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button19_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button19.Click
         ListBox9.Visible = False
         biblio_list(ListBox9, TextBox6.Text)
         ListBox9.Visible = True
     End Sub
 
 
-    Private Sub Button17_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button17_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button17.Click
         Dim s$
         Dim fid = CInt(CType(ListBox5.SelectedItem, ItemData).s)
         Dim biblio_id = CInt(CType(ListBox9.SelectedItem, ItemData).s)
@@ -127,10 +127,10 @@ ending:
         DB = Nothing
     End Sub
 
-    Private Sub Button18_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button18_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button18.Click
         Dim s$
         Dim fid = CInt(CType(ListBox5.SelectedItem, ItemData).s)
-        Dim biblio_id = CInt(CType(ListBox9.SelectedItem, ItemData).s)
+        Dim biblio_id = CInt(CType(ListBox8.SelectedItem, ItemData).s)
 
         Dim DBE As New DAO.DBEngine
         Dim DB As DAO.Database = DBE.OpenDatabase(Module1.efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
@@ -152,16 +152,16 @@ ending:
         DB = Nothing
     End Sub
 
-    Private Sub ListBox9_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ListBox9_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox9.DoubleClick
         ' A double-click adds the link, the same as Button17.
         Button17_Click(sender, New System.EventArgs)
     End Sub
 
-    Private Sub ListBox9_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ListBox9_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox9.SelectedIndexChanged
 
     End Sub
 
-    Private Sub Button20_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button20_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button20.Click
         Dim s$, s2$
         Dim DBE As New DAO.DBEngine
         Dim DB As DAO.Database = DBE.OpenDatabase(Module1.efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
@@ -195,12 +195,12 @@ ending:
         DB.Close()
         DB = Nothing
     End Sub
-    Private Sub ToolStripButton29_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton29_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripButton29.Click
 
-        Dim total_weight = 0
-        Dim total_min = 0
-        Dim total_avg = 0
-        Dim total_max = 0
+        Dim total_weight As Double = 0
+        Dim total_min As Double = 0
+        Dim total_avg As Double = 0
+        Dim total_max As Double = 0
         Dim min, max, weight
         Dim avg As Double
 
@@ -263,7 +263,7 @@ breakout:
 
     End Sub
 
-    Private Sub Button21_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button21_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button21.Click
         Cursor.Current = Cursors.WaitCursor
         Dim s$, s2$
         Dim DBE As New DAO.DBEngine

@@ -939,7 +939,6 @@ Partial Class frmTeltafenAdmin
         '
         'Button12
         '
-        Me.Button12.Enabled = False
         Me.Button12.Location = New System.Drawing.Point(266, 427)
         Me.Button12.Name = "Button12"
         Me.Button12.Size = New System.Drawing.Size(114, 29)

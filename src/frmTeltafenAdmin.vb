@@ -390,7 +390,7 @@ blah2:
 
 #End Region
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
         ' An empty name is ignored rather than stored.
         If TextBox1.Text = "" Then Exit Sub
@@ -431,7 +431,7 @@ blah2:
 
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
 
         If TextBox2.Text = "" Then Exit Sub
 
