@@ -211,6 +211,7 @@ CREATE TABLE [Feature-SNH] (
 INSERT INTO [Feature-SNH] ([FID], [SNHID]) VALUES (1, 1);
 INSERT INTO [Feature-SNH] ([FID], [SNHID]) VALUES (2, 2);
 INSERT INTO [Feature-SNH] ([FID], [SNHID]) VALUES (3, 1);
+INSERT INTO [Feature-SNH] ([FID], [SNHID]) VALUES (2, 3);
 
 CREATE TABLE [Highest level] (
   [TID] INTEGER,
@@ -814,6 +815,7 @@ CREATE TABLE [TeltaFen Impacts] (
   [Order] INTEGER
 );
 INSERT INTO [TeltaFen Impacts] ([IID], [Impact name], [ImpType], [Unit], [Order]) VALUES (5, 'Example TeltaFen service', 1, 'score', 1);
+INSERT INTO [TeltaFen Impacts] ([IID], [Impact name], [ImpType], [Unit], [Order]) VALUES (7, 'Habitat diversity', 2, 'Shannon index', 1);
 
 CREATE TABLE [TeltaFen Equations] (
   [IID] INTEGER,
