@@ -4,13 +4,17 @@
 ''' context set) and a nitrogen-fixing crop (2000 m²) entered as the create file wizard enters lands.
 ''' </summary>
 Public Class AssessTests
+    Implements IDisposable
     Private ReadOnly strip, crop As Integer
+    ' The window leaves the file's member state and arable area in the globals: put back after.
+    Private ReadOnly before As Object() = {current_MSID, arable_area}
 
     Public Sub New()
         UseShippedData()
         current_MSID = 1 ' Exampleland, whose elements the reference data ships
-        arable_area = 10
         current_fmdb = NewFarmFile()
+        arable_area = 10
+        store_file_settings(current_fmdb)
         add_new_group_withname("New Group")
         Dim gid = get_new_group_details(1)
         save_group_level(gid, 1, 0)
@@ -29,6 +33,11 @@ Public Class AssessTests
             rs.Update()
         Next
         db.Close()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        current_MSID = before(0)
+        arable_area = before(1)
     End Sub
 
     Private Shared Function Rows(sql As String) As List(Of String)
