@@ -89,7 +89,7 @@ Public Class LandManagerTests
             Enter(lfm, "Length (m)", "100")
             Dim lid = get_land_ID_from_name("New feature 1")
             Assert.NotEmpty(Rows(current_fmdb, "SELECT * from [Impact] where [LID] = " & lid))
-            lfm.DeleteToolStripMenuItem1.PerformClick()
+            lfm.DeleteToolStripMenuItem.PerformClick() ' the tree's context menu
             answers.AllAnswered()
             For Each table In {"[Land] where [Land ID]", "[Data] where [Land ID]", "[Impact] where [LID]", "[Impact (aggregated)] where [LID]"}
                 Assert.Empty(Rows(current_fmdb, "SELECT * from " & table & " = " & lid))
