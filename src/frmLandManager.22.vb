@@ -183,7 +183,7 @@ Partial Public Class frmLandManager
         DGV_Single.Visible = True
     End Sub
 
-    Private Sub TabControl1_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
+    Private Sub TabControl1_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles TabControl1.SelectedIndexChanged, TabControl2.SelectedIndexChanged
         ' While tab_skip is 1, tab changes do not reload the report pane.
         If tab_skip = 1 Then
             Exit Sub
@@ -429,7 +429,8 @@ Partial Public Class frmLandManager
                         SOLVAVO_name = get_element_name(SOLVAVO_ID, 2)
 
                         objWriter.WriteLine("<hr>")
-                        objWriter.WriteLine("<h2>" & SOLVAVO_name & "</h2>")
+                        ' The element's name links (EID.xxx) to its page in the SOLVAVO explorer.
+                        objWriter.WriteLine("<h2><a href=" & SOLVAVO_ID & ".xxx title=" & Chr(34) & "Click to explore this SOLVAVO element" & Chr(34) & ">" & SOLVAVO_name & "</a></h2>")
                         objWriter.WriteLine("<p>" & get_element_desc(SOLVAVO_ID) & "</p>")
 
                         Call solvavo_dimensions_html(objWriter, current_MSID, SOLVAVO_ID, current_SOLVAVO_year)

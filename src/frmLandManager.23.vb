@@ -605,6 +605,30 @@ Partial Public Class frmLandManager
         AddHandler WebBrowser3.Document.ContextMenuShowing, AddressOf WebContextMenuShowing
 
     End Sub
+    Private Sub WebBrowser1_DocumentCompleted(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
+        AddHandler WebBrowser1.Document.ContextMenuShowing, AddressOf WebContextMenuShowing
+    End Sub
+
+    Private Sub WebBrowser2_DocumentCompleted(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser2.DocumentCompleted
+        AddHandler WebBrowser2.Document.ContextMenuShowing, AddressOf WebContextMenuShowing
+    End Sub
+
+    Private Sub ToolStripButton7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton7.Click
+        ' The feature ranking tool works on the open farm file (current_fmdb).
+        Dim rf As New frmRankFeatures
+        rf.ShowDialog()
+        ' A feature that the tool added to the farm is then in the tree, which is filled again
+        ' from the file without showing each node it passes.
+        Dim node As String = TreeView.SelectedNode.Name
+        skip_land_display = True
+        Load_LFM_Groups(TreeView)
+        Load_LFM_Items(TreeView)
+        TreeView.ExpandAll()
+        skip_land_display = False
+        TreeView.SelectedNode = Nothing
+        Select_TV_node(TreeView, node)
+    End Sub
+
     Private Sub WebBrowser3_Navigating(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserNavigatingEventArgs) Handles WebBrowser3.Navigating
         ' capture which link has been clicked
         Dim direct As String = e.Url.ToString

@@ -119,6 +119,17 @@ Partial Public Class frmLandManager
         t = any_invalid_parameter_classes_feature(current_MSID, LID, EID, FID, current_SOLVAVO_year)
         If t <> "" Then msg = msg & "<li>" & t & "</li>"
 
+        ' Short rotation coppice (16) and nitrogen-fixing crops (19) take one species each, checked
+        ' as the assessment checks them.
+        If EID = 16 Then
+            t = get_parameter_valueID(LID, 60)
+            If IsNothing(t) Then
+                msg = msg & "<li>No species have been selected for short rotation coppice species</li>"
+            ElseIf is_SRC_species_valid(t, EID, current_MSID, current_SOLVAVO_year) = False Then
+                msg = msg & "<li>The short rotation coppice species selected is not valid for this SOLVAVO element for " & get_MS_name(current_MSID, 1) & "</li>"
+            End If
+        End If
+
         If EID = 18 Then 'catch crop / cover crop species
             If how_many_species(current_MSID, EID, current_SOLVAVO_year) > 0 Then
                 t = are_CC_species_valid_for_MS_feature(current_MSID, EID, LID, current_SOLVAVO_year)
@@ -135,6 +146,15 @@ Partial Public Class frmLandManager
                 If is_number_of_CC_species_correct_feature(current_MSID, EID, LID, current_SOLVAVO_year) = False Then
                     msg = msg & "<li>The number of cover or catch crop species selected does not meet the number required for this SOLVAVO element for " & get_MS_name(current_MSID, 1) & "</li>"
                 End If
+            End If
+        End If
+
+        If EID = 19 Then
+            t = get_parameter_valueID(LID, 58)
+            If IsNothing(t) Then
+                msg = msg & "<li>No species have been selected for Nitrogen fixing species</li>"
+            ElseIf is_Nfix_species_valid(t, EID, current_MSID, current_SOLVAVO_year) = False Then
+                msg = msg & "<li>The Nitrogen fixing species selected is not valid for this SOLVAVO element for " & get_MS_name(current_MSID, 1) & "</li>"
             End If
         End If
 

@@ -119,7 +119,8 @@ Namespace StandIns
                               sb.Append(t)
                           End Sub
 
-            For Each m As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(html, "<!--.*?-->|<(/?)([A-Za-z][A-Za-z0-9]*)([^>]*)>|[^<]+|<", System.Text.RegularExpressions.RegexOptions.Singleline)
+            ' A quoted attribute value may hold ">" (alt texts of the impact hierarchy do).
+            For Each m As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(html, "<!--.*?-->|<(/?)([A-Za-z][A-Za-z0-9]*)((?:[^>""']|""[^""]*""|'[^']*'|[""'])*)>|[^<]+|<", System.Text.RegularExpressions.RegexOptions.Singleline)
                 If Not m.Groups(2).Success Then
                     If skip = 0 AndAlso Not m.Value.StartsWith("<!--") Then addText(System.Text.RegularExpressions.Regex.Replace(Net.WebUtility.HtmlDecode(m.Value), "\s+", " "))
                     Continue For

@@ -627,6 +627,7 @@ CREATE TABLE [Parameters-Maps] (
   [MapID] INTEGER,
   [Convert to class] BOOLEAN
 );
+INSERT INTO [Parameters-Maps] ([PID], [MapID], [Convert to class]) VALUES (1, 1, 0);
 
 CREATE TABLE [Reports] (
   [RID] INTEGER,
