@@ -817,6 +817,7 @@ CREATE TABLE [TeltaFen Impacts] (
 );
 INSERT INTO [TeltaFen Impacts] ([IID], [Impact name], [ImpType], [Unit], [Order]) VALUES (5, 'Example TeltaFen service', 1, 'score', 1);
 INSERT INTO [TeltaFen Impacts] ([IID], [Impact name], [ImpType], [Unit], [Order]) VALUES (7, 'Habitat diversity', 2, 'Shannon index', 1);
+INSERT INTO [TeltaFen Impacts] ([IID], [Impact name], [ImpType], [Unit], [Order]) VALUES (1, 'Example topsoil erosion', 1, 'kg', 2);
 
 CREATE TABLE [TeltaFen Equations] (
   [IID] INTEGER,
@@ -824,6 +825,7 @@ CREATE TABLE [TeltaFen Equations] (
   [Notes] LONGTEXT COLLATE NOCASE
 );
 INSERT INTO [TeltaFen Equations] ([IID], [Equation], [Notes]) VALUES (5, 'F1 + F2', 'Example equation.');
+INSERT INTO [TeltaFen Equations] ([IID], [Equation], [Notes]) VALUES (1, 'F2 - SEBase', 'Example equation: the score less the soil erosion baseline (0 for the actual value).');
 
 CREATE TABLE [TeltaFen Equation Factors] (
   [FactorID] INTEGER PRIMARY KEY AUTOINCREMENT,
@@ -833,6 +835,7 @@ CREATE TABLE [TeltaFen Equation Factors] (
 );
 INSERT INTO [TeltaFen Equation Factors] ([FactorID], [Factor name], [Best case direction], [Best or worst only]) VALUES (1, 'Example lookup factor', 1, 0);
 INSERT INTO [TeltaFen Equation Factors] ([FactorID], [Factor name], [Best case direction], [Best or worst only]) VALUES (2, 'Example score factor', 1, 0);
+INSERT INTO [TeltaFen Equation Factors] ([FactorID], [Factor name], [Best case direction], [Best or worst only]) VALUES (4, 'Example topsoil erosion baseline', 1, 0);
 
 CREATE TABLE [TeltaFen Calc Factors] (
   [IID] INTEGER,
@@ -844,6 +847,7 @@ CREATE TABLE [TeltaFen Calc Factors] (
 );
 INSERT INTO [TeltaFen Calc Factors] ([IID], [Factor type], [Factor name], [System ID], [Factor handle], [Source]) VALUES (5, 1, 'Example lookup factor', 1, 'F1', 2);
 INSERT INTO [TeltaFen Calc Factors] ([IID], [Factor type], [Factor name], [System ID], [Factor handle], [Source]) VALUES (5, 1, 'Example score factor', 2, 'F2', 1);
+INSERT INTO [TeltaFen Calc Factors] ([IID], [Factor type], [Factor name], [System ID], [Factor handle], [Source]) VALUES (1, 1, 'Example score factor', 2, 'F2', 1);
 
 CREATE TABLE [TeltaFen Feature-Impact] (
   [FID] INTEGER,
@@ -851,6 +855,7 @@ CREATE TABLE [TeltaFen Feature-Impact] (
 );
 INSERT INTO [TeltaFen Feature-Impact] ([FID], [IID]) VALUES (1, 5);
 INSERT INTO [TeltaFen Feature-Impact] ([FID], [IID]) VALUES (3, 5);
+INSERT INTO [TeltaFen Feature-Impact] ([FID], [IID]) VALUES (1, 1);
 
 CREATE TABLE [TeltaFen Feature-Impact-Factor] (
   [FID] INTEGER,
@@ -861,6 +866,8 @@ INSERT INTO [TeltaFen Feature-Impact-Factor] ([FID], [IID], [Factor ID]) VALUES 
 INSERT INTO [TeltaFen Feature-Impact-Factor] ([FID], [IID], [Factor ID]) VALUES (1, 5, 2);
 INSERT INTO [TeltaFen Feature-Impact-Factor] ([FID], [IID], [Factor ID]) VALUES (3, 5, 1);
 INSERT INTO [TeltaFen Feature-Impact-Factor] ([FID], [IID], [Factor ID]) VALUES (3, 5, 2);
+INSERT INTO [TeltaFen Feature-Impact-Factor] ([FID], [IID], [Factor ID]) VALUES (1, 1, 2);
+INSERT INTO [TeltaFen Feature-Impact-Factor] ([FID], [IID], [Factor ID]) VALUES (1, 1, 4);
 
 CREATE TABLE [TeltaFen Feature-Impact-Factor-Parameter-Weights] (
   [FID] INTEGER,
@@ -871,6 +878,7 @@ CREATE TABLE [TeltaFen Feature-Impact-Factor-Parameter-Weights] (
 );
 INSERT INTO [TeltaFen Feature-Impact-Factor-Parameter-Weights] ([FID], [IID], [Factor ID], [PID], [Weight]) VALUES (1, 5, 2, 5, 1.0);
 INSERT INTO [TeltaFen Feature-Impact-Factor-Parameter-Weights] ([FID], [IID], [Factor ID], [PID], [Weight]) VALUES (3, 5, 2, 5, 1.0);
+INSERT INTO [TeltaFen Feature-Impact-Factor-Parameter-Weights] ([FID], [IID], [Factor ID], [PID], [Weight]) VALUES (1, 1, 2, 5, 1.0);
 
 CREATE TABLE [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] (
   [FID] INTEGER,
@@ -886,6 +894,9 @@ INSERT INTO [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] ([FID], [IID
 INSERT INTO [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] ([FID], [IID], [Factor ID], [PID], [CID], [Score]) VALUES (1, 5, 2, 5, 5, 2.0);
 INSERT INTO [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] ([FID], [IID], [Factor ID], [PID], [CID], [Score]) VALUES (3, 5, 2, 5, 4, 1.5);
 INSERT INTO [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] ([FID], [IID], [Factor ID], [PID], [CID], [Score]) VALUES (3, 5, 2, 5, 5, 3.0);
+INSERT INTO [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] ([FID], [IID], [Factor ID], [PID], [CID], [Score]) VALUES (1, 1, 2, 5, 4, 1.0);
+INSERT INTO [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] ([FID], [IID], [Factor ID], [PID], [CID], [Score]) VALUES (1, 1, 2, 5, 5, 2.0);
+INSERT INTO [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] ([FID], [IID], [Factor ID], [PID], [CID], [Score]) VALUES (1, 1, 4, 5, 5, 0.5);
 
 CREATE TABLE [TeltaFen Feature-Lookup-Factor-Parameters] (
   [FID] INTEGER,
