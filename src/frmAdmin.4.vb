@@ -241,6 +241,8 @@ Partial Public Class frmAdmin
         Dim P As New Process
 
         Dim PI As New ProcessStartInfo(filename)
+        ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then PI = New ProcessStartInfo("xdg-open", """" & PI.FileName.Replace("\", "/") & """")
 
         ' Shell execute opens the new workbook in whatever program is registered for .xlsx files.
         PI.UseShellExecute = True

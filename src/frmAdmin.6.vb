@@ -224,6 +224,8 @@ restartcheck:
 
         Dim p As New Process()
         Dim psi As New ProcessStartInfo(path)
+        ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then psi = New ProcessStartInfo("xdg-open", """" & psi.FileName.Replace("\", "/") & """")
         ' Shell execute opens the .htm file in the default program for that file type.
         psi.UseShellExecute = True
         psi.WindowStyle = ProcessWindowStyle.Normal

@@ -300,6 +300,8 @@ Item_end:
         ' lets the shell open the .htm with its associated program.
         App = New Process
         AppStart = New ProcessStartInfo(doc_dir)
+        ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then AppStart = New ProcessStartInfo("xdg-open", """" & AppStart.FileName.Replace("\", "/") & """")
         AppStart.UseShellExecute = True
         AppStart.WindowStyle = ProcessWindowStyle.Normal
         App.StartInfo = AppStart

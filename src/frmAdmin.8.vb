@@ -231,6 +231,8 @@ Partial Public Class frmAdmin
 
         Dim myProcess As New Process()
         Dim psi As New ProcessStartInfo(myDOC)
+        ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then psi = New ProcessStartInfo("xdg-open", """" & psi.FileName.Replace("\", "/") & """")
         ' Shell execution opens the .htm file with its associated program.
         psi.UseShellExecute = True
         psi.WindowStyle = ProcessWindowStyle.Normal

@@ -276,6 +276,8 @@ Partial Public Class frmAssess
         Cursor.Current = Windows.Forms.Cursors.Default
         Dim proc As New Process()
         Dim si As New ProcessStartInfo(strFileName)
+        ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then si = New ProcessStartInfo("xdg-open", """" & si.FileName.Replace("\", "/") & """")
         si.UseShellExecute = True
         si.WindowStyle = ProcessWindowStyle.Normal
         proc.StartInfo = si
@@ -526,6 +528,8 @@ Partial Public Class frmAssess
             definition_html(CInt(IO.Path.GetFileNameWithoutExtension(direct)))
             Dim defwindow As New Process
             Dim startInfo As New ProcessStartInfo(LAD_path & "\definition.htm")
+            ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then startInfo = New ProcessStartInfo("xdg-open", """" & startInfo.FileName.Replace("\", "/") & """")
             startInfo.UseShellExecute = True
             startInfo.WindowStyle = ProcessWindowStyle.Normal
             defwindow.StartInfo = startInfo

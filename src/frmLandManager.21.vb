@@ -20,6 +20,8 @@ Partial Public Class frmLandManager
          ' hands the URL to the system's default browser. The "http" test also matches "https".
          Dim p As New System.Diagnostics.Process
          Dim si As New System.Diagnostics.ProcessStartInfo(webPath)
+         ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
+         If Type.GetType("Mono.Runtime") IsNot Nothing Then si = New ProcessStartInfo("xdg-open", """" & si.FileName.Replace("\", "/") & """")
          si.UseShellExecute = True
          si.WindowStyle = ProcessWindowStyle.Normal
          p.StartInfo = si
@@ -294,6 +296,8 @@ ResetCursor:
                ' Opens the local definition page with the shell's default handler, not inside the
                ' report view.
                Dim si As New System.Diagnostics.ProcessStartInfo(LAD_definition_path)
+               ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
+               If Type.GetType("Mono.Runtime") IsNot Nothing Then si = New ProcessStartInfo("xdg-open", """" & si.FileName.Replace("\", "/") & """")
                si.UseShellExecute = True
                si.WindowStyle = ProcessWindowStyle.Normal
                p.StartInfo = si

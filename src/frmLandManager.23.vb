@@ -23,6 +23,8 @@ Partial Public Class frmLandManager
             Cursor.Current = System.Windows.Forms.Cursors.Default
             Dim keywindow As New System.Diagnostics.Process
             Dim startInfo As New System.Diagnostics.ProcessStartInfo(keyfile)
+            ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then startInfo = New ProcessStartInfo("xdg-open", """" & startInfo.FileName.Replace("\", "/") & """")
             ' With shell execute on, the page opens in whatever program Windows uses for .htm
             ' files, outside this form.
             startInfo.UseShellExecute = True
@@ -42,6 +44,8 @@ Partial Public Class frmLandManager
 
             Dim defwindow As New System.Diagnostics.Process
             Dim startInfo As New System.Diagnostics.ProcessStartInfo(deffile)
+            ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then startInfo = New ProcessStartInfo("xdg-open", """" & startInfo.FileName.Replace("\", "/") & """")
             startInfo.UseShellExecute = True
             startInfo.WindowStyle = ProcessWindowStyle.Normal
             defwindow.StartInfo = startInfo

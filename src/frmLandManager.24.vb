@@ -143,6 +143,8 @@ Partial Public Class frmLandManager
         Cursor.Current = Windows.Forms.Cursors.Default
         Dim proc As New Process()
         Dim si As New ProcessStartInfo(strFileName)
+        ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then si = New ProcessStartInfo("xdg-open", """" & si.FileName.Replace("\", "/") & """")
         ' Shell execution opens the help page in the default handler for .htm files.
         si.UseShellExecute = True
 

@@ -157,6 +157,8 @@ Public Class frmMain
     Private Sub start_shell(ByVal fn As String)
         Dim proc As New Process()
         Dim si As New ProcessStartInfo(fn)
+        ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then si = New ProcessStartInfo("xdg-open", """" & si.FileName.Replace("\", "/") & """")
         si.UseShellExecute = True
         si.WindowStyle = ProcessWindowStyle.Normal
         proc.StartInfo = si

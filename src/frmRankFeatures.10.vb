@@ -188,6 +188,8 @@ Partial Public Class frmRankFeatures
         'display the excel file
         p = New Process()
         Dim psi As New ProcessStartInfo(temp_file)
+        ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then psi = New ProcessStartInfo("xdg-open", """" & psi.FileName.Replace("\", "/") & """")
         ' Shell execution opens the workbook in whatever application is associated with .xlsx.
         psi.UseShellExecute = True
         psi.WindowStyle = ProcessWindowStyle.Normal

@@ -334,6 +334,8 @@ skipem:
 
         Dim oProcess As New Process()
         Dim oStartInfo As New ProcessStartInfo(filename)
+        ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then oStartInfo = New ProcessStartInfo("xdg-open", """" & oStartInfo.FileName.Replace("\", "/") & """")
         ' Shell execute opens the workbook in whatever program is associated with .xlsx files.
         oStartInfo.UseShellExecute = True
         oStartInfo.WindowStyle = ProcessWindowStyle.Normal

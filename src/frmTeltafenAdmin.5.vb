@@ -211,6 +211,8 @@ next_link:
             Cursor.Current = Cursors.Default
             Dim procx As New Process()
             Dim p_sinfox As New ProcessStartInfo(filename)
+            ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then p_sinfox = New ProcessStartInfo("xdg-open", """" & p_sinfox.FileName.Replace("\", "/") & """")
             p_sinfox.UseShellExecute = True
             p_sinfox.WindowStyle = ProcessWindowStyle.Normal
             procx.StartInfo = p_sinfox
