@@ -97,6 +97,8 @@ Partial Module Module4
     End Function
 
     Function get_MSID_from_name(ByVal MS_name) As Object
+        ' The reverse of get_MS_name, which names ID 0 (the EU as a whole, no row) "European Union".
+        If MS_name = "European Union" Then Return 0
 
         Dim sSQL As String
         Dim oDB As DAO.Database

@@ -371,6 +371,8 @@ Partial Public Class frmLandManager
             e.Cancel = True
             Exit Sub
         End If
+        ' The cell is a choice list already, as when the edit is begun again on it for Mono below.
+        If TypeOf DGV_Options.CurrentCell Is DataGridViewComboBoxCell Then Exit Sub
 
 
 
@@ -432,6 +434,14 @@ Partial Public Class frmLandManager
         ' the free-text ones show a drop-down.
         DGVOB_cbc.DisplayStyle = DataGridViewComboBoxDisplayStyle.Nothing
         DGV_Options.Item(Column, row) = DGVOB_cbc
+        ' Mono's cell collection inserts the new cell in front of the old one instead of replacing it, and Mono's
+        ' BeginEdit goes on with the old cell: drop the old cell, make the new one current and begin the edit on it.
+        If DGV_Options.Rows(row).Cells.Count > DGV_Options.Columns.Count Then
+            DGV_Options.Rows(row).Cells.RemoveAt(Column + 1)
+            DGV_Options.CurrentCell = DGVOB_cbc
+            e.Cancel = True
+            BeginInvoke(New MethodInvoker(Sub() DGV_Options.BeginEdit(True)))
+        End If
 
         Dim cell_cbc As DataGridViewComboBoxCell
         cell_cbc = DGV_Options.Rows(row).Cells.Item(Column)

@@ -87,7 +87,9 @@ Partial Public Class frmLandManager
         For Each f As FileInfo In finfo
 
             'add file to listbox
-            InListBox.Items.Add(f)
+            ' The name only: Mono's FileInfo.ToString gives the full path where .NET gives the name
+            ' that GetFiles listed, and the batch loops join in_Folder to it.
+            InListBox.Items.Add(f.Name)
 
         Next f
         ToolStripStatusLabel4.Text = "Number of files: " & InListBox.Items.Count

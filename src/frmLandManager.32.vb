@@ -300,6 +300,7 @@ Partial Public Class frmLandManager
     Public Sub show_batch_processing_hub()
         Dim idx = DirectCast(ToolStripComboBox5.SelectedItem, ItemData).s
         setup_BP_DGV_Options(idx)
+        fmdb_before_batch = current_fmdb
         ' The hub replaces the menu and fills the whole form.
         MenuStrip.Visible = False
 

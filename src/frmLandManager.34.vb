@@ -200,13 +200,21 @@ Partial Public Class frmLandManager
         e.ReturnValue = False
     End Sub
 
+    ''' <summary>The farm file open when the hub was shown ("" for none); the batch opens others.</summary>
+    Private fmdb_before_batch As String
+
     ''' <summary>
-    ''' Reverse of show_batch_processing_hub: hides the hub and brings back the menu.
+    ''' Reverse of show_batch_processing_hub: hides the hub, brings back the menu and, where a batch
+    ''' has opened other files, the file that was open before with its settings.
     ''' </summary>
     Public Sub close_batch_processing_hub()
         Panel2.Visible = False
         Panel2.Dock = DockStyle.None
         MenuStrip.Visible = True
+        If current_fmdb <> fmdb_before_batch Then
+            current_fmdb = fmdb_before_batch
+            If current_fmdb <> "" Then open_file(current_fmdb)
+        End If
     End Sub
 
     ''' <summary>

@@ -6,30 +6,43 @@ Public Class ExcelTests
         UseShippedData()
     End Sub
 
-    Private Shared Sub Click(form As Object, handler As String)
-        form.GetType().GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form, {Nothing, EventArgs.Empty})
-    End Sub
-
-    <Fact>
-    Public Sub The_land_managers_data_export_is_sorted_and_reads_back_through_its_import()
-        current_fmdb = NewFarmFile()
-        add_new_group()
-        Dim gid = get_group_ID_from_name("New Group 1")
-        add_new_land_withname(gid, "Zeta strip", 1, 1)
-        add_new_land_withname(gid, "Alpha strip", 1, 1)
-        ' the feature rows named as the land manager's grid saves them
-        Dim db = New DAO.DBEngine().OpenDatabase(current_fmdb)
-        Dim rs = db.OpenRecordset("SELECT * from [Data] where [Parameter ID] = -3")
+    ''' <summary>A farm file's [Data] rows, by land name, less the computed ones (-100, -101, -200, -201).</summary>
+    Private Shared Function DataRows(fmdb As String) As List(Of String)
+        current_fmdb = fmdb
+        Dim rows As New List(Of String)
+        Dim db = New DAO.DBEngine().OpenDatabase(fmdb)
+        Dim rs = db.OpenRecordset("SELECT * from [Data] where [Parameter ID] > -100")
         Do While Not rs.EOF
-            rs.Edit()
-            rs.Fields("Parameter name").Value = "Feature"
-            rs.Update()
+            rows.Add(String.Join("|", get_land_name(rs.Fields("Land ID").Value), rs.Fields("Parameter ID").Value, rs.Fields("Parameter name").Value, rs.Fields("Value ID").Value, rs.Fields("Value").Value))
             rs.MoveNext()
         Loop
         db.Close()
-        Dim xlsx = Path.ChangeExtension(current_fmdb, ".xlsx")
-        Using lfm As New frmLandManager, answers As New Answers(xlsx.Replace("\", "/"), "No", "OK")
-            Click(lfm, "ExportDataToExcelToolStripMenuItem_Click")
+        rows.Sort()
+        Return rows
+    End Function
+
+    ''' <summary>A workbook in the layout the export and the template write, as a user fills one in.</summary>
+    Private Shared Sub SaveWorkbook(file As String, ParamArray rows As Object()())
+        Using wb As New XLWorkbook()
+            wb.AddWorksheet("Sheet1").Cell(1, 1).InsertData({New Object() {"Feature name", "Parameter name", "Data"}}.Concat(rows))
+            wb.SaveAs(file)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub The_land_managers_data_export_is_sorted_and_its_import_gives_a_new_farm_file_the_same_rows()
+        current_MSID = 1 : farm_area = 40 : arable_area = 30
+        current_fmdb = NewFarmFile()
+        ' two lands, from a filled-in template
+        Dim filled = Path.ChangeExtension(current_fmdb, ".xlsx"), xlsx = Path.Combine(Path.GetDirectoryName(filled), "export.xlsx")
+        SaveWorkbook(filled, {"Zeta strip", "Feature", "Example buffer strip"}, {"Zeta strip", "Soil texture", "Fine"}, {"Alpha strip", "Feature", "Example wildflower patch"}, {"Alpha strip", "Length (m)", 120})
+        Using lfm As New frmLandManager
+            lfm.excel_import(filled, 1, "")
+        End Using
+        Dim exported = DataRows(current_fmdb)
+        Using lfm As New frmLandManager, answers As New Answers("No", xlsx.Replace("\", "/"), "Yes", "OK")
+            lfm.Show()
+            lfm.ExportDataToExcelToolStripMenuItem.PerformClick()
             answers.AllAnswered()
         End Using
         Using wb As New XLWorkbook(xlsx)
@@ -37,18 +50,63 @@ Public Class ExcelTests
             Dim names = ws.RangeUsed().Rows().Skip(1).Select(Function(r) r.Cell(1).GetString()).ToList()
             Assert.Equal("Feature name", ws.Cell(1, 1).GetString())
             Assert.Equal(names.OrderBy(Function(n) n).ToList(), names)
-            Assert.Equal("Alpha strip", names.First)
+            Assert.Equal("0 Farm Data", names.First)
             Assert.Equal("Zeta strip", names.Last)
         End Using
 
-        ' the exported workbook read back by the land manager's own import (as batch processing runs it), into another farm file
+        ' the exported workbook imported from the window into another farm file, which it then reopens
+        current_MSID = 0 : farm_area = 0 : arable_area = 0
         current_fmdb = NewFarmFile("imported")
-        Using lfm As New frmLandManager
-            lfm.excel_import(xlsx, 1, "")
+        Using lfm As New frmLandManager, answers As New Answers("No", "OK", xlsx.Replace("\", "/"), "Yes", "OK", "No")
+            lfm.Show()
+            lfm.ImportDataFromExcelToolStripMenuItem.PerformClick()
+            answers.AllAnswered()
+            Assert.Equal({"Alpha strip", "Zeta strip"}, lfm.TreeView.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).OrderBy(Function(n) n))
         End Using
-        For Each land In {"Alpha strip", "Zeta strip"}
-            Dim lid = get_land_ID_from_name(land)
-            Assert.Equal(1, CInt(get_land_feature_ID(lid)))
+        Assert.Equal("1 40 30", String.Join(" ", get_current_MSID(), get_farm_area(), get_arable_area()))
+        Assert.Equal(exported, DataRows(current_fmdb))
+    End Sub
+
+    <Fact>
+    Public Sub A_workbook_with_an_unknown_feature_name_stops_the_import_with_the_DAO_error_and_adds_nothing()
+        current_fmdb = NewFarmFile()
+        Dim xlsx = Path.ChangeExtension(current_fmdb, ".xlsx")
+        SaveWorkbook(xlsx, {"Hedge", "Feature", "No such feature"})
+        Using lfm As New frmLandManager, answers As New Answers("No", "OK", xlsx.Replace("\", "/"))
+            lfm.Show()
+            ' get_feature_ID_from_name reads the field of an empty recordset
+            Dim e = Assert.Throws(Of InvalidOperationException)(Sub() lfm.ImportDataFromExcelToolStripMenuItem.PerformClick())
+            Assert.Equal("No current record.", e.Message)
+            answers.AllAnswered()
+        End Using
+        Assert.Equal(0, CInt(get_number_of_features()))
+    End Sub
+
+    <Fact>
+    Public Sub Batch_option_I_makes_a_farm_file_with_its_lands_from_each_workbook_of_the_input_folder()
+        current_fmdb = NewFarmFile()
+        Dim folder = Path.Combine(Path.GetDirectoryName(current_fmdb), "in")
+        Directory.CreateDirectory(folder)
+        For Each farm In {"North", "South"}
+            SaveWorkbook(Path.Combine(folder, farm & ".xlsx"), {farm & " hedge", "Feature", "Example buffer strip"}, {farm & " hedge", "Length (m)", 100})
+        Next
+        Dim product = "SOLVAVO Calculator", stored = GetSetting(product, "Settings", "batch_option", "0")
+        ' areas not set: not now; the batch's end; the same question for the file open before, which Close reopens
+        Using lfm As New frmLandManager, answers As New Answers("No", "OK", "No")
+            lfm.Show()
+            lfm.ToolStripButton16.PerformClick()
+            lfm.ToolStripComboBox5.SelectedIndex = 0 ' Stage I only
+            in_Folder = folder ' as the input folder's Browse sets it
+            lfm.ToolStripButton13.PerformClick()
+            lfm.ToolStripButton12.PerformClick()
+            answers.AllAnswered()
+            Assert.False(lfm.Panel2.Visible)
+            Assert.Equal(Path.Combine(Path.GetDirectoryName(folder), "farm.solvavo"), lfm.ToolStripStatusLabel1.Text)
+        End Using
+        SaveSetting(product, "Settings", "batch_option", stored)
+        For Each farm In {"North", "South"}
+            current_fmdb = Path.Combine(folder, farm & ".solvavo")
+            Assert.Equal(1, CInt(get_land_feature_ID(get_land_ID_from_name(farm & " hedge"))))
         Next
     End Sub
 
@@ -57,7 +115,7 @@ Public Class ExcelTests
         current_fmdb = NewFarmFile()
         Dim xlsx = Path.ChangeExtension(current_fmdb, ".xlsx")
         Using lfm As New frmLandManager, answers As New Answers(xlsx.Replace("\", "/"), "OK")
-            lfm.export_excel_proforma()
+            lfm.CreateExcelInputFileToolStripMenuItem.PerformClick()
             answers.AllAnswered()
         End Using
         Using wb As New XLWorkbook(xlsx)

@@ -13,6 +13,7 @@ Module TestSupport
         nuts3db = TestDir & "\dbases\NUTS3_data.mdb"
         LAD_path = TestDir
         current_userfile_version = 8
+        farm_area = 0 : arable_area = 0 ' as at start-up, before a file is opened
         default_SOLVAVO_year = 2015
         latest_SOLVAVO_year = get_latest_SOLVAVO_year()
         current_SOLVAVO_year = latest_SOLVAVO_year
