@@ -435,9 +435,12 @@ Partial Public Class frmLandManager
         DGVOB_cbc.DisplayStyle = DataGridViewComboBoxDisplayStyle.Nothing
         DGV_Options.Item(Column, row) = DGVOB_cbc
         ' Mono's cell collection inserts the new cell in front of the old one instead of replacing it, and Mono's
-        ' BeginEdit goes on with the old cell: drop the old cell, make the new one current and begin the edit on it.
+        ' BeginEdit goes on with the old cell: the old cell goes to the end of the row, where no column shows it
+        ' (the grid still points at it as the cell under the mouse), and the edit is begun again on the new one.
         If DGV_Options.Rows(row).Cells.Count > DGV_Options.Columns.Count Then
+            Dim old_cell = DGV_Options.Rows(row).Cells(Column + 1)
             DGV_Options.Rows(row).Cells.RemoveAt(Column + 1)
+            DGV_Options.Rows(row).Cells.Add(old_cell)
             DGV_Options.CurrentCell = DGVOB_cbc
             e.Cancel = True
             BeginInvoke(New MethodInvoker(Sub() DGV_Options.BeginEdit(True)))
