@@ -777,6 +777,8 @@ Partial Class frmAdmin
         'ToolStrip13
         '
         Me.ToolStrip13.Dock = System.Windows.Forms.DockStyle.None
+        ' Mono's side ToolStripPanels leave their toolstrips laid out across, where .NET stacks them.
+        Me.ToolStrip13.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.VerticalStackWithOverflow
         Me.ToolStrip13.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripButton29, Me.ToolStripSeparator12, Me.ToolStripButton30, Me.ToolStripButton31})
         Me.ToolStrip13.Location = New System.Drawing.Point(0, 3)
         Me.ToolStrip13.Name = "ToolStrip13"
@@ -820,6 +822,8 @@ Partial Class frmAdmin
         Me.Button28.Location = New System.Drawing.Point(351, 508)
         Me.Button28.Name = "Button28"
         Me.Button28.Size = New System.Drawing.Size(107, 21)
+        ' Mono draws no caption on a button too low (or narrow) for a line of its wider substitute font: sized to its caption.
+        Me.Button28.AutoSize = True
         Me.Button28.TabIndex = 58
         Me.Button28.Text = "CC Species Groups"
         Me.Button28.UseVisualStyleBackColor = True
@@ -1349,6 +1353,8 @@ Partial Class frmAdmin
         'ToolStrip11
         '
         Me.ToolStrip11.Dock = System.Windows.Forms.DockStyle.None
+        ' Mono's side ToolStripPanels leave their toolstrips laid out across, where .NET stacks them.
+        Me.ToolStrip11.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.VerticalStackWithOverflow
         Me.ToolStrip11.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripButton26, Me.ToolStripButton27, Me.ToolStripButton28, Me.ToolStripTextBox3})
         Me.ToolStrip11.Location = New System.Drawing.Point(0, 44)
         Me.ToolStrip11.Name = "ToolStrip11"
@@ -2672,6 +2678,8 @@ Partial Class frmAdmin
         Me.Button22.Location = New System.Drawing.Point(472, 214)
         Me.Button22.Name = "Button22"
         Me.Button22.Size = New System.Drawing.Size(51, 20)
+        ' Mono draws no caption on a button too low (or narrow) for a line of its wider substitute font: sized to its caption.
+        Me.Button22.AutoSize = True
         Me.Button22.TabIndex = 21
         Me.Button22.Text = "Today"
         Me.Button22.UseVisualStyleBackColor = True
@@ -2716,6 +2724,8 @@ Partial Class frmAdmin
         Me.Button19.Location = New System.Drawing.Point(472, 188)
         Me.Button19.Name = "Button19"
         Me.Button19.Size = New System.Drawing.Size(51, 20)
+        ' Mono draws no caption on a button too low (or narrow) for a line of its wider substitute font: sized to its caption.
+        Me.Button19.AutoSize = True
         Me.Button19.TabIndex = 16
         Me.Button19.Text = "Today"
         Me.Button19.UseVisualStyleBackColor = True
@@ -2726,6 +2736,8 @@ Partial Class frmAdmin
         Me.Button16.Location = New System.Drawing.Point(472, 161)
         Me.Button16.Name = "Button16"
         Me.Button16.Size = New System.Drawing.Size(51, 20)
+        ' Mono draws no caption on a button too low (or narrow) for a line of its wider substitute font: sized to its caption.
+        Me.Button16.AutoSize = True
         Me.Button16.TabIndex = 15
         Me.Button16.Text = "Today"
         Me.Button16.UseVisualStyleBackColor = True

@@ -174,7 +174,13 @@ INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Exte
 INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (7, 58, 'Example vetch', 'Vicia exemplum', 'vetch');
 INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (8, 108, 'Example watercourse', NULL, NULL);
 INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (9, 108, 'Example field edge', NULL, NULL);
+INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (590, 59, 'Example mustard', 'Sinapis exemplum', 'mustard');
+INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (591, 59, 'Example phacelia', 'Phacelia exemplum', 'phacelia');
 INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (700, 138, 'Arable land', NULL, NULL);
+INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (1060, 106, 'Example brassicas', NULL, NULL);
+INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (1061, 106, 'Example other species', NULL, NULL);
+INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (1070, 107, 'Example brassicas', NULL, NULL);
+INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (1071, 107, 'Example other species', NULL, NULL);
 
 CREATE TABLE [Feature-Parameters] (
   [FID] INTEGER,
