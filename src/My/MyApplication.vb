@@ -10,6 +10,9 @@ Namespace My
         ''' </summary>
         Private Sub MyApplication_Startup(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.StartupEventArgs) Handles Me.Startup
 
+            ' Mono's Windows Forms ends the message loop (the windows vanish) on an exception in an event
+            ' handler, where .NET shows its ThreadExceptionDialog to continue or quit: show that dialog.
+            AddHandler System.Windows.Forms.Application.ThreadException, Sub(s, ev) If New ThreadExceptionDialog(ev.Exception).ShowDialog() = DialogResult.Abort Then System.Windows.Forms.Application.Exit()
             HQ_flag = 0
             HQ_install = 0
             TeltaFen_Mode = CInt(GetSetting(System.Windows.Forms.Application.ProductName, "Settings", "TeltaFen_Mode", 0)) 'Default that TeltaFen is off
