@@ -838,6 +838,25 @@ end_of_sub:
     ''' Reads into the globals what store_file_settings writes, and the file's rules year (a missing
     ''' or zero year falls back to default_SOLVAVO_year) with its SOLVAVO data version.
     ''' </summary>
+    ''' <summary>
+    ''' Gives a farm file just made by CreateNewMDB the user's default settings and the latest rules
+    ''' year, as the batch processing's new files get them (the main window's and the land manager's New).
+    ''' </summary>
+    Sub new_file_defaults(ByVal f As String)
+        current_MSID = default_MSID
+        arable_area = 0
+        TeltaFen_arable_area = 0
+        farm_area = 0
+        FullSOLVAVOList = default_FullSOLVAVOList
+        WorstBestCase = default_WorstBestCase
+        BasicAdvanced = default_BasicAdvanced
+        TeltaFen_SE_Baseline = default_TeltaFen_SE_Baseline
+        current_SOLVAVO_year = latest_SOLVAVO_year
+        efadb_version = get_database_version("SOLVAVO data", current_SOLVAVO_year)
+        store_file_settings(f)
+        set_SOLVAVO_data_version_for_assessments(f)
+    End Sub
+
     Sub load_file_settings(sFile)
         Call harmonise_decimal_sym()
         current_MSID = get_current_MSID()

@@ -191,18 +191,7 @@ Public Class frmMain
     ''' </summary>
     Public Sub new_file(ByVal f As String)
         current_fmdb = f
-        current_MSID = default_MSID
-        arable_area = 0
-        TeltaFen_arable_area = 0
-        farm_area = 0
-        FullSOLVAVOList = default_FullSOLVAVOList
-        WorstBestCase = default_WorstBestCase
-        BasicAdvanced = default_BasicAdvanced
-        TeltaFen_SE_Baseline = default_TeltaFen_SE_Baseline
-        current_SOLVAVO_year = latest_SOLVAVO_year
-        efadb_version = get_database_version("SOLVAVO data", current_SOLVAVO_year)
-        store_file_settings(f)
-        set_SOLVAVO_data_version_for_assessments(f)
+        new_file_defaults(f)
         open_file(f)
     End Sub
 
