@@ -95,6 +95,9 @@ Public Class ExcelTests
         Using lfm As New frmLandManager, answers As New Answers("No", "OK", "No")
             lfm.Show()
             lfm.ToolStripButton16.PerformClick()
+            ' in a window narrower than the hub's strip, its last buttons (frmImpTemp) go to the strip's overflow menu
+            lfm.WindowState = FormWindowState.Normal : lfm.Width = 500
+            Assert.Equal(ToolStripItemPlacement.Overflow, lfm.ToolStripButton17.Placement)
             lfm.ToolStripComboBox5.SelectedIndex = 0 ' Stage I only
             in_Folder = folder ' as the input folder's Browse sets it
             lfm.ToolStripButton13.PerformClick()
