@@ -455,4 +455,216 @@ Partial Module Module4
         db.Close()
         db = Nothing
     End Function
+
+    ''' <summary>
+    ''' Rebuilds [TeltaFen Feature-Data Items] (the Data Items buttons of both admin panels).
+    ''' </summary>
+    Public Sub rebuild_TeltaFen_feature_data_items()
+
+        Dim odb As DAO.Database
+        Dim sql As String
+        Dim odbEngine As DAO.DBEngine 'Access database engine, used to initalize database
+        Dim oRS As DAO.Recordset
+        Dim oRS2 As DAO.Recordset
+        Dim oRS22 As DAO.Recordset
+        Dim oRS23 As DAO.Recordset
+        Dim i As Object
+
+        odbEngine = New DAO.DBEngine
+        odb = odbEngine.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
+
+        ' Rebuilds the whole feature-to-data-item link table. Every existing row is deleted first,
+        ' so rerunning this gives the same result rather than adding to it.
+        sql = "SELECT * from [TeltaFen Feature-Data Items]"
+        oRS = odb.OpenRecordset(sql)
+        If oRS.EOF = False Then
+            ' MoveLast makes RecordCount the full table size. The loop deletes exactly that many
+            ' rows, one per MoveNext.
+            oRS.MoveLast()
+            Dim maxcount As Object
+            maxcount = oRS.RecordCount
+            oRS.MoveFirst()
+
+            i = 0
+            Do
+                i = i + 1
+
+                oRS.Delete()
+
+
+                If i = maxcount Then
+                    Exit Do
+                End If
+
+                oRS.MoveNext()
+            Loop
+        End If
+
+
+        Dim FID As Object
+        FID = 0
+
+        i = 0
+        Do
+            i = i + 1
+
+            Select Case i
+                Case 1
+                    FID = 3
+                Case 2
+                    FID = 4
+                Case 3
+                    FID = 5
+                Case 4
+                    FID = 7
+                Case 5
+                    FID = 9
+                Case 6
+                    FID = 13
+                Case 7
+                    FID = 17
+                Case 8
+                    FID = 18
+                Case 9
+                    FID = 19
+                Case 10
+                    FID = 25
+                Case 11
+                    FID = 26
+
+            End Select
+
+
+            ' The same table recordset is reused after the deletes to add the eleven fixed feature
+            ' rows, each with DID -9.
+            oRS.AddNew()
+
+            oRS.Fields("FID").Value = FID
+            oRS.Fields("DID").Value = -9
+            oRS.Update()
+
+
+            If i = 11 Then
+                Exit Do
+            End If
+        Loop
+
+
+        Dim i2 As Object
+        Dim i3 As Object
+
+
+        sql = "SELECT * from [Data Items]"
+        oRS2 = odb.OpenRecordset(sql)
+        oRS2.MoveLast()
+        Dim maxcount2 As Object
+        maxcount2 = oRS2.RecordCount
+        oRS2.MoveFirst()
+
+        i = 0
+        Do
+            i = i + 1
+
+            Dim handle_temp As Object
+            handle_temp = oRS2.Fields("Data Handle").Value
+
+            Dim DID As Object
+            DID = oRS2.Fields("DID").Value
+            Dim sql2 As String
+
+            ' LIKE with * on both sides is a substring match, so a handle also matches any
+            ' equation where it appears inside a longer name. Doubling single quotes keeps a
+            ' handle that contains an apostrophe from ending the SQL string literal.
+            sql2 = "SELECT * from [TeltaFen Equations] where [Equation] like '*" & Replace(handle_temp & "", "'", "''") & "*'"
+            oRS22 = odb.OpenRecordset(sql2)
+            If oRS22.EOF = True Then
+                oRS22.Close()
+            Else
+                oRS22.MoveLast()
+                Dim maxcount22 As Object
+                maxcount22 = oRS22.RecordCount
+                oRS22.MoveFirst()
+
+                i2 = 0
+                Do
+                    i2 = i2 + 1
+
+                    Dim sql3 As String
+                    ' Each feature linked to a matching equation's impact gets a link to this data
+                    ' item.
+                    sql3 = "SELECT * from [TeltaFen Feature-Impact] where [IID] = " & oRS22.Fields("IID").Value
+                    oRS23 = odb.OpenRecordset(sql3)
+                    If oRS23.EOF = True Then
+                        oRS23.Close()
+                    Else
+                        oRS23.MoveLast()
+                        Dim maxcount23 As Object
+                        maxcount23 = oRS23.RecordCount
+                        oRS23.MoveFirst()
+
+                        i3 = 0
+                        Do
+                            i3 = i3 + 1
+
+                            Dim sql4 As String
+
+                            ' This lookup on the FID and DID pair is what stops duplicates. A link
+                            ' is added only when none exists, including the fixed rows added
+                            ' above.
+                            sql4 = "SELECT * from [TeltaFen Feature-Data Items] where [FID] = " & oRS23.Fields("FID").Value & " and [DID] = " & DID
+
+
+                            oRS = odb.OpenRecordset(sql4)
+
+                            If oRS.EOF = True Then
+                                'add 
+                                oRS.AddNew()
+                                oRS.Fields("FID").Value = oRS23.Fields("FID").Value
+                                oRS.Fields("DID").Value = DID
+                                oRS.Update()
+
+                            End If
+                            oRS.Close()
+
+
+                            If i3 = maxcount23 Then
+                                Exit Do
+                            End If
+
+                            oRS23.MoveNext()
+
+                        Loop
+                        oRS23.Close()
+
+                    End If
+
+                    If i2 = maxcount22 Then
+                        Exit Do
+                    End If
+
+                    oRS22.MoveNext()
+                Loop
+
+                oRS22.Close()
+
+            End If
+
+            If i = maxcount2 Then
+                Exit Do
+            End If
+
+            oRS2.MoveNext()
+        Loop
+
+        oRS2.Close()
+        oRS2 = Nothing
+
+        oRS22 = Nothing
+        oRS23 = Nothing
+        oRS = Nothing
+
+        odb.Close()
+        odb = Nothing
+
+    End Sub
 End Module

@@ -1203,58 +1203,8 @@ Partial Public Class frmAdmin
         db.Close()
     End Sub
 
-    ''' <summary>
-    ''' Rebuilds [TeltaFen Feature-Data Items], as the TeltaFen panel's Data Items button does: the
-    ''' fixed features with data item -9, then each feature of an impact whose equation names a data
-    ''' item's handle, once per feature and data item.
-    ''' </summary>
     Private Sub Button23_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button23.Click
-        Dim db As DAO.Database
-        Dim dbe As DAO.DBEngine
-        Dim qdf As DAO.QueryDef
-        Dim rs, rsItems, rsEquations, rsFeatures As DAO.Recordset
-        Dim FID As Object
-        dbe = New DAO.DBEngine
-        db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
-        rs = db.OpenRecordset("SELECT * from [TeltaFen Feature-Data Items]")
-        Do Until rs.EOF = True
-            rs.Delete()
-            rs.MoveNext()
-        Loop
-        For Each FID In New Integer() {3, 4, 5, 7, 9, 13, 17, 18, 19, 25, 26}
-            rs.AddNew()
-            rs.Fields("FID").Value = FID
-            rs.Fields("DID").Value = -9
-            rs.Update()
-        Next
-        rs.Close()
-        rsItems = db.OpenRecordset("SELECT * from [Data Items]")
-        Do Until rsItems.EOF = True
-            qdf = db.CreateQueryDef("", "PARAMETERS pHandle Text; SELECT * from [TeltaFen Equations] where [Equation] like '*' & pHandle & '*'")
-            qdf.Parameters("pHandle").Value = rsItems.Fields("Data Handle").Value & ""
-            rsEquations = qdf.OpenRecordset()
-            Do Until rsEquations.EOF = True
-                rsFeatures = db.OpenRecordset("SELECT * from [TeltaFen Feature-Impact] where [IID] = " & CLng(rsEquations.Fields("IID").Value))
-                Do Until rsFeatures.EOF = True
-                    rs = db.OpenRecordset("SELECT * from [TeltaFen Feature-Data Items] where [FID] = " & CLng(rsFeatures.Fields("FID").Value) & " and [DID] = " & CLng(rsItems.Fields("DID").Value))
-                    If rs.EOF Then
-                        rs.AddNew()
-                        rs.Fields("FID").Value = rsFeatures.Fields("FID").Value
-                        rs.Fields("DID").Value = rsItems.Fields("DID").Value
-                        rs.Update()
-                    End If
-                    rs.Close()
-                    rsFeatures.MoveNext()
-                Loop
-                rsFeatures.Close()
-                rsEquations.MoveNext()
-            Loop
-            rsEquations.Close()
-            qdf.Close()
-            rsItems.MoveNext()
-        Loop
-        rsItems.Close()
-        db.Close()
+        rebuild_TeltaFen_feature_data_items()
     End Sub
 
 End Class
