@@ -835,12 +835,8 @@ end_of_sub:
     End Sub
 
     ''' <summary>
-    ''' Reads into the globals what store_file_settings writes, and the file's rules year (a missing
-    ''' or zero year falls back to default_SOLVAVO_year) with its SOLVAVO data version.
-    ''' </summary>
-    ''' <summary>
     ''' Gives a farm file just made by CreateNewMDB the user's default settings and the latest rules
-    ''' year, as the batch processing's new files get them (the main window's and the land manager's New).
+    ''' year, as the batch processing's new files get them (New in the main, assessment and land manager windows).
     ''' </summary>
     Sub new_file_defaults(ByVal f As String)
         current_MSID = default_MSID
@@ -857,6 +853,10 @@ end_of_sub:
         set_SOLVAVO_data_version_for_assessments(f)
     End Sub
 
+    ''' <summary>
+    ''' Reads into the globals what store_file_settings writes, and the file's rules year (a missing
+    ''' or zero year falls back to default_SOLVAVO_year) with its SOLVAVO data version.
+    ''' </summary>
     Sub load_file_settings(sFile)
         Call harmonise_decimal_sym()
         current_MSID = get_current_MSID()

@@ -655,4 +655,17 @@ Module Module1
         Return ofile
     End Function
 
+    ''' <summary>
+    ''' Opens a page in the program Windows uses for it, as the other windows open help pages.
+    ''' </summary>
+    Public Sub start_shell(ByVal fn As String)
+        Dim proc As New Process()
+        Dim si As New ProcessStartInfo(fn)
+        ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then si = New ProcessStartInfo("xdg-open", """" & si.FileName.Replace("\", "/") & """")
+        si.UseShellExecute = True
+        si.WindowStyle = ProcessWindowStyle.Normal
+        proc.StartInfo = si
+        proc.Start()
+    End Sub
 End Module

@@ -206,11 +206,11 @@ Partial Public Class frmAssess
         If IsNothing(node) Then Exit Sub
 
         If node.Name.StartsWith("L") Then
-            add_land(DataGridView1.CurrentCell.RowIndex, CInt(node.Name.Substring(1)), node.Text)
+            add_land(If(DataGridView1.CurrentCell Is Nothing, -1, DataGridView1.CurrentCell.RowIndex), CInt(node.Name.Substring(1)), node.Text)
         ElseIf node.Name.StartsWith("G") Then
             group_being_added = True
             For Each child As TreeNode In node.Nodes
-                If child.Name.StartsWith("L") Then add_land(DataGridView1.CurrentCell.RowIndex, CInt(child.Name.Substring(1)), child.Text)
+                If child.Name.StartsWith("L") Then add_land(If(DataGridView1.CurrentCell Is Nothing, -1, DataGridView1.CurrentCell.RowIndex), CInt(child.Name.Substring(1)), child.Text)
             Next
             group_being_added = False
         Else
@@ -222,9 +222,9 @@ Partial Public Class frmAssess
     Private Sub NewToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewToolStripMenuItem.Click, ToolStripButton9.Click
         Dim f As String = saveasdialog(current_fmdb, 0)
         If f = "" Then Exit Sub
-        ' The main window gives a new farm file its default settings, as its "New file" link does.
-        frmMain.new_file(f)
-        If current_fmdb <> "" Then open_file(current_fmdb)
+        new_file_defaults(f)
+        file_already_opened_flag = False
+        open_file(f)
     End Sub
 
     Private Sub OpenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenToolStripMenuItem.Click, ToolStripButton10.Click
@@ -271,17 +271,9 @@ Partial Public Class frmAssess
     End Sub
 
     Private Sub ShowMeHelpCentreToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowMeHelpCentreToolStripMenuItem.Click
-        Dim strFileName As Object = LAD_path & "\help\SM_contents1.htm"
         html_icon_key(0)
         Cursor.Current = Windows.Forms.Cursors.Default
-        Dim proc As New Process()
-        Dim si As New ProcessStartInfo(strFileName)
-        ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
-        If Type.GetType("Mono.Runtime") IsNot Nothing Then si = New ProcessStartInfo("xdg-open", """" & si.FileName.Replace("\", "/") & """")
-        si.UseShellExecute = True
-        si.WindowStyle = ProcessWindowStyle.Normal
-        proc.StartInfo = si
-        proc.Start()
+        start_shell(LAD_path & "\help\SM_contents1.htm")
     End Sub
 
     ''' <summary>
@@ -526,14 +518,7 @@ Partial Public Class frmAssess
             e.Cancel = True
             ' "12.def" is definition 12.
             definition_html(CInt(IO.Path.GetFileNameWithoutExtension(direct)))
-            Dim defwindow As New Process
-            Dim startInfo As New ProcessStartInfo(LAD_path & "\definition.htm")
-            ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
-            If Type.GetType("Mono.Runtime") IsNot Nothing Then startInfo = New ProcessStartInfo("xdg-open", """" & startInfo.FileName.Replace("\", "/") & """")
-            startInfo.UseShellExecute = True
-            startInfo.WindowStyle = ProcessWindowStyle.Normal
-            defwindow.StartInfo = startInfo
-            defwindow.Start()
+            start_shell(LAD_path & "\definition.htm")
         End If
     End Sub
 

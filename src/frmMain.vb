@@ -152,20 +152,6 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Opens a page in the program Windows uses for it, as the other windows open help pages.
-    ''' </summary>
-    Private Sub start_shell(ByVal fn As String)
-        Dim proc As New Process()
-        Dim si As New ProcessStartInfo(fn)
-        ' Mono 6.8's shell execute never reaches its xdg-open fallback for a document ("Access denied"): name xdg-open.
-        If Type.GetType("Mono.Runtime") IsNot Nothing Then si = New ProcessStartInfo("xdg-open", """" & si.FileName.Replace("\", "/") & """")
-        si.UseShellExecute = True
-        si.WindowStyle = ProcessWindowStyle.Normal
-        proc.StartInfo = si
-        proc.Start()
-    End Sub
-
-    ''' <summary>
     ''' The start-up update check again: the software first, then (if that is up to date) the data
     ''' sets. Each *_updates flag ends as 1, 0 or -1 (not checked or no answer).
     ''' </summary>
