@@ -621,16 +621,8 @@ Partial Public Class frmLandManager
         ' The feature ranking tool works on the open farm file (current_fmdb).
         Dim rf As New frmRankFeatures
         rf.ShowDialog()
-        ' A feature that the tool added to the farm is then in the tree, which is filled again
-        ' from the file without showing each node it passes.
-        Dim node As String = TreeView.SelectedNode.Name
-        skip_land_display = True
-        Load_LFM_Groups(TreeView)
-        Load_LFM_Items(TreeView)
-        TreeView.ExpandAll()
-        skip_land_display = False
-        TreeView.SelectedNode = Nothing
-        Select_TV_node(TreeView, node)
+        ' A feature that the tool added to the farm is then in the tree.
+        reload_tree(TreeView.SelectedNode.Name)
     End Sub
 
     Private Sub WebBrowser3_Navigating(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserNavigatingEventArgs) Handles WebBrowser3.Navigating
