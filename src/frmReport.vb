@@ -80,7 +80,8 @@ Public Class frmReport
             oWrite.WriteLine("<h1>" & report_title & "</h1>")
             ' With no farm file open (the main window's link offers the builder anyway) there is nothing to report.
             If current_fmdb = "" Then oWrite.WriteLine("<p>No file open</p>")
-            For Each item As ItemData In IIf(current_fmdb = "", New ItemData() {}, CheckedListBox1.CheckedItems)
+            For Each item As ItemData In CheckedListBox1.CheckedItems
+                If current_fmdb = "" Then Exit For
                 oWrite.WriteLine("<h2>" & item.ToString & "</h2>")
                 Select Case item.s
                     Case 1 'land and features
