@@ -1,5 +1,3 @@
-Imports ClosedXML.Excel
-
 ''' <summary>The program's Excel jobs, through the Excel stand-in, written to and read from real .xlsx files.</summary>
 Public Class ExcelTests
     Public Sub New()

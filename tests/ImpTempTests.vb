@@ -1,5 +1,3 @@
-Imports ClosedXML.Excel
-
 ''' <summary>
 ''' The import templates and batch analysis window, opened as the land manager's batch hub opens it:
 ''' the import button removes the analysis tab, the analysis button the import tab.
