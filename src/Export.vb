@@ -1323,7 +1323,7 @@ Module Export
         sql = "SELECT * from [Data] where [Land ID] = " & LID & " and [Parameter ID] = -9"
         rs = DB.OpenRecordset(sql)
         If Not rs.EOF Then
-            If rs.Fields("Value").Value <> 0 Then
+            If Not IsDBNull(rs.Fields("Value").Value) AndAlso rs.Fields("Value").Value <> "" AndAlso rs.Fields("Value").Value <> 0 Then
                 EGrid.Rows.Add()
                 ro_s = EGrid.Rows.Count - 1 'row number
                 EGrid.Rows.Item(ro_s).Cells.Item("Parameter").Value = "Distance to SNH (m)"
@@ -1336,7 +1336,7 @@ Module Export
         sql = "SELECT * from [Data] where [Land ID] = " & LID & " and [Parameter ID] = -10"
         rs = DB.OpenRecordset(sql)
         If Not rs.EOF Then
-            If rs.Fields("Value").Value <> 0 Then
+            If Not IsDBNull(rs.Fields("Value").Value) AndAlso rs.Fields("Value").Value <> "" AndAlso rs.Fields("Value").Value <> 0 Then
                 EGrid.Rows.Add()
                 ro_s = EGrid.Rows.Count - 1 'row number
                 EGrid.Rows.Item(ro_s).Cells.Item("Parameter").Value = "Length of edge adjacent to arable land (m)"

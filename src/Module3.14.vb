@@ -20,7 +20,8 @@ Partial Module Module3
             i_Left = 0
         Else
             ' A zero impact skips this division, so MV can be 0 when both impacts are 0.
-            i_Left = i_Neg / MV * 100
+            ' Negative scores are stored below 0 (Sneg); the bar is drawn with the score's size.
+            i_Left = Math.Abs(i_Neg) / MV * 100
         End If
         If i_Pos = 0 Then
             i_Right = 0
@@ -113,7 +114,7 @@ Partial Module Module3
         If i_Neg = 0 Then
             i_Left = 0
         Else
-            i_Left = i_Neg / MV * 100
+            i_Left = Math.Abs(i_Neg) / MV * 100
         End If
         If i_Pos = 0 Then
             i_Right = 0

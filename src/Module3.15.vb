@@ -13,7 +13,7 @@ Partial Module Module3
         If i_Neg = 0 Then
             scaled_neg = 0
         Else
-            scaled_neg = i_Neg / MV * 100
+            scaled_neg = Math.Abs(i_Neg) / MV * 100
         End If
         If i_Pos = 0 Then
             scaled_pos = 0

@@ -18,7 +18,7 @@ Partial Module Module3
         writer.WriteLine("<tr>")
         colour_left = GetSetting(Application.ProductName, "Settings", "ColourRight", "#FF0000")
         c_Left = 0
-        If i_Neg <> 0 Then c_Left = Math.Round(i_Neg / MV * 90, 0)
+        If i_Neg <> 0 Then c_Left = Math.Round(Math.Abs(i_Neg) / MV * 90, 0)
         t_Left = 100 - c_Left
         writer.WriteLine("<td style=""width: " & t_Left & "%;""" & "></td>")
         writer.WriteLine("<td style=""background-color: " & colour_left & "; width: " & c_Left & "%;""" & "></td>")
@@ -65,7 +65,7 @@ Partial Module Module3
         If IconSize = 64 Then bar_width = 15
         c_Left = 0
         c_Right = 0
-        If i_Neg <> 0 Then c_Left = Math.Round(i_Neg / MV * 90 / 100 * IconSize, 0)
+        If i_Neg <> 0 Then c_Left = Math.Round(Math.Abs(i_Neg) / MV * 90 / 100 * IconSize, 0)
         If i_Pos <> 0 Then c_Right = Math.Round(i_Pos / MV * 90 / 100 * IconSize, 0)
 
         cat_name = Replace(get_impact_name_central(IID, TID, 2), "&", "and")

@@ -368,7 +368,8 @@ Partial Public Class frmLandManager
         Rst = Nothing
         db.Close()
         db = Nothing
-        data_display()
+        ' A batch works on files that the tree (the file open before it) does not show.
+        If batch_flag = False Then data_display()
         Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub
 

@@ -76,6 +76,9 @@ Partial Public Class frmLandManager
         myinputbox.Text = "Arable area"
         myinputbox.Label1.Text = "Please enter the arable area for the farm (in hectares):"
         myinputbox.TextBox1.Text = CStr(arable_area)
+        ' Mono's Form makes the AcceptButton the active control when Return is pressed, and a form
+        ' shown again focuses that control, so the typed arable area went to OK, not the box.
+        myinputbox.ActiveControl = myinputbox.TextBox1
         myinputbox.ShowDialog()
         If myinputbox_Cancel = True Then
         Else

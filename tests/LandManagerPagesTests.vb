@@ -70,6 +70,25 @@ Public Class LandManagerPagesTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A nitrogen-fixing crop on fine soil with over 600 mm of rain scores -3 (ES) and -2 (BD):
+    ''' its negative bars and icon bars are drawn with the score's size.
+    ''' </summary>
+    <Fact>
+    Public Sub The_impact_pages_draw_a_negative_score_as_a_bar_of_its_size()
+        IconSize = 48 ' as start-up sets it
+        Using lfm = Open("Clover field", 2)
+            Enter(lfm, "Clover field", {{-4, "10000"}, {1, "Fine"}, {5, "Over 600 mm"}})
+            lfm.TabControl1.SelectedIndex = 1
+            Dim bars = File.ReadAllText(TestDir & "/impact_bars.htm")
+            Assert.DoesNotContain("width: -", bars)
+            Assert.Contains("background-color: #FF0000; width: 3%", bars)
+            Dim icons = File.ReadAllText(TestDir & "/impact_icons.htm")
+            Assert.DoesNotContain("height: -", icons)
+            Assert.Contains("background-color: #FF0000; width: 10px; height: 1px", icons)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub The_SOLVAVO_rules_pass_a_valid_feature_and_name_the_rule_that_each_other_breaks()
         Using lfm = Open("Strip", 1, "Wide strip", 1, "Clover", 2, "Crop", 2, "Fine crop", 2, "Vetch", 2)

@@ -118,6 +118,39 @@ Public Class LandManagerTests
     End Sub
 
     <Fact>
+    Public Sub A_batch_started_with_a_land_selected_processes_every_file()
+        current_fmdb = NewFarmFile()
+        add_new_group()
+        Dim gid = get_new_group_details(1)
+        save_group_level(gid, 1, 0)
+        add_new_land_withname(gid, "Strip 1", 1, 1)
+        add_new_land_withname(gid, "Strip 2", 1, 1)
+        Dim folder = Path.Combine(Path.GetDirectoryName(current_fmdb), "in")
+        Directory.CreateDirectory(folder)
+        For Each farm In {"North", "South"}
+            Using wb As New XLWorkbook()
+                wb.AddWorksheet("Sheet1").Cell(1, 1).InsertData({New Object() {"Feature name", "Parameter name", "Data"}, New Object() {farm & " hedge", "Feature", "Example buffer strip"}, New Object() {farm & " hedge", "Length (m)", 100}})
+                wb.SaveAs(Path.Combine(folder, farm & ".xlsx"))
+            End Using
+        Next
+        Dim product = "SOLVAVO Calculator", stored = GetSetting(product, "Settings", "batch_option", "0")
+        Using lfm As New frmLandManager, answers As New Answers("OK") ' the batch's end
+            lfm.Show()
+            ' a land that the batch's files lack (each has one, land 1)
+            lfm.TreeView.SelectedNode = lfm.TreeView.Nodes.Find("L" & get_land_ID_from_name("Strip 2"), True)(0)
+            lfm.ToolStripButton16.PerformClick()
+            lfm.ToolStripComboBox5.SelectedIndex = 1 ' Stages I and II
+            in_Folder = folder ' as the input folder's Browse sets it
+            lfm.ToolStripButton13.PerformClick()
+            answers.AllAnswered()
+        End Using
+        SaveSetting(product, "Settings", "batch_option", stored)
+        For Each farm In {"North", "South"}
+            Assert.NotEmpty(Rows(Path.Combine(folder, farm & ".solvavo"), "SELECT * from [Impact (aggregated)]"))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub An_old_version_farm_file_is_upgraded_on_open()
         Dim old = NewFarmFile("old")
         MakeVersion7(old)
