@@ -1021,6 +1021,13 @@ Partial Class frmRankFeatures
         Me.SplitContainer6.ResumeLayout(False)
         Me.ToolStrip2.ResumeLayout(False)
         Me.ToolStrip2.PerformLayout()
+        ' Mono measures a ToolStripItem's text unrotated whenever the item is placed on a strip or its overflow (a new
+        ' Parent: the layout just above, or an overflow and back when a button is shown), and draws Vertical90 text 18
+        ' pixels right of the item: the vertical label was laid out as one line 14 pixels high, drawn as garbled glyphs
+        ' across the top. Kept out of the overflow, measured again once placed (a Padding change measures it rotated)
+        ' and padded by those 18 pixels on the right.
+        Me.ToolStripLabel1.Overflow = System.Windows.Forms.ToolStripItemOverflow.Never
+        Me.ToolStripLabel1.Padding = New System.Windows.Forms.Padding(0, 0, 18, 0)
         Me.SplitContainer8.Panel1.ResumeLayout(False)
         Me.SplitContainer8.Panel2.ResumeLayout(False)
         CType(Me.SplitContainer8, System.ComponentModel.ISupportInitialize).EndInit()
