@@ -64,7 +64,7 @@ Public Class ImpTempTests
         End Using
         Assert.Equal({"Example nitrogen-fixing crop"}, features)
         Assert.Equal({"Feature", "Area (m²)", "Rainfall erosivity"}, data)
-        Assert.Equal({"Annual rainfall", "Nitrogen-fixing species", "Buffer strip context"}, parameters)
+        Assert.Equal({"Annual rainfall", "Nitrogen-fixing species", "Buffer strip context", "Slope"}, parameters)
 
         For Each f In {ecpo, copy}
             Using frm = Window(True), answers As New Answers(f)

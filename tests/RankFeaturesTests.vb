@@ -59,6 +59,29 @@ Public Class RankFeaturesTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Feature 2 (the nitrogen-fixing crop) on a farm with sloping land, entered in the land manager:
+    ''' no longer left at 0 as on a flat farm, its Management score (the shipped single value 1) reaches
+    ''' its [Ranking] rows.
+    ''' </summary>
+    <Fact>
+    Public Sub The_crop_on_sloping_land_keeps_its_Management_score()
+        AutoSave = True
+        add_new_group_withname("Fields") : save_group_level(get_new_group_details(1), 1, 0)
+        add_new_land_withname(get_group_ID_from_name("Fields"), "Clover", 2, 1)
+        Using lfm As New frmLandManager, answers As New Answers("No") ' areas not set: not now
+            lfm.Show()
+            lfm.TreeView.SelectedNode = lfm.TreeView.Nodes.Find("L" & get_land_ID_from_name("Clover"), True)(0)
+            lfm.DGV_Single.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(1).Value = "Slope").Cells("Value").Value = "Sloping"
+            lfm.manual_save()
+        End Using
+        Using tool As New frmRankFeatures
+            tool.Show()
+            tool.WebBrowser1.ClickLink("calculate.rcc")
+            Assert.Equal({"1 1", "2 1", "3 1"}, Rows("SELECT [MinAvrMax], [Value] from [Ranking] where [FID] = 2 and [TID] = 0 and [IID] = 3 ORDER BY [MinAvrMax]"))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Deleting_a_ranking_removes_its_rows_and_selects_another()
         Using tool As New frmRankFeatures, answers As New Answers("Ranking 2|OK", "Yes")

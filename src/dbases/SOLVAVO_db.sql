@@ -157,6 +157,7 @@ INSERT INTO [Parameters] ([Parameter ID], [Parameter name], [Order], [Descriptio
 INSERT INTO [Parameters] ([Parameter ID], [Parameter name], [Order], [Description], [URL], [Parameter SEI], [Parameter BA], [Parameter FV], [Clone], [Sorted], [Synch]) VALUES (58, 'Nitrogen-fixing species', 3, 'Species grown on a nitrogen-fixing crop element.', NULL, 1, 1, 1, 0, 0, 0);
 INSERT INTO [Parameters] ([Parameter ID], [Parameter name], [Order], [Description], [URL], [Parameter SEI], [Parameter BA], [Parameter FV], [Clone], [Sorted], [Synch]) VALUES (108, 'Buffer strip context', 4, 'What the buffer strip borders; selects the buffer dimension rule.', NULL, 1, 1, 1, 0, 0, 0);
 INSERT INTO [Parameters] ([Parameter ID], [Parameter name], [Order], [Description], [URL], [Parameter SEI], [Parameter BA], [Parameter FV], [Clone], [Sorted], [Synch]) VALUES (138, 'Land cover', 5, 'Land cover the feature lies in; every new land starts on arable land.', NULL, 1, 2, 1, 0, 0, 0);
+INSERT INTO [Parameters] ([Parameter ID], [Parameter name], [Order], [Description], [URL], [Parameter SEI], [Parameter BA], [Parameter FV], [Clone], [Sorted], [Synch]) VALUES (34, 'Slope', 6, 'Slope of the land under the feature.', NULL, 1, 1, 1, 0, 0, 0);
 
 CREATE TABLE [Parameter classes] (
   [Class ID] INTEGER,
@@ -174,6 +175,8 @@ INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Exte
 INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (7, 58, 'Example vetch', 'Vicia exemplum', 'vetch');
 INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (8, 108, 'Example watercourse', NULL, NULL);
 INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (9, 108, 'Example field edge', NULL, NULL);
+INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (133, 34, 'Flat', NULL, NULL);
+INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (134, 34, 'Sloping', NULL, NULL);
 INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (590, 59, 'Example mustard', 'Sinapis exemplum', 'mustard');
 INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (591, 59, 'Example phacelia', 'Phacelia exemplum', 'phacelia');
 INSERT INTO [Parameter classes] ([Class ID], [Parameter ID], [Class name], [Extended data 1], [Extended data 2]) VALUES (700, 138, 'Arable land', NULL, NULL);
@@ -194,6 +197,7 @@ INSERT INTO [Feature-Parameters] ([FID], [PID], [TeltaFen only], [SOLVAVO only])
 INSERT INTO [Feature-Parameters] ([FID], [PID], [TeltaFen only], [SOLVAVO only]) VALUES (2, 1, 0, 0);
 INSERT INTO [Feature-Parameters] ([FID], [PID], [TeltaFen only], [SOLVAVO only]) VALUES (2, 5, 0, 0);
 INSERT INTO [Feature-Parameters] ([FID], [PID], [TeltaFen only], [SOLVAVO only]) VALUES (2, 58, 0, 1);
+INSERT INTO [Feature-Parameters] ([FID], [PID], [TeltaFen only], [SOLVAVO only]) VALUES (2, 34, 0, 0);
 INSERT INTO [Feature-Parameters] ([FID], [PID], [TeltaFen only], [SOLVAVO only]) VALUES (3, 1, 0, 0);
 INSERT INTO [Feature-Parameters] ([FID], [PID], [TeltaFen only], [SOLVAVO only]) VALUES (3, 5, 0, 0);
 
