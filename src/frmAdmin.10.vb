@@ -19,7 +19,7 @@ Partial Public Class frmAdmin
     End Sub
 
     Private Sub Button24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button24.Click
-        If IsNothing(TextBox11.Text) Then Exit Sub
+        If TextBox11.Text = "" Then Exit Sub
 
         Dim strSQL As String
         Dim db As DAO.Database
