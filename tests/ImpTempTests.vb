@@ -104,56 +104,79 @@ Public Class ImpTempTests
     End Sub
 
     ''' <summary>
-    ''' A farm file named after its region with one strip and its ecosystem-service impacts (as the
-    ''' land manager stores them), exported by the land manager's batch processing.
+    ''' A farm file of 1 ha named after its region, in the folder, with a strip and a crop, each of the
+    ''' given area (m²) and no other data: an input file of the land manager's batch stages II and III.
     ''' </summary>
-    Private Shared Sub BatchOutput(folder As String, region As String, sneg As Double, spos As Double)
+    Private Shared Sub FarmFile(folder As String, region As String, area As Double)
+        farm_area = 1 : arable_area = 1
         current_fmdb = NewFarmFile(region)
+        File.Move(current_fmdb, Path.Combine(folder, region & ".solvavo"))
+        current_fmdb = Path.Combine(folder, region & ".solvavo")
         add_new_group()
         add_new_land_withname(get_group_ID_from_name("New Group 1"), "Strip", 1, 1)
-        Dim lid = get_land_ID_from_name("Strip")
+        add_new_land_withname(get_group_ID_from_name("New Group 1"), "Crop", 2, 1)
         Dim db = New DAO.DBEngine().OpenDatabase(current_fmdb)
         Dim rs = db.OpenRecordset("SELECT * from [Data]")
-        rs.AddNew() : rs.Fields("Land ID").Value = lid : rs.Fields("Parameter ID").Value = -4 : rs.Fields("Value").Value = 1 : rs.Update()
-        rs = db.OpenRecordset("SELECT * from [Impact (aggregated)]")
-        For Each level In {0, 1}
-            rs.AddNew() : rs.Fields("LID").Value = lid : rs.Fields("Level").Value = level : rs.Fields("TID").Value = 1 : rs.Fields("IID").Value = 1
-            rs.Fields("Sneg").Value = sneg : rs.Fields("Spos").Value = spos : rs.Update()
+        For Each land In {"Strip", "Crop"}
+            rs.AddNew() : rs.Fields("Land ID").Value = get_land_ID_from_name(land) : rs.Fields("Parameter ID").Value = -4 : rs.Fields("Value").Value = area : rs.Update()
         Next
         db.Close()
-        aggregate_impacts_into_groups(0, 0)
-        Using lfm As New frmLandManager
-            IconDetail = 3
-            Export_icon_report_table_view_ALL_impacts(lfm.ExportGrid, 0, 2, lfm.ListBox2)
-            lfm.batch_excel_export(folder & "\" & region & ".xlsx", 10)
-        End Using
     End Sub
 
+    Private Shared Function Rows(grid As DataGridView) As IEnumerable(Of String)
+        Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(" ", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))).OrderBy(Function(r) r)
+    End Function
+
+    ''' <summary>
+    ''' Batch stages II and III (SOLVAVO and TeltaFen) on two farm files, then the analysis of their
+    ''' output folder: the ecosystem services that Select all ticks, and every TeltaFen impact.
+    ''' </summary>
     <Fact>
     Public Sub The_analysis_of_a_folder_of_batch_output_gives_a_row_per_file_with_its_values_and_exports_them()
-        Dim folder = Path.GetDirectoryName(NewFarmFile())
-        BatchOutput(folder, "EX001", -2, 3)
-        BatchOutput(folder, "EX002", -4, 6)
-        Dim xlsx = Path.Combine(Path.GetDirectoryName(NewFarmFile()), "analysis.xlsx")
-        Using frm = Window(False), answers As New Answers("OK", xlsx, "OK")
-            ' the tool, the input folder (as its dialog sets it) and the first impact
-            frm.ToolStripComboBox1.SelectedIndex = 0
-            analysis_Folder_1 = folder
+        Dim folder = Path.GetDirectoryName(NewFarmFile()), input = Path.Combine(folder, "in"), output = Path.Combine(folder, "out")
+        Directory.CreateDirectory(input) : Directory.CreateDirectory(output)
+        FarmFile(input, "EX001", 1000)
+        FarmFile(input, "EX002", 2000)
+        current_fmdb = ""
+        Dim stored = GetSetting("SOLVAVO Calculator", "Settings", "batch_option", "0")
+        Using lfm As New frmLandManager, answers As New Answers("OK")
+            lfm.Show()
+            lfm.ToolStripButton16.PerformClick()
+            lfm.ToolStripComboBox5.SelectedIndex = 3 ' Stages II and III
+            in_Folder = input : out_Folder = output ' as the folders' Browse buttons set them
+            lfm.DGV_Options.Rows(7).Cells(1).Value = "TeltaFen & SOLVAVO"
+            lfm.ToolStripButton13.PerformClick()
+            answers.AllAnswered()
+        End Using
+        SaveSetting("SOLVAVO Calculator", "Settings", "batch_option", stored)
+        Dim xlsx = Path.Combine(folder, "analysis.xlsx")
+        ' NUTS3, feature area, area index (the largest feature area is 100), then each impact's columns
+        Dim es = {"EX001 6000 100 0 0.5 0 1 0 1.5 -0.5 0 -1 0", "EX002 4500 75 0 0.5 0 1 0 1.5 -0.5 0 -1 0"}
+        Using frm = Window(False), answers As New Answers("OK", xlsx, "OK", "OK")
             ' the analysis options, whatever was stored last: the area index only
             frm.CalculateAreaIndexToolStripMenuItem.Checked = True
             frm.IncludeOSCARAdaptationVulnerabilityClassesInOutputToolStripMenuItem.Checked = False
             frm.TwoInputFoldersToolStripMenuItem.Checked = False
-            frm.CheckedListBox1.SetItemChecked(0, True)
+            analysis_Folder_1 = output ' as the folder's dialog sets it
+            ' the ecosystem services tool: Select all ticks its five services, each a negative and a positive column
+            frm.ToolStripComboBox1.SelectedIndex = 0
+            Click(frm, "ToolStripButton11_Click")
+            Assert.Equal({29, 40, 52, 60, 68}, frm.CheckedListBox1.CheckedItems.Cast(Of ItemData).Select(Function(i) CInt(i.s)))
             Click(frm, "ToolStripButton9_Click")
-            ' NUTS3, feature area, area index (the largest feature area is 100), negative and positive score of the impact
-            Dim rows = frm.DGV_Analysis.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(" ", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))).OrderBy(Function(r) r)
-            Assert.Equal({"EX001 6000 100 -2 3", "EX002 4500 75 -4 6"}, rows)
+            Assert.Equal(es, Rows(frm.DGV_Analysis))
             Click(frm, "ToolStripButton10_Click")
+            ' the TeltaFen tool: every impact, read from the rows of the TeltaFen workbooks
+            frm.ToolStripComboBox1.SelectedIndex = 3
+            Click(frm, "ToolStripButton11_Click")
+            Click(frm, "ToolStripButton9_Click")
             answers.AllAnswered()
+            ' the service, the habitat diversity (Shannon index of three habitats, a tenth or a fifth of the farm
+            ' each: the strip's and the crop's two), the topsoil erosion, then six impacts that no shipped feature has
+            Assert.Equal({"EX001 6000 100 0.12 0.691 500 0 0 0 0 0 0", "EX002 4500 75 0.24 0.966 1000 0 0 0 0 0 0"}, Rows(frm.DGV_Analysis))
         End Using
         Using wb As New XLWorkbook(xlsx)
-            Dim rows = wb.Worksheet(1).Rows(2, 3).Select(Function(r) String.Join(" ", r.Cells(1, 5).Select(Function(c) c.GetString()))).OrderBy(Function(r) r)
-            Assert.Equal({"EX001 6000 100 -2 3", "EX002 4500 75 -4 6"}, rows)
+            Dim rows = wb.Worksheet(1).Rows(2, 3).Select(Function(r) String.Join(" ", r.Cells(1, 13).Select(Function(c) c.GetString()))).OrderBy(Function(r) r)
+            Assert.Equal(es, rows)
         End Using
     End Sub
 End Class
