@@ -315,8 +315,8 @@ skip_file:
 
     ''' <summary>
     ''' Recalculates the impact of existing assessment files in place, with no import. Unlike
-    ''' batch_process_I, the worst/best case setting comes from option row 8, and the data year is
-    ''' read from each file.
+    ''' batch_process_I, the worst/best case setting comes from option row 8, and the member state,
+    ''' the areas and the data year are read from each file (the recalculation stores them again).
     ''' </summary>
     Sub batch_process_II_only()
 
@@ -382,10 +382,10 @@ skip_file:
 
             'Set file settings
             current_fmdb = final_filename
-            current_MSID = default_MSID
-            arable_area = 0
-            TeltaFen_arable_area = 0
-            farm_area = 0
+            current_MSID = get_current_MSID()
+            arable_area = get_arable_area()
+            TeltaFen_arable_area = get_TeltaFen_arable_area()
+            farm_area = get_farm_area()
             FullSOLVAVOList = default_FullSOLVAVOList
             WorstBestCase = get_option_ID_from_text(DGV_Options.Rows(8).Cells(1).Value, 4)
             BasicAdvanced = default_BasicAdvanced

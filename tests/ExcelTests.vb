@@ -112,6 +112,28 @@ Public Class ExcelTests
     End Sub
 
     <Fact>
+    Public Sub Batch_stage_II_recalculates_a_farm_file_of_the_input_folder_with_its_own_member_state_and_areas()
+        current_MSID = 1 : farm_area = 40 : arable_area = 30
+        Dim fmdb = NewFarmFile()
+        current_fmdb = fmdb
+        add_new_group()
+        add_new_land_withname(get_group_ID_from_name("New Group 1"), "Strip", 1, 1)
+        current_fmdb = "" : current_MSID = 0 : farm_area = 0 : arable_area = 0
+        Dim product = "SOLVAVO Calculator", stored = GetSetting(product, "Settings", "batch_option", "0")
+        Using lfm As New frmLandManager, answers As New Answers("OK")
+            lfm.Show()
+            lfm.ToolStripButton16.PerformClick()
+            lfm.ToolStripComboBox5.SelectedIndex = 2 ' Stage II only
+            in_Folder = Path.GetDirectoryName(fmdb) ' as the input folder's Browse sets it
+            lfm.ToolStripButton13.PerformClick()
+            answers.AllAnswered()
+        End Using
+        SaveSetting(product, "Settings", "batch_option", stored)
+        current_fmdb = fmdb
+        Assert.Equal("1 40 30", String.Join(" ", get_current_MSID(), get_farm_area(), get_arable_area()))
+    End Sub
+
+    <Fact>
     Public Sub The_input_template_offers_each_parameters_classes_and_is_read_back_by_the_import()
         current_fmdb = NewFarmFile()
         Dim xlsx = Path.ChangeExtension(current_fmdb, ".xlsx")
