@@ -172,7 +172,7 @@ Public Class ImpTempTests
             answers.AllAnswered()
             ' the service, the habitat diversity (Shannon index of three habitats, a tenth or a fifth of the farm
             ' each: the strip's and the crop's two), the topsoil erosion, then six impacts that no shipped feature has
-            Assert.Equal({"EX001 6000 100 0.12 0.691 500 0 0 0 0 0 0", "EX002 4500 75 0.24 0.966 1000 0 0 0 0 0 0"}, Rows(frm.DGV_Analysis))
+            Assert.Equal({"EX001 6000 100 0.12 0.691 1000 0 0 0 0 0 0", "EX002 4500 75 0.24 0.966 2000 0 0 0 0 0 0"}, Rows(frm.DGV_Analysis))
         End Using
         Using wb As New XLWorkbook(xlsx)
             Dim rows = wb.Worksheet(1).Rows(2, 3).Select(Function(r) String.Join(" ", r.Cells(1, 13).Select(Function(c) c.GetString()))).OrderBy(Function(r) r)

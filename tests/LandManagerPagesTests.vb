@@ -71,8 +71,8 @@ Public Class LandManagerPagesTests
     End Sub
 
     ''' <summary>
-    ''' A nitrogen-fixing crop on fine soil with over 600 mm of rain scores -3 (ES) and -2 (BD):
-    ''' its negative bars and icon bars are drawn with the score's size.
+    ''' A nitrogen-fixing crop on fine soil with over 600 mm of rain scores -2 (ES and BD): its
+    ''' negative bars and icon bars are drawn with the score's size.
     ''' </summary>
     <Fact>
     Public Sub The_impact_pages_draw_a_negative_score_as_a_bar_of_its_size()
@@ -82,7 +82,7 @@ Public Class LandManagerPagesTests
             lfm.TabControl1.SelectedIndex = 1
             Dim bars = File.ReadAllText(TestDir & "/impact_bars.htm")
             Assert.DoesNotContain("width: -", bars)
-            Assert.Contains("background-color: #FF0000; width: 3%", bars)
+            Assert.Contains("background-color: #FF0000; width: 2%", bars)
             Dim icons = File.ReadAllText(TestDir & "/impact_icons.htm")
             Assert.DoesNotContain("height: -", icons)
             Assert.Contains("background-color: #FF0000; width: 10px; height: 1px", icons)

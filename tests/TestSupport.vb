@@ -15,6 +15,7 @@ Module TestSupport
         current_userfile_version = 8
         farm_area = 0 : arable_area = 0 ' as at start-up, before a file is opened
         default_SOLVAVO_year = 2015
+        default_TeltaFen_SE_Baseline = 1 : TeltaFen_SE_Baseline = 1
         latest_SOLVAVO_year = get_latest_SOLVAVO_year()
         current_SOLVAVO_year = latest_SOLVAVO_year
         efadb_version = get_database_version("SOLVAVO data", default_SOLVAVO_year)
