@@ -298,6 +298,8 @@ cont:               rs.MoveNext()
         Dim t As Object, se As String
         tvc.Visible = False
         tvc.Nodes.Clear()
+        ' Mono's TreeView keeps SelectedNode after its nodes are cleared, where .NET sets it to Nothing.
+        tvc.SelectedNode = Nothing
         ' Child nodes are keyed "G" & Group ID. Select_TV_node finds parents by that key, so keys
         ' must stay unique per group.
         Dim n = tvc.Nodes.Add("Root", "Land and features", 0, 1)
