@@ -51,18 +51,27 @@ Module TestSupport
         SaveSetting(product, "Settings", "ShowSplash", "False")
         Dim home = TestDir & "/home.htm"
         If File.Exists(home) Then File.Delete(home)
-        Dim p = Process.Start(New ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False})
+        ' a temp folder of its own: the single-instance pipe lives there, so no other copy running
+        ' on the machine takes this start as its second instance
+        Dim psi As New ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False, .RedirectStandardError = True}
+        psi.EnvironmentVariables("TMPDIR") = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "zaldenor-" & Guid.NewGuid().ToString("N"))).FullName
+        Dim p = Process.Start(psi)
+        Dim errors As New Text.StringBuilder
+        AddHandler p.ErrorDataReceived, Sub(s, e)
+                                          SyncLock errors : errors.AppendLine(e.Data) : End SyncLock
+                                      End Sub
+        p.BeginErrorReadLine()
         Try
             Dim waited = 0
             Do While Not File.Exists(home) AndAlso waited < 60000 AndAlso Not p.HasExited
                 Threading.Thread.Sleep(250) : waited += 250
             Loop
-            Assert.False(p.HasExited, "the program ended during start-up")
+            Assert.False(p.HasExited, "the program ended during start-up: " & errors.ToString)
             Assert.True(File.Exists(home), "no home page was written")
             Threading.Thread.Sleep(500)
             Return File.ReadAllText(home)
         Finally
-            If Not p.HasExited Then p.Kill()
+            If Not p.HasExited Then p.Kill() : p.WaitForExit()
         End Try
     End Function
 
