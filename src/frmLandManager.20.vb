@@ -237,8 +237,8 @@ Partial Public Class frmLandManager
                 land_id = rs2.Fields("Land ID").Value
                 feature_id = get_land_feature_ID(land_id)
                 ' With late binding a feature id of 0 also equals Nothing, so that land counts as
-                ' having no feature.
-                If feature_id = Nothing Then
+                ' having no feature, as does get_land_feature_ID's -1 for a land without one.
+                If feature_id = Nothing Or feature_id = -1 Then
                     unknown_found = True
                     Exit Do
                 End If
@@ -273,7 +273,7 @@ Partial Public Class frmLandManager
                 n = n + 1
                 land_id = rs.Fields("Land ID").Value
                 feature_id = get_land_feature_ID(land_id)
-                If feature_id = Nothing Then
+                If feature_id = Nothing Or feature_id = -1 Then
                     ' This must match the name of the Unknown group created above.
                     group_name = "Unknown"
                 Else

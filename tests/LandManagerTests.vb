@@ -107,14 +107,15 @@ Public Class LandManagerTests
         add_new_land_withname(gid, "Strip 1", 1, 1)
         add_new_land_withname(gid, "Strip 2", 1, 1)
         add_new_land_withname(gid, "Clover", 2, 1)
+        add_new_land(gid) ' no feature chosen yet
         Using lfm As New frmLandManager, answers As New Answers("Yes")
             lfm.Show()
             lfm.BySOLVAVOElementToolStripMenuItem.PerformClick()
             answers.AllAnswered()
         End Using
         Dim groups = Rows(current_fmdb, "SELECT [Land name], [Group name] from [Land], [Groups] where [Land].[Group ID] = [Groups].[Group ID] order by [Land name]")
-        Assert.Equal({"Clover/Example nitrogen-fixing crop", "Strip 1/Example buffer strip", "Strip 2/Example buffer strip"}, groups.Select(Function(r) r(0) & "/" & r(1)).ToArray())
-        Assert.Equal(2, Rows(current_fmdb, "SELECT * from [Groups]").Count)
+        Assert.Equal({"Clover/Example nitrogen-fixing crop", "New feature 1/Unknown", "Strip 1/Example buffer strip", "Strip 2/Example buffer strip"}, groups.Select(Function(r) r(0) & "/" & r(1)).ToArray())
+        Assert.Equal(3, Rows(current_fmdb, "SELECT * from [Groups]").Count)
     End Sub
 
     <Fact>
