@@ -210,9 +210,9 @@ Module CreateFile
             create_dbstructure_template(FileName)
         End If
 
-        ' Only the layout from tp 2 creates a Version table. Templates get none, so they are never
-        ' stamped.
-        If tp <> &H3 Then set_file_version(FileName)
+        ' Only the layout from tp 2 creates a Version table. Templates and the test table get none,
+        ' so they are never stamped.
+        If tp = &H2 Then set_file_version(FileName)
     End Sub
 
     Sub set_file_version(sFile)
