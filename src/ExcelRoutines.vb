@@ -144,6 +144,8 @@ Module ExcelRoutines
 
                     End If
 
+                    rsef.Close()
+
                     param_id = Module4.get_parameter_ID_from_name(y)
 
                     ' Parameter ID 105 uses the pick list column of ID 59.
