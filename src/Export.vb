@@ -121,8 +121,8 @@ Module Export
                         If nr2 = nr Then Exit Do
                         rs.MoveNext()
                     Loop
-                    rs.Close()
                 End If
+                rs.Close()
 
                 If a = asslst.Items.Count - 1 Then Exit Do
             Loop
@@ -167,7 +167,7 @@ Module Export
                             impact_dt = rs.Fields("TID").Value
                             ' If a record's category differs from the current one, both cells for
                             ' this assessment are left blank.
-                            If impact_cat <> impact_dt Then GoTo 101
+                            If impact_cat <> impact_dt Then rs.Close() : GoTo 101
                             impact_id = rs.Fields("IID").Value
                             direct_size_p = total_size * 100
                             sum_impactneg = rs.Fields("Sneg").Value
@@ -340,8 +340,8 @@ Module Export
                     If im2 = im Then Exit Do
                 Loop
 
-                rs2.Close()
             End If
+            rs2.Close()
             rs.Close()
             'sum biodiversity data
             Dim yesno As Object = 0
@@ -355,8 +355,8 @@ Module Export
                 'output impact
                 sql = "SELECT * from [SNHs]"
                 rs2 = DB2.OpenRecordset(sql)
-                ' SNHs must hold at least one row, and each SNH needs at least one Feature-SNH
-                ' row. Land must also be non-empty for the selection, because MoveLast is called
+                ' SNHs must hold at least one row. An SNH with no Feature-SNH rows adds nothing.
+                ' Land must also be non-empty for the selection, because MoveLast is called
                 ' without an EOF check.
                 rs2.MoveLast() 'this step is needed otherwise recordcount does not work
                 Dim im As Object = rs2.RecordCount
@@ -368,14 +368,14 @@ Module Export
                     Dim fract As Object = 0
                     Dim sql2 As String = "SELECT * from [Feature-SNH] where [SNHID] = " & rs2.Fields("SNHID").Value
                     Dim rs_fnew As DAO.Recordset = DB2.OpenRecordset(sql2)
-                    rs_fnew.MoveLast()
+                    If Not rs_fnew.EOF Then rs_fnew.MoveLast()
                     Dim im_fnew As Object = rs_fnew.RecordCount
-                    rs_fnew.MoveFirst()
+                    If im_fnew > 0 Then rs_fnew.MoveFirst()
                     Dim ni As Object = 0
                     ' For each feature type mapped to this SNH, every land parcel in the selection
                     ' is scanned, and the areas (parameter -4) of parcels of that type are added
                     ' up. Land is queried again for each mapped feature type.
-                    Do
+                    Do While ni < im_fnew
                         ni += 1
                         Dim new_fid As Object
                         If GIDorLID = 0 Then
@@ -921,8 +921,8 @@ Module Export
                     ' example, Sneg -300 with total_size 1500 gives -(300 / 150000 * 100) = -0.2.
                     EGrid.Rows.Item(ro_s).Cells.Item("Negative Score").Value = 0 - (Math.Abs(sneg) / direct_size_p * 100)
                     EGrid.Rows.Item(ro_s).Cells.Item("Positive Score").Value = spos / direct_size_p * 100
-                    rs.Close()
                 End If
+                rs.Close()
 
                 total_imp = 0
                 'impacts of this category
@@ -987,7 +987,8 @@ Module Export
                         EGrid.Rows.Item(ri_s).Cells.Item("Area").Value = total_size
                         EGrid.Rows.Item(ri_s).Cells.Item("Negative Score").Value = 0 - (Math.Abs(sneg) / direct_size_p * 100)
                         EGrid.Rows.Item(ri_s).Cells.Item("Positive Score").Value = spos / direct_size_p * 100
-112:                    If iq = lst.Items.Count - 1 Then Exit Do
+112:                    rs.Close()
+                        If iq = lst.Items.Count - 1 Then Exit Do
                     Loop
                 End If
                 If impact_cat2 = 3 Then Exit Do
@@ -1084,17 +1085,17 @@ Module Export
                 ElseIf impact_cat2 = 3 Then
                     sql2 = "SELECT * from [MG List]"
                 End If
-                ' Each category reads its own list table from the reference database. Each table
-                ' must be non-empty for MoveLast.
+                ' Each category reads its own list table from the reference database. An empty
+                ' table adds only the category heading.
                 rs2 = DB2.OpenRecordset(sql2)
-                rs2.MoveLast() 'this step is needed otherwise recordcount does not work
+                If Not rs2.EOF Then rs2.MoveLast() 'this step is needed otherwise recordcount does not work
                 Dim tr As Object = rs2.RecordCount
-                rs2.MoveFirst()
+                If tr > 0 Then rs2.MoveFirst()
 
                 'Get pairs of impact names
                 lst.Items.Clear()
                 m = 0
-                Do
+                Do While m < tr
                     m += 1
                     impact_cat = impact_cat2
                     feature_impact = Nothing
@@ -1108,7 +1109,7 @@ Module Export
                 Loop
                 rs2.Close()
                 m = -1
-                Do
+                Do While m < lst.Items.Count - 1
                     m += 1
                     impact_cat = impact_cat2
                     feature_impact = Nothing
@@ -1159,8 +1160,8 @@ Module Export
                         EGrid.Rows.Item(ro).Cells.Item("Area").Value = total_size
                         EGrid.Rows.Item(ro).Cells.Item("Negative Score").Value = 0 - (Math.Abs(sneg) / direct_size_p * 100)
                         EGrid.Rows.Item(ro).Cells.Item("Positive Score").Value = spos / direct_size_p * 100
-                        rs.Close()
                     End If
+                    rs.Close()
                 Else
                     If tp2 = 1 Then
                         sql = "SELECT * from [Impact (aggregated)] where [LID] = " & LID & " and [TID] = " & impact_cat & " and [Level] <= " & IconDetail + 1 & " and [Level] <> 0 and [IID] = " & feature_impact
@@ -1179,8 +1180,8 @@ Module Export
                         EGrid.Rows.Item(ro).Cells.Item("Area").Value = total_size
                         EGrid.Rows.Item(ro).Cells.Item("Negative Score").Value = 0 - (Math.Abs(sneg) / direct_size_p * 100)
                         EGrid.Rows.Item(ro).Cells.Item("Positive Score").Value = spos / direct_size_p * 100
-                        rs.Close()
                     End If
+                    rs.Close()
                 End If
                 If ro = EGrid.Rows.Count - 1 Then Exit Do
             Loop
@@ -1264,8 +1265,8 @@ Module Export
                 EGrid.Rows.Item(ro_s).Cells.Item("Parameter").Value = "Area (m" & ChrW(178) & ")"
                 EGrid.Rows.Item(ro_s).Cells.Item("Value").Value = rs.Fields("Value").Value
             End If
-            rs.Close()
         End If
+        rs.Close()
 
         'width
         sql = "SELECT * from [Data] where [Land ID] = " & LID & " and [Parameter ID] = -5"
@@ -1277,8 +1278,8 @@ Module Export
                 EGrid.Rows.Item(ro_s).Cells.Item("Parameter").Value = "Width (m)"
                 EGrid.Rows.Item(ro_s).Cells.Item("Value").Value = rs.Fields("Value").Value
             End If
-            rs.Close()
         End If
+        rs.Close()
 
         'length
         sql = "SELECT * from [Data] where [Land ID] = " & LID & " and [Parameter ID] = -6"
@@ -1290,8 +1291,8 @@ Module Export
                 EGrid.Rows.Item(ro_s).Cells.Item("Parameter").Value = "Length (m)"
                 EGrid.Rows.Item(ro_s).Cells.Item("Value").Value = rs.Fields("Value").Value
             End If
-            rs.Close()
         End If
+        rs.Close()
 
         'number
         sql = "SELECT * from [Data] where [Land ID] = " & LID & " and [Parameter ID] = -7"
@@ -1303,8 +1304,8 @@ Module Export
                 EGrid.Rows.Item(ro_s).Cells.Item("Parameter").Value = "Number"
                 EGrid.Rows.Item(ro_s).Cells.Item("Value").Value = rs.Fields("Value").Value
             End If
-            rs.Close()
         End If
+        rs.Close()
 
         'height
         sql = "SELECT * from [Data] where [Land ID] = " & LID & " and [Parameter ID] = -8"
@@ -1316,8 +1317,8 @@ Module Export
                 EGrid.Rows.Item(ro_s).Cells.Item("Parameter").Value = "Height (m)"
                 EGrid.Rows.Item(ro_s).Cells.Item("Value").Value = rs.Fields("Value").Value
             End If
-            rs.Close()
         End If
+        rs.Close()
 
         'distance to SNH
         sql = "SELECT * from [Data] where [Land ID] = " & LID & " and [Parameter ID] = -9"
@@ -1329,8 +1330,8 @@ Module Export
                 EGrid.Rows.Item(ro_s).Cells.Item("Parameter").Value = "Distance to SNH (m)"
                 EGrid.Rows.Item(ro_s).Cells.Item("Value").Value = rs.Fields("Value").Value
             End If
-            rs.Close()
         End If
+        rs.Close()
 
         'length of edge adjacent to arable land
         sql = "SELECT * from [Data] where [Land ID] = " & LID & " and [Parameter ID] = -10"
@@ -1342,8 +1343,8 @@ Module Export
                 EGrid.Rows.Item(ro_s).Cells.Item("Parameter").Value = "Length of edge adjacent to arable land (m)"
                 EGrid.Rows.Item(ro_s).Cells.Item("Value").Value = rs.Fields("Value").Value
             End If
-            rs.Close()
         End If
+        rs.Close()
 
         rs = Nothing
         DB.Close()
@@ -1756,6 +1757,7 @@ Module Export
             Dim size As Object = rs_1.Fields("Achieved").Value / (arable_area * 10000) * 100
             size = Math.Round(size, 1)
             EGrid.Rows.Item(row_s2).Cells.Item("Size").Value = size
+            rs_1.Close()
         End If
         rs_1 = Nothing
         DB.Close()
@@ -1815,6 +1817,7 @@ Module Export
                     Dim im As Object = rs_3.RecordCount
                     rs_3.MoveFirst()
                     Dim imp As Object = 0
+                    Dim name_written As Boolean = False
                     Do
                         imp += 1
                         'need to get actual SOLVAVO details first description of the land parcel
@@ -1825,10 +1828,10 @@ Module Export
                         End If
                         EGrid.Rows.Add()
                         Dim row_s As Object = EGrid.Rows.Count - 1
-                        ' The name is written only on the row of the first SOLVAVO record. If that
-                        ' record is skipped for a null or zero size, the assessment's rows carry
-                        ' no name.
-                        If imp = 1 Then EGrid.Rows.Item(row_s).Cells.Item("Assessment").Value = aname Else EGrid.Rows.Item(row_s).Cells.Item("Assessment").Value = ""
+                        ' The name is written only on the first row written for the assessment, so
+                        ' a first record skipped for a null or zero size does not leave the rows
+                        ' without a name.
+                        If Not name_written Then EGrid.Rows.Item(row_s).Cells.Item("Assessment").Value = aname : name_written = True Else EGrid.Rows.Item(row_s).Cells.Item("Assessment").Value = ""
 
                         EGrid.Rows.Item(row_s).Cells.Item("SOLVAVO Element").Value = get_element_name(rs_3.Fields("SOLVAVO ID").Value, 1)
                         EGrid.Rows.Item(row_s).Cells.Item("Size").Value = rs_3.Fields("SOLVAVO Size").Value
@@ -1915,6 +1918,7 @@ Module Export
                     Dim size As Object = rs_3.Fields("Achieved").Value / (arable_area * 10000) * 100
                     size = Math.Round(size, 1)
                     EGrid.Rows.Item(row_s2).Cells.Item("Size").Value = size
+                    rs_3.Close()
                 End If
                 If ic2 = ic Then Exit Do
                 rs_2.MoveNext()
@@ -1985,6 +1989,7 @@ Module Export
             Dim size As Object = rs.Fields("Achieved").Value / (arable_area * 10000) * 100
             size = Math.Round(size, 1)
             EGrid.Rows.Item(row_s2).Cells.Item("Size").Value = size
+            rs.Close()
         End If
         rs = Nothing
         DB.Close()
@@ -2031,6 +2036,7 @@ Module Export
                     Dim im As Object = rs.RecordCount
                     rs.MoveFirst()
                     Dim imp As Object = 0
+                    Dim name_written As Boolean = False
                     Do
                         imp += 1
                         'need to get actual SOLVAVO details first description of the land parcel
@@ -2041,9 +2047,9 @@ Module Export
                         End If
                         EGrid.Rows.Add()
                         Dim row_s As Object = EGrid.Rows.Count - 1
-                        ' As in the detailed version, the name appears only if the first SOLVAVO
-                        ' record has a non-zero size.
-                        If imp = 1 Then EGrid.Rows.Item(row_s).Cells.Item("Assessment").Value = aname Else EGrid.Rows.Item(row_s).Cells.Item("Assessment").Value = ""
+                        ' As in the detailed version, the name appears only on the first row written
+                        ' for the assessment.
+                        If Not name_written Then EGrid.Rows.Item(row_s).Cells.Item("Assessment").Value = aname : name_written = True Else EGrid.Rows.Item(row_s).Cells.Item("Assessment").Value = ""
                         EGrid.Rows.Item(row_s).Cells.Item("SOLVAVO Element").Value = get_element_name(rs.Fields("SOLVAVO ID").Value, 1)
                         EGrid.Rows.Item(row_s).Cells.Item("Size").Value = rs.Fields("SOLVAVO Size").Value
 20:                     If imp = im Then Exit Do
