@@ -251,14 +251,14 @@ Module Module1
         Dim cversion As Object
         Dim reloadsql As String
         Dim sd As New System.Text.StringBuilder
+        Dim db As DAO.Database = Nothing
+        Dim rsefayears As DAO.Recordset = Nothing
 
         Try
 
             If ck = 2 Then
-                Dim db As DAO.Database
                 Dim db1 As New DAO.DBEngine
                 db = db1.OpenDatabase(efadb, False, False, "MS Access;PWD=DB_PASSWORD_PLACEHOLDER")
-                Dim rsefayears As DAO.Recordset
                 reloadsql = "SELECT * from [SOLVAVO Years]"
                 rsefayears = db.OpenRecordset(reloadsql)
                 ' MoveLast is needed before RecordCount gives the full row count. An empty [SOLVAVO
@@ -375,6 +375,20 @@ Module Module1
                 End If
             End If
         Catch ex As Exception
+            If rsefayears IsNot Nothing Then
+                Try
+                    rsefayears.Close()
+                Catch
+                End Try
+                rsefayears = Nothing
+            End If
+            If db IsNot Nothing Then
+                Try
+                    db.Close()
+                Catch
+                End Try
+                db = Nothing
+            End If
             efasoft_updates = -1
             efadb_updates = -1
             impactdb_updates = -1
