@@ -111,7 +111,8 @@ Partial Module Module2
         Dim rs1 As DAO.Recordset
         Dim teltafen_only, solvavo_only As Object
         db = dbe.OpenDatabase(CStr(efadb), False, False, "MS Access;PWD=DB_PASSWORD_PLACEHOLDER")
-        strSQL = "SELECT * from [Reports content] where [RID] = " & RID
+        Try
+        strSQL = "SELECT * from [Reports content] where [RID] = " & RID & " ORDER BY [Order]"
         rs1 = db.OpenRecordset(strSQL)
 
         ' DAO counts only the rows it has visited, so MoveLast is needed before RecordCount gives
@@ -119,17 +120,13 @@ Partial Module Module2
         ' recordset raises an error.
         rs1.MoveLast()
         numplans = rs1.RecordCount
-        rs1.Close()
+        rs1.MoveFirst()
 
 
         i = 0
         For xxx = 1 To numplans Step 1
 
-            ' Content rows are fetched one by one by [Order] 1 through the row count, so every row
-            ' appears only when the Order values for this RID run from 1 without gaps. Rows with
-            ' other Order values are never listed.
-            strSQL = "SELECT * from [Reports content] where [RID] = " & RID & " and [Order] = " & xxx
-            rs1 = db.OpenRecordset(strSQL)
+            ' Content rows are read one by one from the recordset, in [Order] order.
 
             ' Mode 0 hides TeltaFen-only content and mode 2 hides SOLVAVO-only content. Any other mode
             ' shows every row.
@@ -158,14 +155,16 @@ Partial Module Module2
                 lst.SetItemChecked(CInt(i - 1), False)
             End If
 100:
-            rs1.Close()
+            rs1.MoveNext()
 
         Next xxx
+        Finally
         ' Close the database
-
+        If rs1 IsNot Nothing Then rs1.Close()
         rs1 = Nothing
         db.Close()
         db = Nothing
+        End Try
 
         If lst.Items.Count > 0 Then
             lst.SelectedIndex = 0
@@ -183,18 +182,17 @@ Partial Module Module2
 
         Dim rs1 As DAO.Recordset
         db = dbe.OpenDatabase(CStr(efadb), False, False, "MS Access;PWD=DB_PASSWORD_PLACEHOLDER")
-        strSQL = "SELECT * from [Reports]"
+        strSQL = "SELECT * from [Reports] ORDER BY [RID]"
         rs1 = db.OpenRecordset(strSQL)
         ' Query the field list
-        rs1.MoveLast()
-        numplans = rs1.RecordCount
-        rs1.Close()
+        numplans = 0
+        If Not rs1.EOF Then
+            rs1.MoveLast()
+            numplans = rs1.RecordCount
+            rs1.MoveFirst()
+        End If
         For i = 1 To numplans Step 1
-            ' Reports are fetched by RID 1 through the record count, so every report is listed
-            ' only when RIDs run from 1 without gaps. For example, with 3 rows but RIDs 1, 2 and
-            ' 4, report 4 is never shown.
-            strSQL = "SELECT * from [Reports] where [RID] = " & i
-            rs1 = db.OpenRecordset(strSQL)
+            ' Reports are read one by one from the recordset, in RID order.
             ' Same filter as the report contents: mode 0 drops TeltaFen-only reports, mode 2 drops
             ' SOLVAVO-only reports, and other modes keep all.
             If TeltaFen_Mode = 0 Then
@@ -205,8 +203,9 @@ Partial Module Module2
             End If
             lst.Items.Add(New ItemData(CStr(rs1.Fields("Report name").Value), CLng(rs1("RID").Value)))
 100:
-            rs1.Close()
+            rs1.MoveNext()
         Next i
+        rs1.Close()
 
         ' Close the database
 
