@@ -389,9 +389,9 @@ Partial Module Module2
                 rs.MoveNext()
             Next
 
-        End If
+            rs.Close()
 
-        rs.Close()
+        End If
 
         rs = Nothing
         db.Close()
@@ -664,11 +664,11 @@ finished_adding:
         rs = db.OpenRecordset(sqltext)
 
 
-        rs.MoveLast()
+        If Not rs.EOF Then rs.MoveLast()
 
         i = rs.RecordCount
 
-        rs.MoveFirst()
+        If Not rs.EOF Then rs.MoveFirst()
 
         For n = 1 To i
             sqltext2 = "SELECT * from [" & tp_string & " List] where [" & tp_string & " ID] = " & rs.Fields("Impact ID").Value
