@@ -22,9 +22,9 @@ Partial Module Module2
         rs = db.OpenRecordset(se)
         ' DAO's RecordCount is only complete once the last record has been reached, so MoveLast
         ' comes before the count and MoveFirst rewinds for the loop.
-        rs.MoveLast()
+        If Not rs.EOF Then rs.MoveLast()
         q = rs.RecordCount
-        rs.MoveFirst()
+        If q > 0 Then rs.MoveFirst()
         For i = 1 To q
             lst.Items.Add(New ItemData(rs.Fields(t & " list name").Value, rs.Fields(t & " ID").Value))
             rs.MoveNext()
@@ -55,9 +55,11 @@ Partial Module Module2
 
         t = "SELECT * from [Element-Features]" & " where MSID = " & MSID & " and [EID] = " & EID & " and [SOLVAVO Year] = " & solvavo_year
         rs = db.OpenRecordset(t)
-        rs.MoveLast()
-        q = rs.RecordCount
-        rs.MoveFirst()
+        If Not rs.EOF Then
+            rs.MoveLast()
+            q = rs.RecordCount
+            rs.MoveFirst()
+        End If
         For i = 1 To q
             lst.Items.Add(New ItemData(get_feature_name(rs.Fields.Item("FID").Value), rs.Fields.Item("FID").Value))
             rs.MoveNext()
