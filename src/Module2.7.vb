@@ -181,9 +181,9 @@ Partial Module Module2
 		
 		recordset = db.OpenRecordset(sql_statement)
 		
-        recordset.MoveLast()
+        If Not recordset.EOF Then recordset.MoveLast()
         rec_count = recordset.RecordCount
-        recordset.MoveFirst()
+        If rec_count > 0 Then recordset.MoveFirst()
 
         For i = 1 To rec_count
 			If FullSOLVAVOList = 1 Then
@@ -292,12 +292,12 @@ Partial Module Module2
 		
 		recordset = db.OpenRecordset(sql_statement)
 		
-		recordset.MoveLast()
+		If Not recordset.EOF Then recordset.MoveLast()
 		rec_count = recordset.RecordCount
-		recordset.MoveFirst()
+		If rec_count > 0 Then recordset.MoveFirst()
 		
 		i = 0
-		While 1 = 1
+		While rec_count > 0
 			i = i + 1
 			
 			If FullSOLVAVOList = 1 Then
