@@ -107,6 +107,7 @@ Partial Module Module2
         Dim RS As DAO.Recordset
         Dim recordcounter, counter
         RS = DB.OpenRecordset(DBqry)
+        If Not RS.EOF Then
         RS.MoveLast()
         counter = RS.RecordCount()
         RS.MoveFirst()
@@ -149,6 +150,7 @@ skipitall:
             If recordcounter = counter Then Exit Do
             RS.MoveNext()
         Loop
+        End If
         RS.Close()
         RS = Nothing
         DB.Close()
