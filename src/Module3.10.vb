@@ -88,7 +88,7 @@ Conn:
         If Sr.EOF = True Then
             writer.WriteLine("<p>None</p>")
             Sr.Close()
-            GoTo next_tp2
+            GoTo next_section
         End If
         writer.WriteLine("<table class=table1>")
         writer.WriteLine("<tbody>")
@@ -189,11 +189,13 @@ Conn4:
         writer.WriteLine("</tr>")
 
 Conn5:
+        Sr.Close()
         If i <> lst.Items.Count - 1 Then GoTo Conn4
 
 next_tp2:
         writer.WriteLine("</tbody>")
         writer.WriteLine("</table>")
+next_section:
 
         ' Repeats until all three sections have been written.
         If i2 <> 3 Then GoTo Conn
