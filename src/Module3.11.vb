@@ -100,9 +100,9 @@ nexti:
 
                     Next itemp
 
-                    tempRecordSet1.Close()
-
                 End If
+
+                tempRecordSet1.Close()
 
                 If AIDMAX = asslst.Items.Count - 1 Then Exit Do
 
@@ -171,7 +171,7 @@ nexti:
                             tempRecordSet1.Close()
                         Else
                             TID = tempRecordSet1.Fields("TID").Value
-                            If m <> TID Then GoTo nextn
+                            If m <> TID Then tempRecordSet1.Close() : GoTo nextn
                             IID = tempRecordSet1.Fields("IID").Value
                             itemp = impact_level_grp * 100
                             sneg = tempRecordSet1.Fields("Sneg").Value
@@ -192,10 +192,9 @@ nextn:
                     If AIDMAX = lst.Items.Count - 1 Then Exit Do
 
                 Loop
+                writer.WriteLine("</tbody>")
+                writer.WriteLine("</table>")
             End If
-
-            writer.WriteLine("</tbody>")
-            writer.WriteLine("</table>")
 
             If m = 3 Then Exit Do
 
