@@ -46,6 +46,7 @@ Partial Module Module3
         ' example, 40% gives 90 - 36 = 54, with a spacer of 46.
         _re_old_value = 90 - T_percent / 100 * 90
         _re_old_value = Math.Round(_re_old_value, 0)
+        If _re_old_value < 0 Then _re_old_value = 0
         width_value = 100 - _re_old_value
         width_value = Math.Round(width_value, 0)
 
