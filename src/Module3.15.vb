@@ -134,6 +134,7 @@ Partial Module Module3
         If current_MSID <> 0 Then qdf.Parameters("pSolvavoYear").Value = solvavo_year
         rst11 = qdf.OpenRecordset()
         ''
+        If Not (rst11.BOF And rst11.EOF) Then
         rst11.MoveLast()
         rec_count = rst11.RecordCount
         rst11.MoveFirst()
@@ -153,6 +154,7 @@ Partial Module Module3
             If counter = rec_count Then Exit Do
             rst11.MoveNext()
         Loop
+        End If
         rst11.Close()
         rst11 = Nothing
         qdf.Close()
