@@ -55,13 +55,13 @@ Partial Module Module3
             recs = db.OpenRecordset(s)
             ' A DAO recordset reports its full RecordCount only once the last record has been
             ' reached. That is why MoveLast comes first and MoveFirst then rewinds.
-            recs.MoveLast(0)
+            If Not recs.EOF Then recs.MoveLast(0)
             Dim cnt = recs.RecordCount
-            recs.MoveFirst()
+            If cnt > 0 Then recs.MoveFirst()
             Dim i = 0
             ' The loop ends on the counter instead of EOF. With cnt = 5, the fifth pass exits
             ' before MoveNext, so the cursor never moves past the last record.
-            Do
+            Do While i < cnt
 
                 i = i + 1
 
@@ -140,11 +140,11 @@ Partial Module Module3
             ' as the section argument.
             s = "SELECT * from [BD List]"
             recs = db.OpenRecordset(s)
-            recs.MoveLast(0)
+            If Not recs.EOF Then recs.MoveLast(0)
             cnt = recs.RecordCount
-            recs.MoveFirst()
+            If cnt > 0 Then recs.MoveFirst()
             i = 0
-            Do
+            Do While i < cnt
 
                 i = i + 1
 
@@ -211,11 +211,11 @@ Partial Module Module3
             ' argument.
             s = "SELECT * from [MG List]"
             recs = db.OpenRecordset(s)
-            recs.MoveLast(0)
+            If Not recs.EOF Then recs.MoveLast(0)
             cnt = recs.RecordCount
-            recs.MoveFirst()
+            If cnt > 0 Then recs.MoveFirst()
             i = 0
-            Do
+            Do While i < cnt
 
                 i = i + 1
 
