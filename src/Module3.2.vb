@@ -17,8 +17,10 @@ Partial Module Module3
         Dim counter As Object
         engine = New DAO.DBEngine
         db = engine.OpenDatabase(Module1.efadb, False, False, "MS Access;PWD=<password>")
+        Try
         sqlr = "SELECT * from [Map-Refs] where [MapID] = " & MapID
         solvavoMapRefs = db.OpenRecordset(sqlr)
+        If solvavoMapRefs.EOF Then Exit Sub
         ' DAO only reports the full RecordCount after moving to the last record. MoveFirst then
         ' rewinds before the loop reads anything.
         solvavoMapRefs.MoveLast()
@@ -54,7 +56,7 @@ Partial Module Module3
                 citation = citation & ")"
             End If
             ' A record with no Document type is formatted as a journal article.
-            If IsDBNull(solvavoMapBiblio.Fields("Document type").Value) Or solvavoMapBiblio.Fields("Document type").Value = "Journal Article" Then
+            If IsDBNull(solvavoMapBiblio.Fields("Document type").Value) OrElse solvavoMapBiblio.Fields("Document type").Value = "Journal Article" Then
                 If Not IsDBNull(solvavoMapBiblio.Fields("Title").Value) Then
                     If citation <> "" Then citation = citation & " "
                     citation = citation & solvavoMapBiblio.Fields("Title").Value & "."
@@ -141,11 +143,13 @@ Partial Module Module3
             If counter = MaxRecs Then Exit Do
             solvavoMapRefs.MoveNext()
         Loop
-        solvavoMapRefs.Close()
+        Finally
+        If solvavoMapRefs IsNot Nothing Then solvavoMapRefs.Close()
         db.Close()
         db = Nothing
         solvavoMapBiblio = Nothing
         solvavoMapRefs = Nothing
+        End Try
     End Sub
 
 End Module
