@@ -25,6 +25,7 @@ Partial Module Module3
         rs = database.OpenRecordset(SQL_string)
         ' An empty Features table writes no list items.
         If rs.EOF Then
+            writer.WriteLine("</ul>")
             rs.Close()
         Else
             ' DAO only counts rows that have been visited, so moving to the last row is needed
@@ -133,6 +134,8 @@ skip_feature:
                 End If
                 If irow = igrid.Rows.Count - 1 Then Exit Do
             Loop
+            writer.WriteLine("</td>")
+            writer.WriteLine("</tr>")
             If row1 = rowscount1 Then Exit Do ' reached end of features
         Loop
 no_features:
