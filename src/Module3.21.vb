@@ -66,7 +66,9 @@ Partial Module Module3
 
         Dim x, record_count 'variables
         ' x is set only once, before the loop. Limits from every record therefore go into one
-        ' paragraph, and its closing tag is written after the loop.
+        ' paragraph, and its closing tag is written after the loop. With buffers rows, each
+        ' regulatory context line first closes an open paragraph and sets x to 2: the next limit
+        ' opens a new paragraph, and the fallback text is not written.
         x = 0
         record_count = 0
         Do
@@ -74,12 +76,20 @@ Partial Module Module3
             record_count = record_count + 1
 
             If rec_count = 1 Then
+                If x = 1 Then
+                    writer.WriteLine("</p>")
+                    x = 2
+                End If
                 writer.WriteLine("<p>Regulatory context: " & parameter_class_from_ID(rs.Fields.Item("PID").Value, rs.Fields.Item("CID").Value, 1) & "</p>")
             End If
 
             If Not IsDBNull(rs.Fields.Item("Min width").Value) Then
-
-                writer.WriteLine("<p>Minimum width: " & rs.Fields.Item("Min width").Value & "m")
+                If x = 1 Then
+                    writer.WriteLine("<br>")
+                Else
+                    writer.WriteLine("<p>")
+                End If
+                writer.WriteLine("Minimum width: " & rs.Fields.Item("Min width").Value & "m")
                 x = 1
 
             End If
@@ -181,7 +191,7 @@ Partial Module Module3
         ' instead.
         If x = 1 Then
             writer.WriteLine("</p>")
-        Else
+        ElseIf x = 0 Then
             writer.WriteLine("<p>No dimension limits</p>")
         End If
 
