@@ -118,7 +118,7 @@ Partial Module Module3
 
         writer.WriteLine("<li>Impact scoring: In the event that a 'Basic' level of detail is selected (or not all data are entered in an 'Advanced' setting) a potential range of impacts is possible (accounting for gaps in data). In order to calculate a single impact score to be displayed, a single value needs to be used. The value to be used can be set here: i.e. calculated using Worst, Best or Average case data.</li>")
 
-        writer.WriteLine("<li>Grouping: When creating " & definition_link("land and features", 3) & " on the farm (in the Land and Feature Manager) you can choose to group them. This file creation wizard can set up the initial grouping using the options presented here, i.e. a 'Single' group or grouped by 'feature type'. Groupings can be amended later if necessary.</li>")
+        writer.WriteLine("<li>Grouping: When creating " & definition_link("land and features", 2) & " on the farm (in the Land and Feature Manager) you can choose to group them. This file creation wizard can set up the initial grouping using the options presented here, i.e. a 'Single' group or grouped by 'feature type'. Groupings can be amended later if necessary.</li>")
 
         writer.WriteLine("</ol>")
 
