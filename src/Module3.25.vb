@@ -32,7 +32,7 @@ Partial Module Module3
       writer.WriteLine("</td>")
       writer.WriteLine("<td class=txt style=""width: 215px"">")
       writer.WriteLine("<a href=""qqq""><img alt=""TeltaFen Project: http://partner-project.example/"" style=""border: 0px; width: 215px; height: 64px;"" src=""graphics/TeltaFen_logo_png_trans.png""></a>")
-      writer.WriteLine("<td>")
+      writer.WriteLine("</td>")
       writer.WriteLine("</tr>")
       writer.WriteLine("</tbody>")
       writer.WriteLine("</table>")
