@@ -61,6 +61,7 @@ Partial Module Module3
                     rs_fm_2.MoveFirst()
                     Dim i As Object
                     i = 0
+                    Dim name_written As Boolean = False
 
                     Do
                         i = i + 1
@@ -73,11 +74,12 @@ Partial Module Module3
 
                             Else
                                 writer.WriteLine("<tr>")
-                                ' The assessment name is written only in the row for its first
-                                ' record. Later rows leave that cell blank so they read as one
+                                ' The assessment name is written only in the first row written
+                                ' for it. Later rows leave that cell blank so they read as one
                                 ' group.
-                                If i = 1 Then
+                                If Not name_written Then
                                     writer.WriteLine("<td class=s1>" & assessment_name & "</td>")
+                                    name_written = True
                                 Else
                                     writer.WriteLine("<td class=s1></td>")
                                 End If
@@ -201,6 +203,7 @@ Partial Module Module3
             writer.WriteLine("</tr>")
             writer.WriteLine("</tbody>")
             writer.WriteLine("</table>")
+            rs_fm_2.Close()
 
         End If
         rs_fm_2 = Nothing
