@@ -272,6 +272,7 @@ skip_me:
                 WS.MoveNext()
             Loop
         End If
+        WS.Close()
 
         SQL = "SELECT * from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [FID] = " & FID & " and [vPID] = " & PID
         WS = DB.OpenRecordset(SQL)
