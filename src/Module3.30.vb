@@ -12,6 +12,7 @@ Partial Module Module3
         'Open database
         Dim dbEngineF As New DAO.DBEngine
         Dim FMdb As DAO.Database = dbEngineF.OpenDatabase(current_fmdb, False, False)
+        Try
 
         Dim str As String = "SELECT * from [Assessments]"
         Dim ASSrs As DAO.Recordset = FMdb.OpenRecordset(str)
@@ -56,6 +57,7 @@ Partial Module Module3
                     Dim EFAcount = EFASSrs.RecordCount()
                     EFASSrs.MoveFirst()
                     Dim EFAcounter = 0
+                    Dim name_written As Boolean = False
                     Do
                         EFAcounter = EFAcounter + 1
                         ' An SOLVAVO with a null or zero size gets no row. The counter still goes up,
@@ -66,11 +68,12 @@ Partial Module Module3
                         Else
                             'Start print EFAs
                             writer.WriteLine("<tr>")
-                            ' Only the first SOLVAVO record of an assessment shows its name. Later
+                            ' Only the first row written for an assessment shows its name. Later
                             ' rows get an empty first cell, so one assessment's rows read as a
                             ' group.
-                            If (EFAcounter = 1) Then
+                            If Not name_written Then
                                 writer.WriteLine("<td class=s1>" & ass_name & "</td>")
+                                name_written = True
                             Else
                                 writer.WriteLine("<td class=s1>" & "</td>")
                             End If
@@ -84,6 +87,7 @@ Partial Module Module3
 
                             ' The same MoveLast/MoveFirst step gives the feature count that ends
                             ' the loop below.
+                            If Not FEASSrs.EOF Then
                             FEASSrs.MoveLast()
                             Dim FEAScount = FEASSrs.RecordCount()
                             FEASSrs.MoveFirst()
@@ -150,6 +154,7 @@ Partial Module Module3
                                 End If
                                 FEASSrs.MoveNext()
                             Loop
+                            End If
                             FEASSrs.Close()
 
                             writer.WriteLine("</td>")
@@ -190,6 +195,7 @@ Partial Module Module3
                     ' 5, shown to one decimal place.
                     Dim percent_area = EFASSrs.Fields("Achieved").Value / (arable_area * 10000) * 100
                     percent_area = Math.Round(percent_area, 1)
+                    EFASSrs.Close()
                     writer.WriteLine("<td class=s1>" & percent_area & "%" & "</td>")
                     writer.WriteLine("<td class=s1>" & "</td>")
                     writer.WriteLine("</tr>")
@@ -211,8 +217,10 @@ Partial Module Module3
 
         'Clean up
         EFASSrs = Nothing
+        Finally
         FMdb.Close()
         FMdb = Nothing
+        End Try
         '### Assessments END ###
 
 
