@@ -77,7 +77,7 @@ Partial Module Module3
 
             ' A zero value leaves the row out, so a zero measurement looks the same as a missing
             ' one. The same rule applies to width, length, number and height.
-            If Not mydaorecc.Fields("Value").Value = 0 Then
+            If Not IsDBNull(mydaorecc.Fields("Value").Value) AndAlso Not mydaorecc.Fields("Value").Value = 0 Then
 
                 writer.WriteLine("<tr>")
                 writer.WriteLine("<td class=s1>" & "Area (m²)" & "</td>")
@@ -85,14 +85,14 @@ Partial Module Module3
                 writer.WriteLine("<td class=s1>" & mydaorecc.Fields("Value").Value & "</td>")
                 writer.WriteLine("</tr>")
             End If
-            mydaorecc.Close()
         End If
+        mydaorecc.Close()
 
         ''width
         sql = "SELECT * from [Data] where [Land ID] = " & CLng(LID) & " and [Parameter ID] = -5"
         mydaorecc = my_dbdao.OpenRecordset(sql)
         If Not mydaorecc.EOF Then
-            If Not mydaorecc.Fields("Value").Value = 0 Then
+            If Not IsDBNull(mydaorecc.Fields("Value").Value) AndAlso Not mydaorecc.Fields("Value").Value = 0 Then
 
 
                 writer.WriteLine("<tr>")
@@ -101,49 +101,49 @@ Partial Module Module3
                 writer.WriteLine("<td class=s1>" & mydaorecc.Fields("Value").Value & "</td>")
                 writer.WriteLine("</tr>")
             End If
-            mydaorecc.Close()
         End If
+        mydaorecc.Close()
         'length
         sql = "SELECT * from [Data] where [Land ID] = " & CLng(LID) & " and [Parameter ID] = -6"
         mydaorecc = my_dbdao.OpenRecordset(sql)
         If Not mydaorecc.EOF Then
-            If Not mydaorecc.Fields("Value").Value = 0 Then
+            If Not IsDBNull(mydaorecc.Fields("Value").Value) AndAlso Not mydaorecc.Fields("Value").Value = 0 Then
                 writer.WriteLine("<tr>")
                 writer.WriteLine("<td class=s1>" & "Length (m)" & "</td>")
 
                 writer.WriteLine("<td class=s1>" & mydaorecc.Fields("Value").Value & "</td>")
                 writer.WriteLine("</tr>")
             End If
-            mydaorecc.Close()
         End If
+        mydaorecc.Close()
 
         '' Number
         sql = "SELECT * from [Data] where [Land ID] = " & CLng(LID) & " and [Parameter ID] = -7"
         mydaorecc = my_dbdao.OpenRecordset(sql)
         If Not mydaorecc.EOF Then
-            If Not mydaorecc.Fields("Value").Value = 0 Then
+            If Not IsDBNull(mydaorecc.Fields("Value").Value) AndAlso Not mydaorecc.Fields("Value").Value = 0 Then
                 writer.WriteLine("<tr>")
                 writer.WriteLine("<td class=s1>" & "Number" & "</td>")
 
                 writer.WriteLine("<td class=s1>" & mydaorecc.Fields("Value").Value & "</td>")
                 writer.WriteLine("</tr>")
             End If
-            mydaorecc.Close()
         End If
+        mydaorecc.Close()
 
         ''height
         sql = "SELECT * from [Data] where [Land ID] = " & CLng(LID) & " and [Parameter ID] = -8"
         mydaorecc = my_dbdao.OpenRecordset(sql)
         If Not mydaorecc.EOF Then
-            If Not mydaorecc.Fields("Value").Value = 0 Then
+            If Not IsDBNull(mydaorecc.Fields("Value").Value) AndAlso Not mydaorecc.Fields("Value").Value = 0 Then
                 writer.WriteLine("<tr>")
                 writer.WriteLine("<td class=s1>" & "Height (m)" & "</td>")
 
                 writer.WriteLine("<td class=s1>" & mydaorecc.Fields("Value").Value & "</td>")
                 writer.WriteLine("</tr>")
             End If
-            mydaorecc.Close()
         End If
+        mydaorecc.Close()
 
         ' Any positive mode adds the distance and edge rows. At zero or below, the table ends
         ' after height.
@@ -162,8 +162,8 @@ Partial Module Module3
                         writer.WriteLine("</tr>")
                     End If
                 End If
-                mydaorecc.Close()
             End If
+            mydaorecc.Close()
 
 
 
@@ -179,8 +179,8 @@ Partial Module Module3
                         writer.WriteLine("</tr>")
                     End If
                 End If
-                mydaorecc.Close()
             End If
+            mydaorecc.Close()
 
 
         End If
