@@ -172,6 +172,7 @@ SKIP:
                         Loop
 
                         If impact_type_count = 0 Then
+                            rs_lookups.Close()
                             GoTo SKIP2
                         End If
                         ' This heading appears only for a single-parameter report, and at most
