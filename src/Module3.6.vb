@@ -26,6 +26,7 @@ Module Module3
         End If
 
         dbe = New DBEngine
+        Try
         solvavo_db = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
         landdb = dbe.OpenDatabase(current_fmdb, False, False)
 
@@ -192,6 +193,7 @@ Module Module3
                 small_feature_cover_percent = 0
                 sql = "SELECT * from [Feature-SNH] where [SNHID] = " & CLng(rsil.Fields("SNHID").Value)
                 rs2 = solvavo_db.OpenRecordset(sql)
+                If Not rs2.EOF Then
                 rs2.MoveLast()
                 feature_count = rs2.RecordCount
 
@@ -228,11 +230,11 @@ Module Module3
                             land_size = 0
                             size = 0
                             selected_IDentifier = 9
-                            ' Size -4 is used first. Size -5 is used only when -4 gives zero.
+                            ' Size -4 is used first. Only when -4 gives zero is the area width (-5) times length (-6).
                             land_size = get_land_size(rsLand.Fields("Land ID").Value, -4) 'preferred
                             If CDbl(land_size) = 0 Then
                                 size = get_land_size(rsLand.Fields("Land ID").Value, -5) 'acceptable
-                                selected_IDentifier = get_land_size(rsLand.Fields("Land ID").Value, -5)
+                                selected_IDentifier = get_land_size(rsLand.Fields("Land ID").Value, -6)
                                 land_size = selected_IDentifier * size
                             End If
                             small_feature_area = small_feature_area + land_size
@@ -248,6 +250,7 @@ Module Module3
                     If rx = feature_count Then Exit Do
                     rs2.MoveNext()
                 Loop
+                End If
 
                 rs2.Close()
                 ' SNHID 5 never counts as less than arable_area.
@@ -338,10 +341,12 @@ end_task:
         rs2 = Nothing
         rsil = Nothing
 
-        landdb.Close()
-        solvavo_db.Close()
+        Finally
+        If landdb IsNot Nothing Then landdb.Close()
+        If solvavo_db IsNot Nothing Then solvavo_db.Close()
         landdb = Nothing
         solvavo_db = Nothing
+        End Try
 
     End Sub
 

@@ -48,7 +48,8 @@ Public Class LandManagerPagesTests
     ''' <summary>
     ''' A 6 m by 400 m strip (2400 m²) on fine soil with over 600 mm of rain: the shipped risk
     ''' factor scores fine soil 3, a bar of 3 x 90% of the 100 that a score per m² can reach; the
-    ''' TeltaFen service is 0.8 (fine soil) + 2 (rain), 0.672 for the strip's 0.24 ha.
+    ''' TeltaFen service is 0.8 (fine soil) + 2 (rain), 0.672 for the strip's 0.24 ha. Its habitat
+    ''' (2400 m² of the farm's 50 ha) gives a Shannon index of -0.0048 ln 0.0048 = 0.0256.
     ''' </summary>
     <Fact>
     Public Sub The_impact_pages_show_the_impacts_computed_for_the_land_and_the_farm()
@@ -67,6 +68,7 @@ Public Class LandManagerPagesTests
             Dim farm = File.ReadAllText(TestDir & "/impact_TeltaFen.htm")
             Assert.Contains("All features on the farm", farm)
             Assert.Contains("Habitat diversity (as % of maximum)", farm)
+            Assert.Contains("<td class=s1>0.0256</td>", farm)
         End Using
     End Sub
 
