@@ -91,13 +91,12 @@ Partial Module Module3
             sSQL = "SELECT * from [Feature-SNH] where [SNHID] = " & CLng(SNHrs.Fields("SNHID").Value)
 
             SNHFeaturers = landcoverdb.OpenRecordset(sSQL)
-            ' Each SNH needs at least one [Feature-SNH] row; an empty recordset makes MoveLast
-            ' fail.
-            SNHFeaturers.MoveLast()
+            ' An SNH with no [Feature-SNH] rows skips the loop below and adds no area.
+            If Not SNHFeaturers.EOF Then SNHFeaturers.MoveLast()
 
             Dim number_of_SNH_in_land_cover As Object = SNHFeaturers.RecordCount
 
-            SNHFeaturers.MoveFirst()
+            If number_of_SNH_in_land_cover > 0 Then SNHFeaturers.MoveFirst()
 
             Dim sSQL_current_land As String
 
@@ -108,7 +107,7 @@ Partial Module Module3
 
             Dim feature_ID As Object
 
-            While True
+            While count_SNH < number_of_SNH_in_land_cover
 
                 count_SNH = count_SNH + 1
 
@@ -150,11 +149,12 @@ Partial Module Module3
 
                             cropland_buffer = get_land_size(Landrs.Fields("Land ID").Value, -4)
 
-                            ' The -5 sizes are used only when the -4 size comes back as zero.
+                            ' Only when the -4 size comes back as zero is the area taken as the -5 width
+                            ' times the -6 length.
                             If CDbl(cropland_buffer) = 0 Then
-                                core_buffer = get_land_size(Landrs.Fields("Land ID").Value, -5)
+                                core_buffer = get_land_size(Landrs.Fields("Land ID").Value, -6)
                                 width = get_land_size(Landrs.Fields("Land ID").Value, -5)
-                                cropland_buffer = width + core_buffer
+                                cropland_buffer = width * core_buffer
                             End If
 
                             current_core_area = current_core_area + cropland_buffer
@@ -169,9 +169,9 @@ Partial Module Module3
 
                     End While
 
-                    Landrs.Close()
-
                 End If
+
+                Landrs.Close()
 
                 If count_SNH = number_of_SNH_in_land_cover Then
                     Exit While
