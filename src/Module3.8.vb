@@ -95,6 +95,8 @@ Partial Module Module3
                 j = j + 1
                 If tp2 = 1 Then
                     sql = "SELECT * from [Impact (aggregated)] where [LID] = " & Val(LID) & " and [TID] = " & TID & " and [Level] = " & j
+                ElseIf tp2 = 4 Then
+                    sql = "SELECT * from [Impact (aggregated) Group] where [AID] = " & Val(AID) & " and [TID] = " & TID & " and [Level] = " & j
                 Else
                     sql = "SELECT * from [Impact (aggregated) Group] where [GID] = " & Val(GID) & " and [TID] = " & TID & " and [Level] = " & j
                 End If
