@@ -23,6 +23,7 @@ Partial Module Module3
         Dim q As String
         Dim i, authors, dl, zzz
         Dim y = -1
+        Try
         Do
             y = y + 1
             ' The item's s value must convert with CInt, so it has to be a whole number that can
@@ -57,7 +58,7 @@ Partial Module Module3
                 authors = authors & ")"
             End If
             ' A row with no Document type is formatted as a journal article.
-            If IsDBNull(rs.Fields("Document type").Value) = True Or rs.Fields("Document type").Value = "Journal Article" Then
+            If IsDBNull(rs.Fields("Document type").Value) = True OrElse rs.Fields("Document type").Value = "Journal Article" Then
                 If IsDBNull(rs.Fields("Title").Value) = False Then
                     If authors <> "" Then
                         authors = authors & " "
@@ -182,7 +183,9 @@ Partial Module Module3
             ' check.
             If y = lst.Items.Count - 1 Then Exit Do
         Loop
-        db.Close()
+        Finally
+            db.Close()
+        End Try
         db = Nothing
         rs = Nothing
     End Sub
