@@ -187,12 +187,12 @@ Partial Module Module4
 
             ' MoveLast is needed before RecordCount, because a DAO dynaset only counts the
             ' records it has visited; MoveFirst then returns to the first row for the loop.
-            rs2.MoveLast()
+            If Not rs2.EOF Then rs2.MoveLast()
             last = rs2.RecordCount
-            rs2.MoveFirst()
+            If last > 0 Then rs2.MoveFirst()
 
             len_ = 0
-            Do
+            Do While len_ < last
                 len_ = len_ + 1
 
                 Dim temp As Object = ""
@@ -282,7 +282,7 @@ Partial Module Module4
 
 
         ' Only the exact text "Y" counts as adjacent. Any other stored value returns False.
-        If rs2.Fields("Arable Adjacent").Value = "Y" Then
+        If Not IsDBNull(rs2.Fields("Arable Adjacent").Value) AndAlso rs2.Fields("Arable Adjacent").Value = "Y" Then
             element_must_be_adjacent_to_arable = True
         Else
             element_must_be_adjacent_to_arable = False
