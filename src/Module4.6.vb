@@ -542,13 +542,13 @@ Partial Module Module4
         End If
 
         oRs = oDB.OpenRecordset(sSQL)
-        If oRs.EOF Then
+        If oRs.EOF OrElse IsDBNull(oRs.Fields(0).Value) Then
             oRs.Close()
 
         Else
             If (tp = 1) Then
-                ' With no matching score rows MAX and MIN give Null, and assigning that Null to
-                ' the Double raises a conversion error instead of returning 0.
+                ' With no matching score rows MAX and MIN give Null, which the check above
+                ' turns into a return of 0.
                 MaxVal = oRs.Fields("MaxVal").Value
             End If
             If (tp = 2) Then
