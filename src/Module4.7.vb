@@ -440,8 +440,8 @@ Endpoint:
     End Function
 
     ''' <summary>
-    ''' With no classes for PID, MoveLast on the empty recordset raises an error instead of
-    ''' returning 0.
+    ''' With no classes for PID, MoveLast is skipped on the empty recordset and 0 is
+    ''' returned.
     ''' </summary>
     Function get_class_count(ByVal PID) As Object
         'function returns the number of classes available for the given parameter
@@ -462,7 +462,7 @@ Endpoint:
 
         rs = db.OpenRecordset(srchstr)
         ' MoveLast is needed for RecordCount to count every class, not just the first.
-        rs.MoveLast()
+        If Not rs.EOF Then rs.MoveLast()
         temp = rs.RecordCount
         recid = temp
         rs.Close()
