@@ -20,12 +20,15 @@ Partial Module Module4
             sqlstr = "SELECT * from [Version] where [Version type] = '" & Replace(CStr(vtp), "'", "''") & "' and [SOLVAVO Year] = " & Val(solvavo_year)
         End If
         rs = mydb.OpenRecordset(sqlstr)
-        ' Only the first matching row is read. With no match, DAO raises an error.
-        vers = rs.Fields("Version").Value
-        rs.Close()
-        rs = Nothing
-        mydb.Close()
-        mydb = Nothing
+        Try
+            ' Only the first matching row is read. With no match, DAO raises an error.
+            vers = rs.Fields("Version").Value
+        Finally
+            rs.Close()
+            rs = Nothing
+            mydb.Close()
+            mydb = Nothing
+        End Try
         Return (vers)
     End Function
 
@@ -39,11 +42,14 @@ Partial Module Module4
         mydb = dbengine.OpenDatabase(nuts3db, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
         sqlstr = "SELECT * from [Version] where [Version type] = '" & Replace(CStr(vtp), "'", "''") & "'"
         rs = mydb.OpenRecordset(sqlstr)
-        vers = rs.Fields("Version").Value
-        rs.Close()
-        rs = Nothing
-        mydb.Close()
-        mydb = Nothing
+        Try
+            vers = rs.Fields("Version").Value
+        Finally
+            rs.Close()
+            rs = Nothing
+            mydb.Close()
+            mydb = Nothing
+        End Try
         Return (vers)
     End Function
 
