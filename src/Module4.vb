@@ -517,9 +517,8 @@ Partial Module Module4
 
         rs = db.OpenRecordset(sSQL)
 
-        ' A map value outside every range leaves no current record, and reading CID then raises a
-        ' DAO error.
-        convert_to_class = rs.Fields("CID").Value
+        ' A map value outside every range leaves no current record, so Nothing is returned.
+        If Not rs.EOF Then convert_to_class = rs.Fields("CID").Value
 
         rs.Close()
         rs = Nothing
