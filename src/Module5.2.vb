@@ -235,18 +235,19 @@ Partial Module Module5
 
                                                             'add impact icon/link
                                                             last_col_ind_prev3 = last_col_ind_prev3 + 1
-                                                            ' Each class placed advances the group pointer in
-                                                            ' the same way, so the next group starts to the
-                                                            ' right of these classes.
+                                                            ' Each class placed advances the group and division
+                                                            ' pointers in the same way, so the next group or
+                                                            ' division starts to the right of these classes.
                                                             last_col_ind_prev2 = last_col_ind_prev2 + 1
+                                                            last_col_ind_prev = last_col_ind_prev + 1
                                                             If last_col_ind_prev3 > (IHGrid.Columns.Count - 1) Then
                                                                 IHGrid.Columns.Add("", "")
                                                                 last_col_ind_prev3 = IHGrid.Columns.Count - 1
                                                             End If
                                                             IHGrid.Rows(3).Cells.Item(last_col_ind_prev3).Value = rs_cls.Fields(sect_abrev & " Class ID").Value
 
-                                                            rs_impcls.Close()
                                                         End If
+                                                        rs_impcls.Close()
                                                         If cls_idx = nrcls Then Exit Do
 
                                                         rs_cls.MoveNext()
@@ -255,8 +256,8 @@ Partial Module Module5
 
                                                 End If
                                             End If
-                                            rs_impgrp.Close()
                                         End If
+                                        rs_impgrp.Close()
 
                                         If grp_idx = nrgrp Then Exit Do
 
@@ -265,8 +266,8 @@ Partial Module Module5
                                     rs_grp.Close()
 
                                 End If
-                                rs_impdiv.Close()
                             End If
+                            rs_impdiv.Close()
 
                             If div_idx = nrdiv Then Exit Do
 
@@ -276,8 +277,8 @@ Partial Module Module5
 
                     End If
                 End If
-                rs_imp.Close()
             End If
+            rs_imp.Close()
 
             If sect_idx = nrsect Then Exit Do
 
