@@ -75,7 +75,7 @@ Module Module5
         myRs = daoDb.OpenRecordset(sWhere)
         If myRs.EOF = True Then
             myRs.Close()
-            TeltaFen_SE_Baseline = default_TeltaFen_SE_Baseline
+            get_TeltaFen_SE_Baseline = default_TeltaFen_SE_Baseline
         Else
             ' With duplicate rows, the row positioned last is read. A null value leaves the result
             ' Nothing.

@@ -155,6 +155,11 @@ Public Class LandManagerTests
     Public Sub An_old_version_farm_file_is_upgraded_on_open()
         Dim old = NewFarmFile("old")
         MakeVersion7(old)
+        ' a file without a stored TeltaFen SE baseline takes the default one
+        Using c As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & old)
+            c.Open()
+            Call New Mono.Data.Sqlite.SqliteCommand("DELETE FROM [Settings] WHERE [Setting] = 'TeltaFen_SE_Baseline'", c).ExecuteNonQuery()
+        End Using
         Dim upgraded = Path.Combine(Path.GetDirectoryName(old), "upgraded.solvavo")
         current_fmdb = NewFarmFile()
         Using lfm As New frmLandManager, answers As New Answers(old.Replace("\", "/"), "Yes", "OK", upgraded.Replace("\", "/"))
@@ -164,6 +169,7 @@ Public Class LandManagerTests
             Assert.Equal(upgraded, lfm.ToolStripStatusLabel1.Text)
         End Using
         Assert.Equal(upgraded, current_fmdb)
+        Assert.Equal(default_TeltaFen_SE_Baseline, TeltaFen_SE_Baseline)
         Assert.Equal(8, CInt(get_version(upgraded)))
         Assert.Equal(7, CInt(get_version(old)))
     End Sub
