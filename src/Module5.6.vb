@@ -34,7 +34,7 @@ Module Module5
         ' becomes 'Farmer''s strip'.
         szSQL = "SELECT * from [Groups] where [Group name] = '" & Replace(gname, "'", "''") & "'"
         rs = db.OpenRecordset(szSQL)
-        get_group_ID_from_name = rs.Fields("Group ID").Value
+        If Not rs.EOF Then get_group_ID_from_name = rs.Fields("Group ID").Value
         rs.Close()
         rs = Nothing
         db.Close()
@@ -73,7 +73,7 @@ Module Module5
         db = dbE.OpenDatabase(current_fmdb)
         szSQL = "SELECT * from [Land] where [Land name] = '" & Replace(Lname, "'", "''") & "'"
         rs = db.OpenRecordset(szSQL)
-        get_land_ID_from_name = rs.Fields("Land ID").Value
+        If Not rs.EOF Then get_land_ID_from_name = rs.Fields("Land ID").Value
         rs.Close()
         rs = Nothing
         db.Close()
@@ -91,7 +91,7 @@ Module Module5
         db = dbE.OpenDatabase(current_fmdb)
         szSQL = "SELECT * from [Ranking List] where [Ranking name] = '" & Replace(aname, "'", "''") & "'"
         rs = db.OpenRecordset(szSQL)
-        get_rank_ID_from_name = rs.Fields("RID").Value
+        If Not rs.EOF Then get_rank_ID_from_name = rs.Fields("RID").Value
         rs.Close()
         rs = Nothing
         db.Close()
