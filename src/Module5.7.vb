@@ -342,6 +342,8 @@ NEXT_LAND_NAME:
                     flat = True
                     dgrp.Close()
                     GoTo EXIT_FUNCTION
+                Else
+                    dgrp.Close()
                 End If
             Else
 
@@ -359,7 +361,7 @@ NEXT_LAND_NAME:
                     dgrp.Close()
                     GoTo EXIT_FUNCTION
                 Else
-
+                    dgrp.Close()
                 End If
             Else
 
