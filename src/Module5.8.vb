@@ -51,6 +51,7 @@ Module Module5
                     rs2.Close()
                     Exit Do
                 End If
+                rs2.Close()
 
                 ' Stop on the counter rather than EOF, so MoveNext is never called past the last
                 ' parcel.
@@ -116,6 +117,7 @@ Module Module5
             If rs.EOF = True Then
                 Exit Do
             End If
+            rs.Close()
         Loop
 
         ' The empty recordset from the last probe receives the new row.
