@@ -13,9 +13,9 @@ Partial Module Module5
         Dim new_value
         Dim old_value
 
-        ' Parameter IDs of -4 and below hold the stored land sizes whose decimal separator is
-        ' unified here.
-        database_E = "SELECT * from " & "[Data]" & " where " & "[Parameter ID] <= -4"
+        ' Parameter IDs of -4 and below, apart from the version and mode rows (-100, -101 and
+        ' -200), hold the stored land sizes whose decimal separator is unified here.
+        database_E = "SELECT * from " & "[Data]" & " where " & "[Parameter ID] <= -4 and [Parameter ID] not in (-100, -101, -200)"
         Dim rs_E As DAO.Recordset
         rs_E = db_H.OpenRecordset(database_E)
         If rs_E.EOF = True Then
@@ -154,6 +154,8 @@ A:
                             End If
 
                             rs_B3.Delete()
+                            rs_B3.Close()
+                            qd_B3.Close()
                             ' Restarting at A reopens this assessment's SOLVAVO rows, so the deleted
                             ' row is gone from the count and the sum starts again at zero; c is
                             ' not incremented again, so the same assessment is redone.
@@ -649,12 +651,12 @@ Skip:
             V_D = impactdb_version
 
             Dim db_v As String
-            ' The Settings parts are joined in day/month/year order, and the conversion to Date
-            ' below follows the current culture's date format.
+            ' The Settings parts are joined in day/month/year order, and the Date below is built
+            ' from the year, month and day parts directly.
             db_v = db_v_d & "/" & db_v_m & "/" & db_v_y
 
             Dim db_v2 As Date
-            db_v2 = db_v
+            db_v2 = DateSerial(CInt(db_v_y), CInt(db_v_m), CInt(db_v_d))
 
             If db_v2 = V_D Then
                 has_changed = False
