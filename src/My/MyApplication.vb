@@ -186,7 +186,7 @@ Namespace My
             Dim fm_to_open As Object = ""
             ' Command() returns all arguments as one string, so the whole text is treated as a
             ' single file path.
-            fm_to_open = Command()
+            fm_to_open = Command().Trim().Trim(Chr(34))
             If fm_to_open <> "" Then
                 Dim version = get_version(fm_to_open)
                 ' A version of -1 rejects the file and leaves current_fmdb unchanged.
