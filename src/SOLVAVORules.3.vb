@@ -77,6 +77,7 @@ Partial Module SOLVAVORules
                 End If
                 missing_data = "The regulatory context of the buffer strip has not been specified"
                 solvavo_data_missing = True
+                rsTemp.Close()
             Else
                 rsTemp.Close()
                 ' PID only supplies the class name shown in the messages. The rules are selected
@@ -197,8 +198,8 @@ length_checks:
                         End If
                     End If
                     If Not IsDBNull(rsData.Fields("Max length").Value) Then
-                        If length_buffer_extended_object > 0 Then
-                            If length_buffer_extended_object > rsData.Fields("Max length").Value Then
+                        If length_nf_boundary_object > 0 Then
+                            If length_nf_boundary_object > rsData.Fields("Max length").Value Then
                                 If missing_data <> "" Then
                                     missing_data = missing_data & ". "
                                 End If
