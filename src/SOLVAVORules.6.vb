@@ -92,7 +92,7 @@ skip_width_max:
                     If problem <> "" Then problem = problem & ". "
                     problem = problem & "The height for " & get_element_name(EID, 2) & " has not been specified"
                     solvavo_data_missing = True
-                    GoTo skip_length_max
+                    GoTo skip_height_max
                 End If
             End If
             If IsDBNull(rules.Fields("Max height").Value) = False Then
@@ -107,6 +107,7 @@ skip_width_max:
                     solvavo_data_missing = True
                 End If
             End If
+skip_height_max:
             If IsDBNull(rules.Fields("Min length").Value) = False Then
                 If length > 0 Then
                     If length < rules.Fields("Min length").Value Then
@@ -221,8 +222,8 @@ skip_area_max:
                     lsp1 = lsp1 + 1
                     lsp1value = parm_rs.Fields("Value ID").Value
                 End If
-                parm_rs.Close()
             End If
+            parm_rs.Close()
             lsql = "SELECT * from [Data] where [Land ID] = " & rs.Fields("LID").Value & " and [Parameter ID] = " & 105
             parm_rs = dao_db.OpenRecordset(lsql)
             If parm_rs.EOF = False Then
@@ -230,8 +231,8 @@ skip_area_max:
                     lsp1 = lsp1 + 1
                     lsp2value = parm_rs.Fields("Value ID").Value
                 End If
-                parm_rs.Close()
             End If
+            parm_rs.Close()
 
             rs.Close()
             ' With neither species recorded, the result is "None". With species recorded and all
