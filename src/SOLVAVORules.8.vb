@@ -38,8 +38,8 @@ Partial Module SOLVAVORules
                 Value1_59_applies = Value1_59_applies + 1
                 Max_VID_59 = fmrs.Fields("Value ID").Value
             End If
-            fmrs.Close()
         End If
+        fmrs.Close()
 
         fmsqlstring = "SELECT * from [Data] where [Land ID] = " & LID & " and [Parameter ID] = 105"
         fmrs = db2.OpenRecordset(fmsqlstring)
@@ -48,8 +48,8 @@ Partial Module SOLVAVORules
                 Value1_59_applies = Value1_59_applies + 1
                 Max_VID_105 = fmrs.Fields("Value ID").Value
             End If
-            fmrs.Close()
         End If
+        fmrs.Close()
 
         ' For MSID 15, a Value ID of 578 under either parameter sets the required species count to
         ' 1, whatever get_species_numbers would return.
@@ -194,6 +194,7 @@ the_end:
                             GoTo the_end
 
                         End If
+                        rs1.Close()
 
                         If ip_counter = ip_max Then
                             Exit Do
@@ -282,6 +283,7 @@ the_end:
                     GoTo the_end
 
                 End If
+                rs1.Close()
 
                 If ip_counter = ip_max Then
                     Exit Do
@@ -371,6 +373,7 @@ the_end:
                     End If
                 Else
                     is_it_on_arable_land = -1
+                    rs3.Close()
                     fmrs.Close()
                     GoTo the_end
                 End If
@@ -456,10 +459,11 @@ the_end:
             mandatory_counter = 0
             Do
                 mandatory_counter = mandatory_counter + 1
-                ' Each matching pair adds one. A required FID that appears twice among the
-                ' assessment features adds two to mandatory_feature_count.
+                ' Each required feature adds one on its first match. A required FID that appears
+                ' twice among the assessment features still adds only one to mandatory_feature_count.
                 If rs1.Fields("FID").Value = rs2.Fields("FID").Value Then
                     mandatory_feature_count = mandatory_feature_count + 1
+                    Exit Do
                 End If
                 If mandatory_counter = mandatory_max Then
                     Exit Do
@@ -473,8 +477,8 @@ the_end:
             rs1.MoveNext()
         Loop
 
-        ' Passes only when the number of matching pairs equals the number of required-feature
-        ' rows.
+        ' Passes only when the number of matched required-feature rows equals the number of
+        ' required-feature rows.
         If mandatory_feature_count = solvavo_max Then
             required_features_included = True
         Else
