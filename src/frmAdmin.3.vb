@@ -286,21 +286,23 @@ x:      rs = Nothing
         Dimensions_Grid.Columns.Add("Max area", "Max area")
         dbWS = New DAO.DBEngine
         db = dbWS.OpenDatabase(Module1.efadb, False, False, "MS Access;PWD=<password>")
+        Try
         ' Only elements marked activated for this member state and the current scheme year are
         ' listed.
         sSQL = "SELECT * from [Element CW] where [Member State ID] = " & CLng(MSID) & " and [Activated] = 'Y' and [SOLVAVO Year] = " & current_SOLVAVO_year_ADMIN
         rs = db.OpenRecordset(sSQL)
-        ' This assumes at least one activated row exists, because the cursor moves to the last
-        ' record without first checking EOF.
-        rs.MoveLast()
+        ' The cursor moves only when at least one activated row exists. With none the grid keeps
+        ' only its headers.
+        If Not rs.EOF Then rs.MoveLast()
         Dim iend As Object = rs.RecordCount
-        rs.MoveFirst()
+        If Not rs.EOF Then rs.MoveFirst()
         ' For tp = 1 the two toolbar controls start disabled and are enabled only if element 12
         ' appears among the activated rows. For other values of tp they are left unchanged.
         If tp = 1 Then
             ToolStripButton24.Enabled = False
             ToolStripComboBox15.Enabled = False
         End If
+        If rs.EOF Then Exit Try
         rs.MoveFirst()
         Dim row As Object
         Dim i As Object = 0
@@ -331,9 +333,11 @@ x:      rs = Nothing
         Loop
         ' Only the name column is resized, and only to fit the rows currently shown.
         Dimensions_Grid.AutoResizeColumn(1, DataGridViewAutoSizeColumnMode.DisplayedCells)
-        rs.Close()
+        Finally
+        If rs IsNot Nothing Then rs.Close()
         rs = Nothing
         db.Close()
         db = Nothing
+        End Try
     End Sub
 End Class
