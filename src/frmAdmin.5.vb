@@ -164,6 +164,7 @@ Partial Public Class frmAdmin
 
         xlApp = CreateObject("Excel.Application")
 
+        Try
         Dim xlWorkBook As Excel.Workbook
         Dim xlWorkSheet As Excel.Worksheet
 
@@ -183,7 +184,9 @@ Partial Public Class frmAdmin
             ImpactGrid.Rows(m).Cells.Item(ExcelColRefs).Value = xlWorkSheet.Cells(m + 2, ExcelColRefs + 1).value
         Next
 
-        xlApp.Quit()
+        Finally
+            xlApp.Quit()
+        End Try
 
     End Sub
 
