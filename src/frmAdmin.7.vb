@@ -17,6 +17,7 @@ Partial Public Class frmAdmin
         Dim AppStart As ProcessStartInfo  'starts browser
         DbEngine = New DAO.DBEngine
         db = DbEngine.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
+        Try
 
         ' Any tp other than 1 or 2 still writes to impact_report.htm, but it only gets the impact
         ' headings, without the feature list or any tables.
@@ -81,6 +82,10 @@ Partial Public Class frmAdmin
                 If i = 2 Then sql = "SELECT * from [BD List]"
                 If i = 3 Then sql = "SELECT * from [MG List]"
                 Rst01 = db.OpenRecordset(sql)
+                If Rst01.EOF Then
+                    Rst01.Close()
+                    GoTo Area_end
+                End If
                 Rst01.MoveLast()
                 numrows_FID = Rst01.RecordCount
                 Rst01.MoveFirst()
@@ -280,6 +285,7 @@ Item_end:
                     End If
                 Loop
 
+Area_end:
                 ' The rule line goes only between areas, not after Management.
                 If i = 3 Then
                     Exit Do
@@ -287,6 +293,7 @@ Item_end:
                 sw.WriteLine("<hr>")
             Loop
         End Using
+        Finally
         Rst01 = Nothing
         Rst02 = Nothing
         Rst03 = Nothing
@@ -294,6 +301,7 @@ Item_end:
 
         db.Close()
         db = Nothing
+        End Try
         Cursor.Current = Cursors.Default
 
         ' By this point End Using has closed the writer, so the file is complete. UseShellExecute
