@@ -41,6 +41,7 @@ Partial Public Class frmAdmin
                 feature_impact = dbsrc.OpenRecordset(strsql2)
                 If feature_impact.EOF = True Then
                     feature_impact.Close()
+                    rest = 0
                 Else
                     feature_impact.MoveLast()
                     Dim r As Object = feature_impact.RecordCount
@@ -76,6 +77,7 @@ Partial Public Class frmAdmin
                     pv = 0
                 End If
                 rest = pv * weight
+                feature_impact.Close()
             End If
 
             impact.Edit()
@@ -101,6 +103,7 @@ Partial Public Class frmAdmin
                 feature_impact = dbsrc.OpenRecordset(strsql2)
                 If feature_impact.EOF = True Then
                     feature_impact.Close()
+                    best = 0
                 Else
                     feature_impact.MoveLast()
                     Dim cp As Object = feature_impact.RecordCount
@@ -133,6 +136,7 @@ Partial Public Class frmAdmin
                     maxmin = 0
                 End If
                 best = maxmin * weight
+                feature_impact.Close()
             End If
 
             impact.Edit()
@@ -235,11 +239,13 @@ Partial Public Class frmAdmin
                 esid = dbsrc.OpenRecordset(strsql1)
                 If esid.EOF = False Then
                     esid.Close()
+                    eslevels2.Close()
                     newlid = levelid
                     ' GoTo leaves both loops at the first match, so newlid is always set before
                     ' the inserts below run.
                     GoTo exit1
                 End If
+                esid.Close()
                 If count = reslevels2 Then Exit Do
                 eslevels2.MoveNext()
             Loop
@@ -352,6 +358,7 @@ exit1:
                 pv = 0
             End If
             rest = pv
+            feature_impact.Close()
             impact.Edit()
             impact.Fields("Min value").Value = rest
             impact.Update()
@@ -374,6 +381,7 @@ exit1:
                 maxmin = 0
             End If
             best = maxmin
+            feature_impact.Close()
             impact.Edit()
             impact.Fields("Max value").Value = best
             impact.Update()
