@@ -16,7 +16,12 @@ Partial Public Class frmAssess
 
         ' EOF means no row has this name yet, so a new record is added; otherwise the existing one
         ' is edited.
-        If tbl.EOF = True Then tbl.AddNew() Else tbl.Edit()
+        If tbl.EOF = True Then
+            tbl.AddNew()
+            tbl.Fields("Assessment name").Value = current_assessment
+        Else
+            tbl.Edit()
+        End If
         ' Empty text is stored as null. Text that CDbl cannot convert raises an error before
         ' Update.
         If Target.Text = "" Then tbl.Fields("Target").Value = Nothing Else tbl.Fields("Target").Value = CDbl(Target.Text)
