@@ -67,6 +67,9 @@ Partial Public Class frmAssess
                     ' SEID is read again because add_SOLVAVO fills the row.
                     SEID = DataGridView1.Rows(i).Cells("SEID").Value
                     rs.Close()
+                    rs = Nothing
+                    db.Close()
+                    db = Nothing
                 Else
                     Dim lf As New frmListDialog
                     lf.Label2.Text = "1"
