@@ -453,7 +453,7 @@ show_results:
 
         Dim SOLVAVORealPercentageF As Object
 
-        SOLVAVORealPercentageF = ((SOLVAVO_area / SOLVAVOTarget) * 100)
+        SOLVAVORealPercentageF = If(SOLVAVOTarget > 0, (SOLVAVO_area / SOLVAVOTarget) * 100, 0.0)
 
         Dim answer As Object
         ' The target is 5% of the farm, so this turns the share of the target into a percentage of
