@@ -20,6 +20,7 @@ Partial Public Class frmAssess
         Dim dbEngine As DAO.DBEngine
         dbEngine = New DAO.DBEngine
         db = dbEngine.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
+        Try
         ' Impact tables come from efadb; the parcel's parameter data comes from current_fmdb.
         db_state = dbEngine.OpenDatabase(current_fmdb, False, False)
 
@@ -152,6 +153,7 @@ unknowncode:
                         ' range for the incomplete data.
                         impactvalue_max = rsValues.Fields("MaxVal").Value
                         rsValues.Close()
+                        If IsDBNull(impactvalue_max) Then GoTo nomorevalue1
 
                         strSQL1 = "SELECT MIN(Value) AS MinVal from [Feature-Impact-Values_" & IID & "] where [FID] = " & FID & " and [IID] = " & rsImpact.Fields("Impact ID").Value
                         strSQL1 = strSQL1 & wildcard
@@ -258,7 +260,9 @@ norecord:
                 Exit Do
             End If
         Loop
+        Finally
+        If db_state IsNot Nothing Then db_state.Close() : db_state = Nothing
         db.Close() : db = Nothing
-        db_state.Close() : db_state = Nothing
+        End Try
     End Sub
 End Class
