@@ -77,6 +77,8 @@ Partial Public Class frmAssess
 
         ' With no impacts, the grids keep only their headers and no table is read.
         If ImpactGrid.Rows.Count = 0 Then
+            db.Close()
+            db = Nothing
             Exit Sub
         End If
 
@@ -185,9 +187,8 @@ Partial Public Class frmAssess
                         rsH2.MoveNext()
                     Loop
 
-                    rsH2.Close()
-
                 End If
+                rsH2.Close()
 
                 'Total impact scores and calculate and averages
 
@@ -326,9 +327,8 @@ endloop:
                         rsH2.MoveNext()
                     Loop
 
-                    rsH2.Close()
-
                 End If
+                rsH2.Close()
 
                 'Total impact scores and calculate and averages
 
@@ -454,8 +454,8 @@ endloop2:
                         rsH2.MoveNext()
                     Loop
 
-                    rsH2.Close()
                 End If
+                rsH2.Close()
 
 nextstep2:
                 'Total impact scores and calculate and averages
@@ -557,10 +557,10 @@ sectionstep:
                         iCount4 = -1
                         Do
                             iCount4 = iCount4 + 1
-                            ' Matching is on Division ID alone. During category 2, DivisionGrid
-                            ' still holds the category 1 rows, so a division ID present in both
-                            ' categories draws from both.
-                            If DivisionGrid.Rows(iCount4).Cells("Division ID").Value = rsH2.Fields(acro & " ID").Value Then
+                            ' Matching is on Top ID and Division ID. During category 2, DivisionGrid
+                            ' still holds the category 1 rows, so Top ID keeps this pass to the
+                            ' current category.
+                            If DivisionGrid.Rows(iCount4).Cells("Top ID").Value = iCount And DivisionGrid.Rows(iCount4).Cells("Division ID").Value = rsH2.Fields(acro & " ID").Value Then
 
                                 If CDbl(DivisionGrid.Rows(iCount4).Cells("Division Score Pos").Value) > 0 Then
                                     dup = dup + 1
@@ -581,9 +581,8 @@ endloop3:
                         rsH2.MoveNext()
                     Loop
 
-                    rsH2.Close()
-
                 End If
+                rsH2.Close()
 
 nextstep3:
 
