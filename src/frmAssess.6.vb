@@ -53,6 +53,7 @@ Partial Public Class frmAssess
         ' The scan loops below read row 0 before they check the end, so an empty ImpactGrid must
         ' stop here. The grids are left with headers only.
         If ImpactGrid.Rows.Count = 0 Then
+            DB.Close()
             Exit Sub
         End If
 
@@ -168,8 +169,8 @@ Partial Public Class frmAssess
                         If ctr0 = ctr03 Then Exit Do
                         class2ref.movenext()
                     Loop
-                    class2ref.Close()
                 End If 'class2ref.eof=false
+                class2ref.Close()
 
                 ' Elements with no matching scores get no row. That keeps them out of the parent
                 ' level, which only finds children that have rows.
@@ -283,8 +284,8 @@ Partial Public Class frmAssess
                         If ctrX0 = ctrX02 Then Exit Do
                         group2ref.movenext()
                     Loop
-                    group2ref.Close()
                 End If 'group2ref.eof=false
+                group2ref.Close()
 
                 If ctr2 > 0 Or ctr1 > 0 Then
                     'insert row on grid
@@ -389,8 +390,8 @@ skipclass:            'class and subclass section
                             If ctrX1 = ctrX0 Then Exit Do
                             div2ref.movenext()
                         Loop
-                        div2ref.Close()
                     End If 'div2ref.eof=false
+                    div2ref.Close()
                 End If
 
                 If ctr2 > 0 Or ctr1 > 0 Then
@@ -497,8 +498,8 @@ skipdiv:
                             If ctr7 = ctr9 Then Exit Do
                             sec2ref.movenext()
                         Loop
-                        sec2ref.Close()
                     End If 'sec2ref.eof=false
+                    sec2ref.Close()
                 End If
 
                 If ctr2 > 0 Or ctr1 > 0 Then
