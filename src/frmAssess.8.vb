@@ -297,6 +297,8 @@ ex:
                 r1 = fmdb2.OpenRecordset(q1)
                 minval = r1.Fields("MinVal").Value
                 r1.Close()
+                If IsDBNull(maxval) Then maxval = 0
+                If IsDBNull(minval) Then minval = 0
                 minval = Math.Abs(minval)
                 If maxval > minval Then finalans = maxval Else finalans = minval
                 j = j + (FT * finalans)
