@@ -20,6 +20,7 @@ Partial Public Class frmAssess
         Dim sql As String
         Dim i, j, Area, Length, Number, Height, Width, ids, restrictions
         db = dbe.OpenDatabase(current_fmdb)
+        Try
         ' The assessment name and SEID are passed as query parameters rather than built into the
         ' SQL text.
         sql = "PARAMETERS [pAssessment] Text ( 255 ), [pSEID] Long; SELECT * from [Assessment SOLVAVO-Features] where [Assessment name] = [pAssessment] and [SEID] = [pSEID]"
@@ -56,11 +57,11 @@ Partial Public Class frmAssess
                         End If
 
 
-                        SOLVAVOFeatureGrid.Rows.Item(i).Cells("Area").Value = System.Math.Round(rs.Fields("Area").Value, 1)
-                        SOLVAVOFeatureGrid.Rows.Item(i).Cells("Length").Value = System.Math.Round(rs.Fields("Length").Value, 1)
-                        SOLVAVOFeatureGrid.Rows.Item(i).Cells("Number").Value = System.Math.Round(rs.Fields("Number").Value, 1)
-                        SOLVAVOFeatureGrid.Rows.Item(i).Cells("Width").Value = System.Math.Round(rs.Fields("Width").Value, 1)
-                        SOLVAVOFeatureGrid.Rows.Item(i).Cells("Height").Value = System.Math.Round(rs.Fields("Height").Value, 1)
+                        If Not IsDBNull(rs.Fields("Area").Value) Then SOLVAVOFeatureGrid.Rows.Item(i).Cells("Area").Value = System.Math.Round(rs.Fields("Area").Value, 1)
+                        If Not IsDBNull(rs.Fields("Length").Value) Then SOLVAVOFeatureGrid.Rows.Item(i).Cells("Length").Value = System.Math.Round(rs.Fields("Length").Value, 1)
+                        If Not IsDBNull(rs.Fields("Number").Value) Then SOLVAVOFeatureGrid.Rows.Item(i).Cells("Number").Value = System.Math.Round(rs.Fields("Number").Value, 1)
+                        If Not IsDBNull(rs.Fields("Width").Value) Then SOLVAVOFeatureGrid.Rows.Item(i).Cells("Width").Value = System.Math.Round(rs.Fields("Width").Value, 1)
+                        If Not IsDBNull(rs.Fields("Height").Value) Then SOLVAVOFeatureGrid.Rows.Item(i).Cells("Height").Value = System.Math.Round(rs.Fields("Height").Value, 1)
                         ' These are cleared so a missing value is not carried over from the
                         ' previous matched record into the size text.
                         Area = Nothing
@@ -96,7 +97,7 @@ Partial Public Class frmAssess
                             output = output & "Height: " & Math.Round(Height, 1) & "m"
                         End If
                         SOLVAVOFeatureGrid.Rows.Item(i).Cells("SizeDisplay").Value = output
-                        SOLVAVOFeatureGrid.Rows.Item(i).Cells("SOLVAVOSize").Value = System.Math.Round(rs.Fields("SOLVAVO Size").Value, 1)
+                        If Not IsDBNull(rs.Fields("SOLVAVO Size").Value) Then SOLVAVOFeatureGrid.Rows.Item(i).Cells("SOLVAVOSize").Value = System.Math.Round(rs.Fields("SOLVAVO Size").Value, 1)
                         Exit Do
                     End If
                     If ids = j Then Exit Do
@@ -109,8 +110,10 @@ Partial Public Class frmAssess
             rs.Close()
         End If
         rs = Nothing
+        Finally
         db.Close()
         db = Nothing
+        End Try
         SOLVAVOFeatureGrid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
     End Sub
 
