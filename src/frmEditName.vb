@@ -64,7 +64,7 @@ Public Class frmEditName
                 ws = fmdb.OpenDatabase(current_fmdb, False, False)
                 Q_Name = "SELECT * from [Assessments] where [Assessment name] = '" & myname & "'"
                 Rs = ws.OpenRecordset(Q_Name)
-                If Not Rs.EOF Then
+                If Not Rs.EOF AndAlso StrComp(TextBox1.Text, current_assessment, CompareMethod.Text) <> 0 Then
                     MsgBox("That name already exists, please enter a different name.", vbCritical, "Invalid Assessment Name")
                     TextBox1.Select()
                     Rs.Close()
@@ -141,7 +141,7 @@ Public Class frmEditName
                 ws = fmdb.OpenDatabase(current_fmdb, False, False)
                 Q_Name = "SELECT * from [Ranking List] where [Ranking name] = '" & myname & "'"
                 Rs = ws.OpenRecordset(Q_Name)
-                If Not Rs.EOF Then
+                If Not Rs.EOF AndAlso StrComp(TextBox1.Text, current_ranking, CompareMethod.Text) <> 0 Then
                     MsgBox("That name already exists, please enter a different name.", vbCritical, "Invalid Ranking Name")
                     TextBox1.Select()
                     Rs.Close()
@@ -174,9 +174,9 @@ Public Class frmEditName
 
     Private Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox1.KeyPress
         Dim mylen As Object = TextBox1.Text.Length()
-        ' At 31 characters the key is replaced with a null char, which discards it, so typing
-        ' cannot go past 31.
-        If mylen = 31 Then
+        ' At 31 characters a printable key with no selection is replaced with a null char, which
+        ' discards it, so typing cannot go past 31.
+        If mylen = 31 AndAlso Not Char.IsControl(e.KeyChar) AndAlso TextBox1.SelectionLength = 0 Then
             e.KeyChar = Microsoft.VisualBasic.ChrW(0)
         End If
     End Sub

@@ -108,6 +108,14 @@ Public Class AssessTests
         Assert.Equal({"Main plan", "Second"}, Rows("SELECT [Assessment name] from [Assessments]"))
         Assert.Equal({"Main plan 1"}, Rows("SELECT [Assessment name], [SEID] from [Assessment EFAs]"))
         Assert.Equal({"Main plan 1"}, Rows("SELECT [Assessment name], [SEID] from [Assessment SOLVAVO-Features]"))
+        ' a rename that changes only the letter case does not clash with the assessment's own name
+        ' (were it refused, OK and Cancel would close the message and the dialog)
+        Using assess As New frmAssess, answers As New Answers("Main Plan|OK", "OK", "|Cancel")
+            assess.Show()
+            assess.TabControl1.SelectedIndex = 0
+            assess.ToolStripButton13.PerformClick()
+        End Using
+        Assert.Equal({"Main Plan", "Second"}, Rows("SELECT [Assessment name] from [Assessments]"))
     End Sub
 
     <Fact>
