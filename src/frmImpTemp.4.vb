@@ -172,9 +172,9 @@ Partial Public Class frmImpTemp
             Exit Sub
         End If
 
-        If IsNothing(ListBox1.SelectedItem) Then Exit Sub
+        If IsNothing(ListBox2.SelectedItem) Then Exit Sub
         Dim i1 As Object
-        i1 = CType(ListBox1.SelectedItem, ItemData).s
+        i1 = CType(ListBox2.SelectedItem, ItemData).s
         If IsNothing(i1) Then Exit Sub
         ' -3 and -4 are the Feature and Area entries seeded in selected_list.
         If i1 = -3 Or i1 = -4 Then
@@ -319,7 +319,7 @@ Partial Public Class frmImpTemp
 
         Dim mya2, i1, myarray, i2 As Object
         i2 = DGV_Options.CurrentCell.RowIndex
-        If DGV_Options.Rows(i2).Cells("Option").Value = "Parameters" Then
+        If DGV_Options.Rows(i2).Cells("Option").Value = "Parameters" AndAlso ListBox1.Items.Count > 0 Then
             'add all items not already present
             Dim i3 As Object
             i3 = -1
@@ -353,7 +353,7 @@ Partial Public Class frmImpTemp
             Loop
         End If
 
-        If DGV_Options.Rows(i2).Cells("Option").Value = "Data items" Then
+        If DGV_Options.Rows(i2).Cells("Option").Value = "Data items" AndAlso ListBox1.Items.Count > 0 Then
             'add all items not already present
             Dim i3 As Object
             i3 = -1
@@ -409,8 +409,11 @@ Partial Public Class frmImpTemp
         End If
         ' While this flag is True, the other buttons refuse to act.
         routine_running = True
+        Try
         export_excel_template()
+        Finally
         routine_running = False
+        End Try
     End Sub
 
 End Class
