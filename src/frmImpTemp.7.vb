@@ -88,6 +88,7 @@ Partial Public Class frmImpTemp
         Dim sScenarioID As Object = 11 '11 for REF, 14 for B2
 
         DBE = New DAO.DBEngine
+        Try
         ' The second argument opens the database shared and the third opens it writable, since
         ' rows are edited below.
         dataset = DBE.OpenDatabase(nuts3db, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
@@ -141,7 +142,7 @@ Partial Public Class frmImpTemp
                     sensitivity_class_name = "Tropical shrubland"
                 End If
                 If RVC_data = 5 Then
-                    sensitivity_class_name = "Tropical shrubland"
+                    sensitivity_class_name = "Tropical desert"
                 End If
                 If RVC_data = 6 Then
                     sensitivity_class_name = "Tropical mountain"
@@ -356,6 +357,14 @@ Partial Public Class frmImpTemp
         target_rs = Nothing
         dataset.Close()
         dataset = Nothing
+        Finally
+            ' Closing the database also closes any recordsets still open on it.
+            If dataset IsNot Nothing Then
+                dataset.Close()
+                dataset = Nothing
+            End If
+            ReleaseObject(DBE)
+        End Try
 
     End Sub
 
