@@ -88,6 +88,7 @@ Partial Public Class frmImpTemp
         ' Set only after every check has passed, so the early exits never leave the flag stuck on.
         routine_running = True
 
+        Try
         DGV_Analysis.Rows.Clear()
         DGV_Analysis.Columns.Clear()
         DGV_Analysis.Columns.Add("NUTS3", "NUTS3")
@@ -493,6 +494,17 @@ NextFile:
             End If
 
         Loop
+        Catch
+            routine_running = False
+            If oApp IsNot Nothing Then oApp.Quit()
+            ReleaseObject(oSheet)
+            ReleaseObject(oBook)
+            ReleaseObject(oApp)
+            oSheet = Nothing
+            oBook = Nothing
+            oApp = Nothing
+            Throw
+        End Try
 
         ' Each workbook was already closed inside the loop; the releases below cover only the last
         ' sheet and book plus the application.
