@@ -152,6 +152,7 @@ Partial Public Class frmImpTemp
                 ' This flag makes the other buttons refuse to run until the export finishes. It is
                 ' cleared only at the end of this block.
                 routine_running = True
+                Try
                 Cursor.Current = Cursors.WaitCursor
                 lastpath = Path.GetDirectoryName(file)
                 SaveSetting(Application.ProductName, "Settings", "lastpath", lastpath)
@@ -224,8 +225,10 @@ Partial Public Class frmImpTemp
                 xlapp.DisplayAlerts = False
                 xlsheet1.SaveAs(file)
                 xlapp.Quit()
+                Finally
                 Cursor.Current = Cursors.Default
                 routine_running = False
+                End Try
                 MsgBox("File saved", MsgBoxStyle.Information, "Save")
             End If
         End If
