@@ -53,6 +53,7 @@ Partial Public Class frmLandManager
         i = -1
         ' The loop reads column 0 before testing the end condition, so the grid must have at
         ' least one column.
+        Try
         Do
             i = i + 1
 
@@ -235,7 +236,7 @@ Partial Public Class frmLandManager
                     'Rainfall erosivity field
                     rs.Fields("Parameter name").Value = "Rainfall erosivity"
                     rs.Fields("Value").Value = DGV_Group.Rows(RIND).Cells.Item(i).Value
-                    rs.Fields("Value ID").Value = -165
+                    rs.Fields("Value ID").Value = -16
                     'get the constant R used below
                     R = DGV_Group.Rows(RIND).Cells.Item(i).Value
                 End If
@@ -312,6 +313,11 @@ Partial Public Class frmLandManager
                 End If
             End If
         Loop Until i = DGV_Group.Columns.Count - 1
+        Catch
+            ' Closing the database also closes any recordset still open on it.
+            dbT.Close()
+            Throw
+        End Try
 
         ' All columns are written and the database is closed before the size and impact steps,
         ' which take only LID and so work from the stored values.
