@@ -55,6 +55,7 @@ Partial Public Class frmLandManager
         row = -1
         ' The grid must hold at least one row, because Rows(0) is read before the end test at
         ' get_out.
+        Try
         Do
             row = row + 1
             pID = CInt(DGV_Single.Rows(row).Cells(0).Value)
@@ -95,7 +96,7 @@ Partial Public Class frmLandManager
                 ' the parameter ID itself.
                 If pID > 0 Then
                     recordset.Fields("Parameter name").Value = DGV_Single.Rows(row).Cells(1).Value
-                    If DGV_Single.Rows(row).Cells(2).Value <> "" Then
+                    If Not IsDBNull(DGV_Single.Rows(row).Cells(2).Value) AndAlso DGV_Single.Rows(row).Cells(2).Value <> "" Then
                         val_id = parameter_class_convert_toID(DGV_Single.Rows(row).Cells(2).Value, pID)
                         recordset.Fields("Value ID").Value = val_id
                     Else
@@ -269,6 +270,11 @@ get_out:
                 Exit Do
             End If
         Loop
+        Catch
+            ' Closing the database also closes any recordset still open on it.
+            database.Close()
+            Throw
+        End Try
         recordset = Nothing
         database.Close()
         database = Nothing
