@@ -21,6 +21,7 @@ Partial Public Class frmLandManager
 
         tempdb = New DAO.DBEngine
         dbsSOLVAVO = tempdb.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
+        Try
 
         'Build the grid necessary to handle this aggregation
         ClassGrid.Columns.Clear()
@@ -200,8 +201,8 @@ Partial Public Class frmLandManager
                         If l = recordcount3 Then Exit Do
                         dbs_sub.MoveNext()
                     Loop
-                    dbs_sub.Close()
                 End If
+                dbs_sub.Close()
 
                 'Now add the row to the class grid
                 If sum_neg > 0 Or sum_pos > 0 Then
@@ -346,8 +347,8 @@ SkipMK:
                             If l = recordcount3 Then Exit Do
                             dbs_sub.MoveNext()
                         Loop
-                        dbs_sub.Close()
                     End If
+                    dbs_sub.Close()
 
                 End If
 
@@ -484,8 +485,8 @@ SkipMK:
                         If l = recordcount3 Then Exit Do
                         dbs_sub.MoveNext()
                     Loop
-                    dbs_sub.Close()
                 End If
+                dbs_sub.Close()
 
                 If sum_neg > 0 Or sum_pos > 0 Then
                     DivisionGrid.Rows.Add()
@@ -619,8 +620,8 @@ SkipMG:
                             If l = recordcount3 Then Exit Do
                             dbs_sub.MoveNext()
                         Loop
-                        dbs_sub.Close()
                     End If
+                    dbs_sub.Close()
 
                 End If
 
@@ -708,10 +709,12 @@ SkipMG:
             If i = 3 Then Exit Do
         Loop
 
-        ' Recordsets are closed after each level. The database is closed only here, after all
-        ' three types are done.
-        dbsSOLVAVO.Close()
-        dbsSOLVAVO = Nothing
+        ' Recordsets are closed after each level. The database is closed here, whether the
+        ' passes finish, exit early or raise an error.
+        Finally
+            dbsSOLVAVO.Close()
+            dbsSOLVAVO = Nothing
+        End Try
 
     End Sub
 
