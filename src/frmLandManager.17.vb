@@ -26,9 +26,10 @@ Partial Public Class frmLandManager
     Dim i As Integer
 
     Dim dbe As DAO.DBEngine = New DAO.DBEngine
-    ' One DAO connection serves every level and impact type, and it is closed only after the outer
-    ' loop ends.
+    ' One DAO connection serves every level and impact type, and it is closed before the routine
+    ' returns.
     Dim db As DAO.Database = dbe.OpenDatabase(efadb, False, False, "MS Access;PWD=<password>")
+    Try
 
 
     ' Rebuilding the columns resets each grid on every call. The header names double as keys in
@@ -116,9 +117,9 @@ Partial Public Class frmLandManager
         last0 = ImpactGrid.Rows.Count - 1
 
         Dim count_pos = 0
-        Dim sum_pos = 0
+        Dim sum_pos As Double = 0
         Dim count_neg = 0
-        Dim sum_neg = 0
+        Dim sum_neg As Double = 0
 
         ' Collects direct impact rows whose feature, type and ID all match the current list
         ' record.
@@ -232,9 +233,9 @@ Partial Public Class frmLandManager
 
           Loop
 
-          rs1.Close()
-
         End If
+
+        rs1.Close()
 
         ' A class row is added only if at least one input matched. A side with no inputs is stored
         ' as 0.
@@ -296,9 +297,9 @@ _next2:
         last0 = ImpactGrid.Rows.Count - 1
 
         Dim count_pos = 0
-        Dim sum_pos = 0
+        Dim sum_pos As Double = 0
         Dim count_neg = 0
-        Dim sum_neg = 0
+        Dim sum_neg As Double = 0
 
         For i = 0 To last0
 
@@ -411,9 +412,8 @@ _next5:
 
           Loop
 
-          rs1.Close()
-
         End If
+        rs1.Close()
 _next4:
         ' BD groups reach this point straight from the jump at the earlier skip, using only their
         ' direct sums.
@@ -473,9 +473,9 @@ _next4:
         last0 = ImpactGrid.Rows.Count - 1
 
         Dim count_pos = 0
-        Dim sum_pos = 0
+        Dim sum_pos As Double = 0
         Dim count_neg = 0
-        Dim sum_neg = 0
+        Dim sum_neg As Double = 0
 
         For i = 0 To last0
 
@@ -577,9 +577,9 @@ _next3:
 
           Loop
 
-          rs1.Close()
-
         End If
+
+        rs1.Close()
 
         If count_neg > 0 Or count_pos > 0 Then
 
@@ -637,9 +637,9 @@ _next1:
         last0 = ImpactGrid.Rows.Count - 1
 
         Dim count_pos = 0
-        Dim sum_pos = 0
+        Dim sum_pos As Double = 0
         Dim count_neg = 0
-        Dim sum_neg = 0
+        Dim sum_neg As Double = 0
 
         For i = 0 To last0
 
@@ -745,9 +745,9 @@ _next6:
 
           Loop
 
-          rs1.Close()
-
         End If
+
+        rs1.Close()
 
 _next3b:
 
@@ -790,9 +790,9 @@ _next3b:
 
       ' The top score is a plain, unweighted mean of this type's section scores.
       Dim count_pos2 = 0
-      Dim sum_pos2 = 0
+      Dim sum_pos2 As Double = 0
       Dim count_neg2 = 0
-      Dim sum_neg2 = 0
+      Dim sum_neg2 As Double = 0
 
       last0 = SectionGrid.Rows.Count - 1
 
@@ -854,9 +854,12 @@ _next7:
 
     Loop
 
-    ' The connection is released only after all three impact types are done.
-    db.Close()
-    db = Nothing
+    ' The connection is released here, whether the three impact types finish, the routine exits
+    ' early or an error is raised.
+    Finally
+      db.Close()
+      db = Nothing
+    End Try
 
   End Sub
 
