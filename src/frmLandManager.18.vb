@@ -59,12 +59,12 @@ Partial Public Class frmLandManager
 
             ' DAO reports a full RecordCount only after MoveLast. The count then limits the inner
             ' loop, so MoveNext is never called past the last record.
-            rs_previous.MoveLast()
+            If Not rs_previous.EOF Then rs_previous.MoveLast()
             tsumkId = rs_previous.RecordCount
-            rs_previous.MoveFirst()
+            If tsumkId > 0 Then rs_previous.MoveFirst()
 
             j = 0
-            Do While True
+            Do While j < tsumkId
                 j = j + 1
                 kId = rs_previous.Fields(tnewid & " ID").Value
 
@@ -175,12 +175,12 @@ dbexit:
             tSQL = "SELECT * from [" & tnewid & " List]"
             rs_previous = db_previous.OpenRecordset(tSQL)
 
-            rs_previous.MoveLast()
+            If Not rs_previous.EOF Then rs_previous.MoveLast()
             tsumkId = rs_previous.RecordCount
-            rs_previous.MoveFirst()
+            If tsumkId > 0 Then rs_previous.MoveFirst()
 
             j = 0
-            Do While True
+            Do While j < tsumkId
                 j = j + 1
 
                 tfieldname = "IID_" & CStr(rs_previous.Fields(tnewid & " ID").Value)
@@ -546,7 +546,7 @@ dbexit:
         DGV_Group_copied.Columns.Add("ID", "ID")
         ' The copy gets exactly as many rows as DGV_Group. DGV_Group_reselect relies on this,
         ' because it indexes both grids with the same i.
-        DGV_Group_copied.Rows.Add(DGV_Group.Rows.Count)
+        If DGV_Group.Rows.Count > 0 Then DGV_Group_copied.Rows.Add(DGV_Group.Rows.Count)
 
         For i = 0 To (DGV_Group.Rows.Count - 1)
             If DGV_Group.Rows(i).Selected = True Then
@@ -591,8 +591,8 @@ dbexit:
 
     Public Sub locate_all_selector()
 
-        AllSelect.Top = DGV_Group.Top + 1
-        AllSelect.Left = DGV_Group.Left + 1
+        AllSelect.Top = 1
+        AllSelect.Left = 1
         AllSelect.Text = ""
         ' Once the grid is the parent, the transparent back colour shows the grid beneath the
         ' label rather than the form.
