@@ -223,6 +223,8 @@ Partial Public Class frmLandManager
             rs2.MoveNext()
         Loop Until n = count
         rs2.Close()
+        solvavo_db.Close()
+        solvavo_db = Nothing
 
         ' an extra group is needed for land without a feature
         sql = "SELECT * from [Land]"
