@@ -380,8 +380,6 @@ Partial Public Class frmLandManager
                         If MSfile <> "" Then
                             ' not eligible
                             If solvavo_data_missing = True Then
-                                objWriter.WriteLine("<table class=invis>")
-                                objWriter.WriteLine("<tbody>")
                                 objWriter.WriteLine("<tr>")
                                 objWriter.WriteLine("<td class=txtmid style=" & Chr(34) & "width: 80%" & Chr(34) & ">" & SOLVAVO_name & "</td>")
                                 objWriter.WriteLine("<td class=txtcenter style=" & Chr(34) & "width: 20%" & Chr(34) & ">" & "<img alt=""SOLVAVO eligibility uncertain"" style=""border: 0px; width: 32px; height: 32px;"" src=" & Chr(34) & "graphics/solvavo_eligible_question_48.png" & Chr(34) & "></td>")
