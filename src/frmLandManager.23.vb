@@ -499,6 +499,10 @@ Partial Public Class frmLandManager
         sql2 = "SELECT * from [Land]"
 
         Rst2 = db.OpenRecordset(sql2)
+        If Rst2.EOF = True Then
+            Rst2.Close()
+            GoTo 2
+        End If
         Rst2.MoveLast()
         Dim max2, new_existing, lid, grpname
         max2 = Rst2.RecordCount()
