@@ -196,6 +196,7 @@ Partial Public Class frmLandManager
         SaveSetting(Application.ProductName, "Settings", "lastpath", lastpath)
 
         Dim objExcel As Microsoft.Office.Interop.Excel.Application = CreateObject("Excel.Application")
+        Try
         Dim objWorkBook As Microsoft.Office.Interop.Excel.Workbook
         Dim Worksheet As Microsoft.Office.Interop.Excel.Worksheet
 
@@ -254,6 +255,10 @@ Partial Public Class frmLandManager
 
         strsql = "SELECT * from [Data Items]"
         rs = db.OpenRecordset(strsql)
+        If rs.EOF = True Then
+            rs.Close()
+            GoTo no_items
+        End If
         rs.MoveLast(0)
         rec_count = rs.RecordCount
         rs.MoveFirst()
@@ -282,6 +287,7 @@ skip_item:
             rs.MoveNext()
         Loop
         rs.Close()
+no_items:
 
         ' After this step data_count is the last used sheet row, including the heading row. For
         ' example, 3 parameters plus 4 data items give 7, then 8, so the sort covers A1:C8 and
@@ -352,6 +358,17 @@ close_db:
         Worksheet.SaveAs(export_proforma_file)
 
         objExcel.Quit()
+        Catch ex As Exception
+            objExcel.DisplayAlerts = False
+            objExcel.Quit()
+            If Not IsNothing(db) Then db.Close()
+            ToolStripStatusLabel2.Visible = False
+            ToolStripProgressBar1.Visible = False
+            ToolStripStatusLabel2.Text = ""
+            Cursor.Current = Cursors.Default
+            MsgBox("Template creation failed: " & ex.Message, MsgBoxStyle.Critical, "Export to Excel")
+            Exit Sub
+        End Try
 
         ToolStripStatusLabel2.Visible = False
         ToolStripProgressBar1.Visible = False
