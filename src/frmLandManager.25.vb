@@ -25,7 +25,7 @@ Partial Public Class frmLandManager
             End If
         End If
         Dim v_version As Date = impactdb_version
-        Dim v_date As Date = "20/04/2017"
+        Dim v_date As Date = New Date(2017, 4, 20)
         ' Data saved before this date has to be recalculated before it can be exported; newer data
         ' skips this step.
         If impactdb_version < v_date Then
@@ -73,12 +73,13 @@ Partial Public Class frmLandManager
         lastpath = System.IO.Path.GetDirectoryName(saveFile)
         SaveSetting(Application.ProductName, "Settings", "lastpath", lastpath) 'write last path to registry
 
+        Dim db As Database 'create database object
         Dim xlxapp As New Microsoft.Office.Interop.Excel.Application 'create an instance of Excel
+        Try
         Dim xlxwbook As Microsoft.Office.Interop.Excel.Workbook
         Dim xlxsheet As Microsoft.Office.Interop.Excel.Worksheet
         xlxwbook = xlxapp.Workbooks.Add
         xlxsheet = xlxwbook.Worksheets(1)
-        Dim db As Database 'create database object
         Dim accessInstance As New DBEngine 'create an instance of Access DBEngine
         Dim rst As Recordset
         Dim strSQL, array_length, oldland_name, answer As Object
@@ -227,6 +228,17 @@ Partial Public Class frmLandManager
         xlxapp.DisplayAlerts = False
         xlxsheet.SaveAs(saveFile)
         xlxapp.Quit()
+        Catch ex As Exception
+            xlxapp.DisplayAlerts = False
+            xlxapp.Quit()
+            If Not IsNothing(db) Then db.Close()
+            ToolStripStatusLabel2.Visible = False
+            ToolStripProgressBar1.Visible = False
+            ToolStripStatusLabel2.Text = ""
+            Cursor.Current = Cursors.Default
+            MsgBox("Export failed: " & ex.Message, MsgBoxStyle.Critical, "Export to Excel")
+            Exit Sub
+        End Try
 
         ToolStripStatusLabel2.Visible = False
         ToolStripProgressBar1.Visible = False
@@ -276,7 +288,7 @@ Partial Public Class frmLandManager
 
     ''' <summary>
     ''' Scans column A from row 2 down to the first empty cell. Each time a row differs from the
-    ''' remembered value, i goes up by one and the next row's value becomes the remembered one. For
+    ''' remembered value, i goes up by one and that row's value becomes the remembered one. For
     ''' example, A2:A5 = X, X, Y, Y returns 2.
     ''' </summary>
     Private Function excel_single_input_file_farms_count(ByVal sfile As Object) As Object 'get the count of number of farm/features on a spreadsheet
@@ -288,6 +300,7 @@ Partial Public Class frmLandManager
 
         Dim lastData As Object
 
+        Try
         xlxwbook = xlxapp.Workbooks.Open(CStr(sfile))
         xlxsheet = xlxwbook.Worksheets(1)
         xlxsheet.Activate()
@@ -303,21 +316,24 @@ Partial Public Class frmLandManager
             If IsNothing(lastData) = True Then
                 lastData = xlxapp.Cells(j, 1).value
                 ' Each value that becomes the remembered one is also added to InListBox.
-                InListBox.Items.Add(lastData)
+                If lastData IsNot Nothing Then InListBox.Items.Add(lastData)
             End If
             If xlxapp.Cells(j, 1).value = Nothing Then
                 Exit Do
             End If
             If xlxapp.Cells(j, 1).value <> lastData Then
-                lastData = Nothing
+                lastData = xlxapp.Cells(j, 1).value
+                InListBox.Items.Add(lastData)
                 i += 1
             End If
         Loop
 
         excel_single_input_file_farms_count = i
+        Finally
         ' The workbook is only read, so it is closed without saving.
-        xlxwbook.Close(SaveChanges:=False)
+        If xlxwbook IsNot Nothing Then xlxwbook.Close(SaveChanges:=False)
         xlxapp.Quit()
+        End Try
 
     End Function
 

@@ -111,6 +111,32 @@ Public Class ExcelTests
         Next
     End Sub
 
+    ''' <summary>With 'Single input file', one workbook holds every farm (column A): one farm file each.</summary>
+    <Fact>
+    Public Sub Batch_option_I_makes_a_farm_file_for_each_farm_of_a_single_input_file()
+        current_fmdb = NewFarmFile()
+        Dim folder = Path.Combine(Path.GetDirectoryName(current_fmdb), "in")
+        Directory.CreateDirectory(folder)
+        Dim farms = {"North", "Middle", "South"}
+        SaveWorkbook(Path.Combine(folder, "farms.xlsx"), farms.Select(Function(farm) New Object() {farm, farm & " hedge", "Feature", "Example buffer strip"}).ToArray())
+        Dim product = "SOLVAVO Calculator", stored = GetSetting(product, "Settings", "batch_option", "0")
+        Using lfm As New frmLandManager, answers As New Answers("No", "OK", "No")
+            lfm.Show()
+            lfm.ToolStripButton16.PerformClick()
+            lfm.ToolStripComboBox5.SelectedIndex = 0 ' Stage I only
+            lfm.DGV_Options.Rows(9).Cells(1).Value = "Yes" ' Single input file
+            in_Folder = folder
+            lfm.ToolStripButton13.PerformClick()
+            lfm.ToolStripButton12.PerformClick()
+            answers.AllAnswered()
+        End Using
+        SaveSetting(product, "Settings", "batch_option", stored)
+        For Each farm In farms
+            current_fmdb = Path.Combine(folder, farm & ".solvavo")
+            Assert.Equal(1, CInt(get_land_feature_ID(get_land_ID_from_name(farm & " hedge"))))
+        Next
+    End Sub
+
     <Fact>
     Public Sub Batch_stage_II_recalculates_a_farm_file_of_the_input_folder_with_its_own_member_state_and_areas()
         current_MSID = 1 : farm_area = 40 : arable_area = 30
