@@ -60,6 +60,7 @@ Partial Public Class frmLandManager
         ImportGrid.Columns.Add("Value", "Value")
 
         xcelApp = CreateObject("Excel.Application")
+        Try
 
         xcelWorkbook = xcelApp.Workbooks.Open(sfile)
         xcelWorkSheet = xcelWorkbook.Worksheets(1)
@@ -268,9 +269,11 @@ feature_name_already_exists:
 
         GoTo Next_land_ID
 load_complete:
-        ' The workbook is closed without saving.
-        xcelWorkbook.Close(False)
-        xcelApp.Quit()
+        Finally
+            ' The workbook is closed without saving.
+            If xcelWorkbook IsNot Nothing Then xcelWorkbook.Close(False)
+            xcelApp.Quit()
+        End Try
 
         If ImportGrid.Rows.Count = 0 Then
             If tp = 0 Then MsgBox("No data imported")
