@@ -110,6 +110,7 @@ Partial Public Class frmLandManager
         Cursor.Current = Cursors.WaitCursor
         F = New frmClickMap
         F.ShowDialog()
+        F.Dispose()
         ' map_cancel comes from the dialog. Cancelling skips every edit and save, and the cursor
         ' is still reset at ExitRoutine.
         If map_cancel = True Then GoTo ExitRoutine
