@@ -37,6 +37,7 @@ Partial Public Class frmLandManager
 
 
             clickmap_form.ShowDialog()
+            clickmap_form.Dispose()
             If map_cancel = True Then
                 Exit Sub
             End If
@@ -84,6 +85,7 @@ Partial Public Class frmLandManager
 
 
             clickmap_form.ShowDialog()
+            clickmap_form.Dispose()
             If map_cancel = True Then
                 Exit Sub
             End If
@@ -167,8 +169,8 @@ Partial Public Class frmLandManager
 
         If IsNothing(in_Folder) = False Then
             If in_Folder <> "" Then
-                ' Options 0 and 1 list spreadsheets. Any other option lists project files.
-                If BPO_option = 0 Or BPO_option = 1 Then
+                ' Options 0, 1 and 5 list spreadsheets. Any other option lists project files.
+                If BPO_option = 0 Or BPO_option = 1 Or BPO_option = 5 Then
                     batch_file_list("*.xlsx")
                 Else
                     batch_file_list("*.solvavo")
