@@ -87,9 +87,10 @@ Partial Public Class frmLandManager
 
             x = IO.Path.GetFileNameWithoutExtension(current_fmdb)
             y = out_Folder & "\" & x & ".xlsx"
+            If TeltaFen_Mode = 2 Then y = out_Folder & "\" & x & "_teltafen.xlsx"
 
             If System.IO.File.Exists(y) Then
-                ' Only the main .xlsx name is tested. A skipped file jumps to the timing code, so
+                ' Only the first output name for the mode is tested. A skipped file jumps to the timing code, so
                 ' its short time still counts toward the average.
                 If batch_overwrite = False Then GoTo 20
             End If
@@ -217,9 +218,10 @@ Partial Public Class frmLandManager
 
             x = IO.Path.GetFileNameWithoutExtension(current_fmdb)
             y = out_Folder & "\" & x & ".xlsx"
+            If TeltaFen_Mode = 2 Then y = out_Folder & "\" & x & "_teltafen.xlsx"
 
             ' This check runs before any settings are loaded, so skipped files cost almost
-            ' nothing. Only the main .xlsx name is tested.
+            ' nothing. Only the first output name for the mode is tested.
             If System.IO.File.Exists(y) Then
                 If batch_overwrite = False Then GoTo 20
             End If
