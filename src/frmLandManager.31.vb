@@ -41,6 +41,11 @@ Partial Public Class frmLandManager
                 Me.ToolStripStatusLabel4.Text = "Scanning single file for data to be imported..."
                 Dim farm_count As Object = excel_single_input_file_farms_count(batch_file_selector)
                 Me.ToolStripStatusLabel4.Text = "Number of files: " & farm_count
+                If Me.InListBox.Items.Count = 0 Then 'no farms found in the single input file
+                    MsgBox("No input files could be found", MsgBoxStyle.Critical, "Cannot proceed")
+                    Cursor.Current = Cursors.Default
+                    Exit Sub
+                End If
             End If
         End If
 
@@ -154,8 +159,11 @@ Skip_Generation:
             this_file_name = IO.Path.GetFileNameWithoutExtension(current_fmdb)
             out_file_path = out_Folder & "\" & this_file_name & ".xlsx"
 
-            ' An existing icon output skips both exports, including the _teltafen workbook, unless
-            ' overwrite is set.
+            ' An existing icon output (or the _teltafen output when only that is produced) skips
+            ' both exports unless overwrite is set.
+            If TeltaFen_Mode = 2 Then
+                out_file_path = out_Folder & "\" & this_file_name & "_teltafen.xlsx"
+            End If
             If System.IO.File.Exists(out_file_path) Then
                 If batch_overwrite = False Then
                     GoTo Skip_Export
