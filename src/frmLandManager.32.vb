@@ -206,6 +206,7 @@ Partial Public Class frmLandManager
                 ' Both flags are reset so the next click can start a fresh run.
                 Batch_Running = False
                 STOP_Batch = False
+                TeltaFen_Mode = var4
                 Exit Sub
             End If
 
@@ -219,6 +220,7 @@ Partial Public Class frmLandManager
                    "Please select a folder.", MsgBoxStyle.Critical, "Cannot proceed")
                 Batch_Running = False
                 STOP_Batch = False
+                TeltaFen_Mode = var4
                 Exit Sub
             End If
             batch_process_I(2)
@@ -231,6 +233,7 @@ Partial Public Class frmLandManager
                    "Please select a folder.", MsgBoxStyle.Critical, "Cannot proceed")
                 Batch_Running = False
                 STOP_Batch = False
+                TeltaFen_Mode = var4
                 Exit Sub
             End If
 
@@ -244,6 +247,7 @@ Partial Public Class frmLandManager
                    "Please select a folder.", MsgBoxStyle.Critical, "Cannot proceed")
                 Batch_Running = False
                 STOP_Batch = False
+                TeltaFen_Mode = var4
                 Exit Sub
             End If
 
@@ -252,6 +256,7 @@ Partial Public Class frmLandManager
                    "Please select a folder.", MsgBoxStyle.Critical, "Cannot proceed")
                 Batch_Running = False
                 STOP_Batch = False
+                TeltaFen_Mode = var4
                 Exit Sub
             End If
 
@@ -265,6 +270,7 @@ Partial Public Class frmLandManager
                    "Please select a folder.", MsgBoxStyle.Critical, "Cannot proceed")
                 Batch_Running = False
                 STOP_Batch = False
+                TeltaFen_Mode = var4
                 Exit Sub
             End If
 
@@ -278,6 +284,7 @@ Partial Public Class frmLandManager
                    "Please select a folder.", MsgBoxStyle.Critical, "Cannot proceed")
                 Batch_Running = False
                 STOP_Batch = False
+                TeltaFen_Mode = var4
                 Exit Sub
             End If
 
@@ -286,6 +293,7 @@ Partial Public Class frmLandManager
                    "Please select a folder.", MsgBoxStyle.Critical, "Cannot proceed")
                 Batch_Running = False
                 STOP_Batch = False
+                TeltaFen_Mode = var4
                 Exit Sub
             End If
 
