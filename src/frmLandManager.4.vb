@@ -52,6 +52,7 @@ Partial Public Class frmLandManager
         If FID = Nothing Or uwsize = Nothing Then
             Exit Sub
         End If
+        Try
         dbEngine = New DAO.DBEngine
         db_solvavo = dbEngine.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
         db_current = dbEngine.OpenDatabase(current_fmdb)
@@ -264,12 +265,12 @@ Partial Public Class frmLandManager
                                 rs_label = db_solvavo.OpenRecordset(sql_impactlabel)
                                 ' CFC Weight is applied to the max and min here, so score already
                                 ' includes it and the Scaled cell below multiplies only by uwsize.
-                                value_imp = rs_label.Fields("MaxVal").Value * cfc_imp
+                                value_imp = If(IsDBNull(rs_label.Fields("MaxVal").Value), Nothing, rs_label.Fields("MaxVal").Value * cfc_imp)
                                 rs_label.Close()
                                 sql_impactlabel = "SELECT MIN(Value) AS MinVal from [Feature-Impact-Values_" & impacttypeloop & "] where [FID] = " & FID & " and [IID] = " & rs_impact.Fields("Impact ID").Value
                                 sql_impactlabel = sql_impactlabel & class_max
                                 rs_label = db_solvavo.OpenRecordset(sql_impactlabel)
-                                value_label = rs_label.Fields("MinVal").Value * cfc_imp
+                                value_label = If(IsDBNull(rs_label.Fields("MinVal").Value), Nothing, rs_label.Fields("MinVal").Value * cfc_imp)
                                 rs_label.Close()
                                 ImpactGrid.Rows.Add()
                                 row = ImpactGrid.Rows.Count - 1
@@ -340,10 +341,12 @@ Partial Public Class frmLandManager
             ' Top impact types run from 1 to 3.
             If impacttypeloop = 3 Then Exit Do
         Loop
-        ' Both databases are closed only here, after all three impact types are done.
-        db_solvavo.Close()
-        db_solvavo = Nothing
-        db_current.Close()
-        db_current = Nothing
+        Finally
+            ' Both databases are closed here, whether the assessment completes or not.
+            If db_solvavo IsNot Nothing Then db_solvavo.Close()
+            db_solvavo = Nothing
+            If db_current IsNot Nothing Then db_current.Close()
+            db_current = Nothing
+        End Try
     End Sub
 End Class
