@@ -60,6 +60,7 @@ Partial Public Class frmLandManager
                 pvValue = Factor_Value_Parameters_rst.Fields("Value").Value
                 Factor_Value_Parameters_rst.Close()
             Else
+                Factor_Value_Parameters_rst.Close()
                 'get the parameter ids
                 factor_params = "SELECT * from [TeltaFen Feature-Lookup-Factor-Parameters] where [FID] = " & FID & " and [IID] = " & IID & " and [Factor ID] = " & FactorID
                 Factor_Value_Parameters_rst = EFADB.OpenRecordset(factor_params)
@@ -267,6 +268,7 @@ go_on:
                 pvValue = Factor_Value_Parameters_rst.Fields("Value").Value
                 Factor_Value_Parameters_rst.Close()
             Else
+                Factor_Value_Parameters_rst.Close()
                 'get the parameter ids
                 factor_params = "SELECT * from [SNH-Impact-Factor-Parameters] where [SNHID] = " & SNHID & " and [IID] = " & IID & " and [Factor ID] = " & FactorID
                 Factor_Value_Parameters_rst = EFADB.OpenRecordset(factor_params)
