@@ -27,6 +27,7 @@ Partial Public Class frmLandManager
         ' farm database; both are closed at the end.
         mydb = dbEngine.OpenDatabase(efadb, False, False, "MS Access;PWD=DB_PASSWORD_PLACEHOLDER")
         cd = dbEngine.OpenDatabase(current_fmdb)
+        Try
 
         Dim ParameterLS As Object = Nothing
         Dim ConWeightPoll As Object = Nothing
@@ -483,9 +484,9 @@ Partial Public Class frmLandManager
                                 ' With no SE target stored, the worst case picks the class
                                 ' with the highest score for factor 4 and every other case the
                                 ' lowest, so the average case matches the best case here.
-                                calc = "SELECT * from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where Score = (Select Max(Score) from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & ")"
+                                calc = "SELECT * from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & " and Score = (Select Max(Score) from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & ")"
                             Else
-                                calc = "SELECT * from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where Score = (Select Min(Score) from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & ")"
+                                calc = "SELECT * from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & " and Score = (Select Min(Score) from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & ")"
                             End If
 
                             rs3 = mydb.OpenRecordset(calc)
@@ -604,9 +605,9 @@ Partial Public Class frmLandManager
                             End If
 
                             If WorstBestCase = 0 Then 'worst
-                                calc = "SELECT * from [TeltaFen Feature-Lookup-Factor-Values] where Value = (Select Max(Value) from [TeltaFen Feature-Lookup-Factor-Values] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & ")"
+                                calc = "SELECT * from [TeltaFen Feature-Lookup-Factor-Values] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & " and Value = (Select Max(Value) from [TeltaFen Feature-Lookup-Factor-Values] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & ")"
                             Else
-                                calc = "SELECT * from [TeltaFen Feature-Lookup-Factor-Values] where Value = (Select Min(Value) from [TeltaFen Feature-Lookup-Factor-Values] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & ")"
+                                calc = "SELECT * from [TeltaFen Feature-Lookup-Factor-Values] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & " and Value = (Select Min(Value) from [TeltaFen Feature-Lookup-Factor-Values] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & ")"
                             End If
 
                             rs3 = mydb.OpenRecordset(calc)
@@ -657,6 +658,7 @@ Partial Public Class frmLandManager
                 ' factor value, both for the current LID and FID.
                 sql2 = "SELECT * from [TeltaFen Calc Factors] where [IID] = " & CLng(calc_impact_score)
                 rs2 = mydb.OpenRecordset(sql2)
+                If Not rs2.EOF Then
                 rs2.MoveLast(Options:=0)
                 factorTotal = rs2.RecordCount
                 rs2.MoveFirst()
@@ -687,6 +689,7 @@ Partial Public Class frmLandManager
                     End If
                     rs2.MoveNext()
                 Loop
+                End If
 
                 rs2.Close()
 
@@ -741,6 +744,7 @@ SkipCalc:
             rs.Close()
         End If
 
+        Finally
         rs = Nothing
         rs2 = Nothing
         rs3 = Nothing
@@ -748,6 +752,7 @@ SkipCalc:
         mydb = Nothing
         cd.Close()
         cd = Nothing
+        End Try
 
     End Sub
 
