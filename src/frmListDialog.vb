@@ -22,6 +22,10 @@ Public Class frmListDialog
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim response As Object
 
+        If ListBox1.SelectedItem Is Nothing Then
+            Exit Sub
+        End If
+
 
         If Label2.Text = "1" Then 'Select EID
             selected_EID_listdia = CInt(CType(ListBox1.SelectedItem, ItemData).s)
