@@ -97,7 +97,14 @@ Partial Public Class frmRankFeatures
         Dim temp_file
         heading = ""
 
-        temp_file = "D:\Work\DORDALIA SOLVAVO\Brussels trip 26 may 2016\Demo farm and data\adapted case studies\output.xlsx"
+        oSaveFileDialog1.Filter = "Excel Workbook (*.xlsx)|*.xlsx"
+        oSaveFileDialog1.FileName = "output.xlsx"
+        If oSaveFileDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
+            Cursor.Current = Cursors.Default
+            mass_rank = False
+            Exit Sub
+        End If
+        temp_file = oSaveFileDialog1.FileName
 
         Dim objApp As Microsoft.Office.Interop.Excel.Application
         Dim objBook As Microsoft.Office.Interop.Excel.Workbook
@@ -195,6 +202,7 @@ Partial Public Class frmRankFeatures
         psi.WindowStyle = ProcessWindowStyle.Normal
         p.StartInfo = psi
         p.Start()
+        p.Dispose()
         mass_rank = False
     End Sub
 
