@@ -207,12 +207,12 @@ Partial Public Class frmRankFeatures
                 End If
 
                 Dim tid1, iid1, max_poss_val, nadd As Object
-                ba1 = 0
+                ba1 = -1
                 bi = 0
-                Do
+                Do While ba1 < LowScoreGrid.Rows.Count() - 1
                     ba1 = ba1 + 1
-                    ' Rows are read from index 1 upward. The loop ends at Rows.Count - 1, so the
-                    ' grid needs at least two rows here.
+                    ' Rows are read from index 0 upward. The loop ends at Rows.Count - 1, and an
+                    ' empty grid is not entered.
                     tid1 = LowScoreGrid.Rows.Item(ba1).Cells("TID").Value
                     iid1 = LowScoreGrid.Rows.Item(ba1).Cells("IID").Value
                     sqltxt1 = "SELECT MAX([Max value]) AS MaxVal from [Feature-Impact] where [Top Impact ID] = " & tid1 & " and [Impact ID] = " & iid1
