@@ -190,7 +190,7 @@ Partial Public Class frmRankFeatures
                             FI_Avr_Rate = get_Parameter_Proportion(FID, TID, vImpID, PID)
                             For l = 0 To DGV_Single.Rows.Count - 1
 
-                                If DGV_Single.Rows(l).Visible = True Then
+                                If DGV_Single.Rows(l).Visible = True AndAlso DGV_Single.Rows(l).Cells("Parameter ID").Value = PID Then
                                     If DGV_Single.Rows(l).Cells("Value").Value = "" Then
                                         ' Flag 2 asks for the highest class score of the parameter
                                         ' when its value is blank. The minimum pass passes 1.
@@ -418,7 +418,14 @@ SkipFIV:
 
             vImpID = rstfeat.Fields(s1 & " ID").Value
 
-            If FType = 2 Then
+            FIV_Avr = 1
+            If use_whole_farm_data = True Then
+                FIV_Avr = get_feature_impact_CFC(FID, TID, vImpID)
+            End If
+
+            FType = get_impact_calc_type(FID, TID, vImpID)
+            If FType = 0 Then
+            ElseIf FType = 2 Then
 
                 'If press "share params cost & weight between iM as default" is cheked
                 If use_whole_farm_data = True Then
@@ -457,7 +464,7 @@ SkipFIV:
                         FI_Avr_Rate = get_Parameter_Proportion(FID, TID, vImpID, PID)
                         For l = 0 To DGV_Single.Rows.Count - 1
 
-                            If DGV_Single.Rows(l).Visible = True Then
+                            If DGV_Single.Rows(l).Visible = True AndAlso DGV_Single.Rows(l).Cells("Parameter ID").Value = PID Then
                                 'for this impact, type and feature compute the impact value given the values suppied in Feature-Impact-Values_PID table
 
                                 If DGV_Single.Rows(l).Cells("Value").Value = "" Then
@@ -476,7 +483,6 @@ SkipFIV:
                         tmp_FI_Param_Avr = Param_Class_Score * FI_Avr_Rate
 
                         vAvr_ParamVal = vAvr_ParamVal + tmp_FI_Param_Avr
-                        vAvr_ParamVal = vAvr_ParamVal * FIV_Avr
 
                         If Pcounter2 = iRecords Then
                             Exit Do
@@ -485,6 +491,7 @@ SkipFIV:
                         rstPar.MoveNext()
                     Loop
                     rstPar.Close()
+                    vAvr_ParamVal = vAvr_ParamVal * FIV_Avr
                 Else
                     str_SQL = "SELECT * from [Feature-Impact] where [Feature ID] = " & FID & " and [Top Impact ID] = " & TID & " and [Impact ID] = " & vImpID
                     rstPar = db.OpenRecordset(str_SQL)
