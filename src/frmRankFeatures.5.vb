@@ -18,6 +18,7 @@ Partial Public Class frmRankFeatures
         ' The database is opened shared and writable, and it is closed only at the end of this
         ' method.
         efadb = engine.OpenDatabase(Module1.efadb, False, False, "MS Access;PWD=DB_PASSWORD_PLACEHOLDER")
+        Try
 
         'Initialize the grid on the form to display the data
         ClassGrid.Columns.Clear()
@@ -224,9 +225,9 @@ Partial Public Class frmRankFeatures
                             rs2.MoveNext()
 
                         Next index2
-                        rs2.Close()
 
                     End If
+                    rs2.Close()
 
                     'Something has to be collected in order to store the computed class score in the class grid for
                     'future usage in aggregation from level 4 to level 3
@@ -383,8 +384,8 @@ Partial Public Class frmRankFeatures
                                 If index2 = TopClassList Then Exit For
                                 rs2.MoveNext()
                             Next index2
-                            rs2.Close()
                         End If
+                        rs2.Close()
                     End If
 
                     'Something has to be collected in order to store the computed group score in the group grid for
@@ -522,8 +523,8 @@ Partial Public Class frmRankFeatures
                             If index2 = TopGroupList Then Exit For
                             rs2.MoveNext()
                         Next index2
-                        rs2.Close()
                     End If
+                    rs2.Close()
 
                     'Something has to be collected in order to store the computed Division score in the Division grid for
                     'future usage in aggregation from level 2 to level 1
@@ -669,8 +670,8 @@ Partial Public Class frmRankFeatures
                             If index2 = TopDivisionList Then Exit For
                             rs2.MoveNext()
                         Next index2
-                        rs2.Close()
                     End If
+                    rs2.Close()
                 End If
 
                 'Something has to be collected in order to store the computed Sections score in the Sections grid for
@@ -770,11 +771,13 @@ Skip:
             If TopType = 3 Then Exit For
         Next TopType
 
+        Finally
         'Clean up environment
         efadb.Close()
         ' Releasing the reference after Close means the closed database object cannot be used
         ' again by mistake.
         efadb = Nothing
+        End Try
     End Sub
 
 End Class
