@@ -116,10 +116,10 @@ Partial Public Class frmRankFeatures
             Rst4 = efadb.OpenRecordset(SQL3)
 
             ' Full count is needed for Sc, which stops this loop.
-            Rst4.MoveLast()
+            If Rst4.EOF = False Then Rst4.MoveLast()
 
             Sc = CType(Rst4.RecordCount, Integer)
-            Rst4.MoveFirst()
+            If Rst4.EOF = False Then Rst4.MoveFirst()
 
             i = 0
             Do Until Rst4.EOF = True
