@@ -27,7 +27,7 @@ Partial Public Class frmRankFeatures
 
         rs = dbs.OpenRecordset(mySQL)
 
-        If rs.EOF Then
+        If rs.EOF Or RankingGrid.Rows.Count = 0 Then
             rs.Close()
         Else
             ' DAO RecordCount only covers records already visited, so moving to the last record is
@@ -143,10 +143,10 @@ continue_4:
                             ' (length 8) gives Substring(2, 2) = "12".
                             IID = CInt(header.Substring(2, header.Length - 6))
                             ext = header.Substring(header.Length - 3)
-                            ' Criteria with a nonzero TID and an IID of 4 or more count at full
-                            ' weight; the rest use the stored percentage, so a weight of 25 scales
+                            ' Impact criteria (nonzero TID) count at full weight; the overall
+                            ' categories (TID 0) use the stored percentage, so a weight of 25 scales
                             ' the score by 0.25.
-                            If TID <> 0 And IID >= 4 Then
+                            If TID <> 0 Then
                                 weight = 1
                             Else
                                 weight = top_criteria_weights(CInt(IID))
