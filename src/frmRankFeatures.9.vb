@@ -237,6 +237,7 @@ Partial Public Class frmRankFeatures
 
         Dim cID As Object = Nothing
 
+        If IsNothing(ListBox2.SelectedItem) Then Exit Sub
         cID = (CType(ListBox2.SelectedItem, ItemData)).s
         If cID = Nothing Then Exit Sub
 
@@ -342,6 +343,8 @@ Partial Public Class frmRankFeatures
 
         If a = 0 Then setup_default_criteria(1) : ListBox2.Enabled = True 'default
         If a = 1 Then lowscore_criteria() : ListBox2.Enabled = True 'lowscore
+        ' No or Cancel above switched the option to Custom, whose own call has set the controls.
+        If a <> (CType(ListBox3.SelectedItem, ItemData)).s Then Exit Sub
         ' The Else belongs only to the a = 2 test. Custom enables the manual selection controls,
         ' and the other options disable them.
         If a = 2 Then ToolStripButton11.Enabled = True : ComboBox1.Enabled = True : TextBox1.Enabled = True : Button1.Enabled = True : ListBox1.Enabled = True : ListBox2.Enabled = True Else ComboBox1.Enabled = False : TextBox1.Enabled = False : Button1.Enabled = False : ListBox1.Enabled = False
