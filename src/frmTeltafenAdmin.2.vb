@@ -34,21 +34,24 @@ Partial Public Class frmTeltafenAdmin
         Dim Database As DAO.Database
         Dim Recordset As DAO.Recordset
         Database = DAO_DBEngine.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
-        SQL1 = "SELECT * from [Feature-SNH] where [FID] = " & FID
-        Recordset = Database.OpenRecordset(SQL1)
-        'if its already there then delete it.
-        If Recordset.EOF = False Then
-            ' Only the first matching row is deleted, so a single row per FID is assumed.
-            Recordset.Delete()
-        End If
-        Recordset.AddNew()
-        Recordset.Fields("FID").Value = FID
-        Recordset.Fields("SNHID").Value = SNHID
-        Recordset.Update()
-        Recordset.Close()
-        Recordset = Nothing
-        Database.Close()
-        Database = Nothing
+        Try
+            SQL1 = "SELECT * from [Feature-SNH] where [FID] = " & FID
+            Recordset = Database.OpenRecordset(SQL1)
+            'if its already there then delete it.
+            If Recordset.EOF = False Then
+                ' Only the first matching row is deleted, so a single row per FID is assumed.
+                Recordset.Delete()
+            End If
+            Recordset.AddNew()
+            Recordset.Fields("FID").Value = FID
+            Recordset.Fields("SNHID").Value = SNHID
+            Recordset.Update()
+        Finally
+            If Recordset IsNot Nothing Then Recordset.Close()
+            Recordset = Nothing
+            Database.Close()
+            Database = Nothing
+        End Try
 
     End Sub
     Private Sub ToolStripButton9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton9.Click
@@ -341,5 +344,6 @@ skipem:
         oStartInfo.WindowStyle = ProcessWindowStyle.Normal
         oProcess.StartInfo = oStartInfo
         oProcess.Start()
+        oProcess.Dispose()
     End Sub
 End Class
