@@ -190,6 +190,11 @@ Partial Public Class frmTeltafenAdmin
         Dim odbEngine As DAO.DBEngine 'Access database engine, used to initalize database
         Dim oRS As DAO.Recordset
 
+        ' A cleared selection also raises this event, and there is no item to read then.
+        If ListBox4.SelectedIndex = -1 Then
+            Exit Sub
+        End If
+
         Dim factorselection As Object
         factorselection = CType(ListBox4.SelectedItem, ItemData).s
 
@@ -201,6 +206,13 @@ Partial Public Class frmTeltafenAdmin
         ' factorselection is concatenated into the SQL, so it must be a numeric FactorID.
         sql = "SELECT * from [TeltaFen Equation Factors] where [FactorID] = " & factorselection
         oRS = odb.OpenRecordset(sql)
+        If oRS.EOF = True Then
+            oRS.Close()
+            oRS = Nothing
+            odb.Close()
+            odb = Nothing
+            Exit Sub
+        End If
 
         TextBox3.Text = oRS.Fields("Factor name").Value
 
@@ -567,6 +579,7 @@ Partial Public Class frmTeltafenAdmin
                 sql = "SELECT * from [Parameter classes] where [Parameter ID] = " & vPID
                 oRS = odb.OpenRecordset(sql)
 
+                If Not oRS.EOF Then
                 oRS.MoveLast()
                 Dim maxcount As Object
                 maxcount = oRS.RecordCount
@@ -589,6 +602,7 @@ Partial Public Class frmTeltafenAdmin
                     oRS.MoveNext()
 
                 Loop
+                End If
 
                 oRS.Close()
             End If
