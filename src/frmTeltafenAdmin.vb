@@ -47,6 +47,17 @@ Partial Public Class frmTeltafenAdmin
             Exit Sub
         End If
 
+        'value cells must be numeric before any stored rows are removed
+        For n = 0 To ImpactGrid.Rows.Count - 1
+            For m = 0 To ImpactGrid.Columns.Count - 1
+                x = ImpactGrid.Columns.Item(m).Name
+                If (x = "Single value" Or x = "Value") AndAlso Not IsNothing(ImpactGrid.Rows(n).Cells.Item(m).value) AndAlso Not IsNumeric(ImpactGrid.Rows(n).Cells.Item(m).value) Then
+                    MsgBox("Please enter a number in each value cell.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Invalid value")
+                    Exit Sub
+                End If
+            Next m
+        Next n
+
         'first delete all existing values.
         Dim DBEngine8 As New DAO.DBEngine
         wDB = DBEngine8.OpenDatabase(efadb, , , "MS Access;PWD=YOUR_DB_PASSWORD")
@@ -228,14 +239,15 @@ crap2:
         Dim numrows
         numrows = wRS.RecordCount
         wRS.MoveFirst()
-        ' A set with exactly one stored row always reloads as the "Single value" layout, even if
+        ' A set with exactly one stored row reloads as the "Single value" layout only when no
         ' parameter rows were saved for it.
-        If numrows = 1 Then
-            r = 2
-        Else
-            r = 1
-        End If
         wRS.Close()
+        r = 1
+        If numrows = 1 Then
+            wRS = wDB.OpenRecordset("SELECT * from [TeltaFen Feature-Lookup-Factor-Parameters] where [FID] = " & FID & " and [IID] = " & IID & " and [Factor ID] = " & FactorID)
+            If wRS.EOF = True Then r = 2
+            wRS.Close()
+        End If
 
         ' The grid is hidden while columns and rows are built. Every exit passes through crap1,
         ' which shows it again and restores the cursor.
