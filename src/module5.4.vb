@@ -448,6 +448,7 @@ Partial Module Module5
                 rst1.Close()
                 GoTo 2
             End If
+            rst1.Close()
             sqs1 = "SELECT * from [Data] where [Land ID] = " & LID & " and [Parameter ID] = -3"
             rst1 = dbs.OpenRecordset(sqs1)
             If rst1.Fields("Value ID").Value <> rst.Fields("SOLVAVO ID").Value Then
@@ -455,6 +456,7 @@ Partial Module Module5
                 rst1.Close()
                 GoTo 2
             End If
+            rst1.Close()
 1:
             If i = ntotal Then Exit Do
             rst.MoveNext()
