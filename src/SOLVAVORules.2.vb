@@ -117,6 +117,7 @@ Partial Module SOLVAVORules
             ' A Value ID of 0 also compares equal to Nothing here and is reported as unspecified.
             If value_id_context = Nothing Then
                 eligibility_string = "The regulatory context of the buffer strip has not been specified."
+                rs.Close()
                 GoTo skip_rules_test
             End If
 
