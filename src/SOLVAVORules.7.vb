@@ -32,8 +32,8 @@ Partial Module SOLVAVORules
                 fn = fn + 1
                 first_natural = trs.Fields("Value ID").Value
             End If
-            trs.Close()
         End If
+        trs.Close()
 
         sql = "SELECT * from [Data] where [Land ID] = " & CLng(LID) & " and [Parameter ID] = 105"
         trs = db.OpenRecordset(sql)
@@ -43,8 +43,8 @@ Partial Module SOLVAVORules
                 fn = fn + 1
                 first_stocked = trs.Fields("Value ID").Value
             End If
-            trs.Close()
         End If
+        trs.Close()
 
         ' The "None" result differs from the empty string, so callers can tell "no species
         ' recorded" apart from "all species valid".
@@ -141,8 +141,8 @@ Partial Module SOLVAVORules
                     fn = fn + 1
                     first_natural = data_trs.Fields("Value ID").Value
                 End If
-                data_trs.Close()
             End If
+            data_trs.Close()
 
             sql = "SELECT * from [Data] where [Land ID] = " & CLng(trs.Fields("LID").Value) & " and [Parameter ID] = 105"
             data_trs = db.OpenRecordset(sql)
@@ -156,8 +156,8 @@ Partial Module SOLVAVORules
                         first_stocked = data_trs.Fields("Value ID").Value
                     End If
                 End If
-                data_trs.Close()
             End If
+            data_trs.Close()
 
             trs.Close()
 
@@ -225,8 +225,8 @@ Partial Module SOLVAVORules
                 fn = fn + 1
                 first_natural = trs.Fields("Value ID").Value
             End If
-            trs.Close()
         End If
+        trs.Close()
 
         sql = "SELECT * from [Data] where [Land ID] = " & CLng(LID) & " and [Parameter ID] = 105"
         trs = db.OpenRecordset(sql)
@@ -238,8 +238,8 @@ Partial Module SOLVAVORules
                     first_stocked = trs.Fields("Value ID").Value
                 End If
             End If
-            trs.Close()
         End If
+        trs.Close()
 
         If MSID = 15 Then
             Dim MSID_14_218_condition As Boolean
@@ -312,8 +312,8 @@ Partial Module SOLVAVORules
                     fn = fn + 1
                     first_natural = data_trs.Fields("Value ID").Value
                 End If
-                data_trs.Close()
             End If
+            data_trs.Close()
 
             sql = "SELECT * from [Data] where [Land ID] = " & CLng(trs.Fields("LID").Value) & " and [Parameter ID] = 105"
             data_trs = db.OpenRecordset(sql)
@@ -325,8 +325,8 @@ Partial Module SOLVAVORules
                     fn = fn + 1
                     first_stocked = data_trs.Fields("Value ID").Value
                 End If
-                data_trs.Close()
             End If
+            data_trs.Close()
 
             trs.Close()
 
