@@ -149,6 +149,7 @@ Partial Public Class frmTeltafenAdmin
 
         'open the selected workbook
         oExcelApp = CreateObject("Excel.Application")
+        Try
         oExcelWkBk = oExcelApp.Workbooks.Open(OpenFileDialog1File_Name)
         'connect to the first worksheet (1) in the file
         oExcelWkSht = oExcelWkBk.Worksheets(1)
@@ -156,7 +157,9 @@ Partial Public Class frmTeltafenAdmin
             colcount = Me.ImpactGrid.Columns.Count - 1
             Me.ImpactGrid.Rows(i).Cells(colcount).Value = oExcelWkSht.Cells(i + 2, colcount + 1).value
         Next
-        oExcelApp.Quit()
+        Finally
+            oExcelApp.Quit()
+        End Try
     End Sub
 
     ''' <summary>
@@ -353,6 +356,7 @@ Partial Public Class frmTeltafenAdmin
     ''' empty handle.
     ''' </summary>
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
+        If Me.ListBox4.SelectedIndex = -1 Then Exit Sub
         Dim fid
         fid = CInt(CType(Me.ListBox4.SelectedItem, ItemData).s)
         EquationGrid.Rows.Add()
