@@ -217,6 +217,7 @@ next_link:
             p_sinfox.WindowStyle = ProcessWindowStyle.Normal
             procx.StartInfo = p_sinfox
             procx.Start()
+            procx.Dispose()
 
         End If
 
@@ -349,6 +350,7 @@ no_needy:
         Dim fcM As New frmClickMap
         ' ShowDialog blocks, so the cursor is reset only after the map form closes.
         fcM.ShowDialog()
+        fcM.Dispose()
         Cursor.Current = Cursors.Default
     End Sub
 
