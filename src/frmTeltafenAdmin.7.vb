@@ -93,6 +93,13 @@ Partial Public Class frmTeltafenAdmin
         FID = CType(ToolStripComboBox2.SelectedItem, ItemData).s
         IID = CType(ToolStripComboBox3.SelectedItem, ItemData).s
         FactorID = CType(ToolStripComboBox4.SelectedItem, ItemData).s
+        'value cells must be numeric before any stored rows are removed
+        For m = 0 To ParameterWeightGrid.Rows.Count - 1
+            If Not IsNothing(ParameterWeightGrid.Rows(m).Cells("Weight").Value) AndAlso Not IsNumeric(ParameterWeightGrid.Rows(m).Cells("Weight").Value) Then
+                MsgBox("Please enter a number in each value cell.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Invalid value")
+                Exit Sub
+            End If
+        Next
         odb = New DAO.DBEngine().OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
         oRS = open_FIF(odb, "TeltaFen Feature-Impact-Factor", FID, IID, FactorID)
         If oRS.EOF = True Then
@@ -145,6 +152,15 @@ Partial Public Class frmTeltafenAdmin
         IID = CType(ToolStripComboBox3.SelectedItem, ItemData).s
         FactorID = CType(ToolStripComboBox4.SelectedItem, ItemData).s
         PID = ParameterWeightGrid.Rows(ParameterWeightGrid.CurrentCell.RowIndex).Cells("PID").Value
+        'value cells must be numeric before any stored rows are removed
+        For m = 0 To ClassScoreGrid.Rows.Count - 1
+            For c = 2 To ClassScoreGrid.Columns.Count - 1
+                If Not IsNothing(ClassScoreGrid.Rows(m).Cells(c).Value) AndAlso Not IsNumeric(ClassScoreGrid.Rows(m).Cells(c).Value) Then
+                    MsgBox("Please enter a number in each value cell.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Invalid value")
+                    Exit Sub
+                End If
+            Next
+        Next
         odb = New DAO.DBEngine().OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
         oRS = open_FIF(odb, "TeltaFen Feature-Impact-Factor-Parameter-Class-Scores", FID, IID, FactorID)
         Do Until oRS.EOF = True
