@@ -50,6 +50,7 @@ Partial Module Module3
     Public Sub progress_html_old_old(ByVal writer, ByVal T_percent)
 
         T_percent = T_percent * 100
+        If T_percent > 100 Then T_percent = 100
 
         writer.WriteLine("<p><table style=""text-align: centre; width: 100%; height: 15px;"" cellpadding=""0"" cellspacing=""0"">")
         writer.WriteLine("<tbody>")
