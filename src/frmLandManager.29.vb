@@ -159,6 +159,11 @@ Partial Public Class frmLandManager
             ToolStripStatusLabel4.Text = "Scanning single file for data to be imported..."
             file_count = excel_single_input_file_farms_count(final_filename)
             ToolStripStatusLabel4.Text = "Number of files: " & file_count
+            If InListBox.Items.Count = 0 Then 'no farms found in the single input file
+                MsgBox("No input files could be found", 16, "Cannot proceed")
+                Cursor.Current = Cursors.Default
+                Exit Sub
+            End If
         End If
 
         ToolStripStatusLabel8.Visible = True
