@@ -108,6 +108,7 @@ Partial Public Class frmLandManager
                ' ShowDialog blocks until the map closes. The results are read afterwards from
                ' map_cancel, map_value_number, map_value_text and GeoData_store.
                frm.ShowDialog()
+               frm.Dispose()
                ' Cancelling skips every update and save, but the cursor is still reset.
                If map_cancel = True Then GoTo ResetCursor
 
