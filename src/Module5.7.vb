@@ -17,7 +17,7 @@ Partial Module Module5
         Dim aname, qname
         'UPDATE SOLVAVO SIZE IN [ASSESSMENT SOLVAVO-FEATURES]
         Dim dfeature As DAO.Recordset
-        Dim ha_area, m_length, as_number, m_width, m_height, cwidth
+        Dim ha_area, m_width, m_length, as_number, m_height, cwidth
         mdb = New DAO.DBEngine
         cdb = mdb.OpenDatabase(current_fmdb)
         qry = "SELECT * from [Assessment SOLVAVO-Features] where [LID] = " & LID
@@ -43,13 +43,13 @@ Partial Module Module5
                 Else
                     aggregate_impacts_into_groups(-1, aid)
                     'here we update the size
-                    ha_area = Nothing : m_length = Nothing : as_number = Nothing : m_width = Nothing : m_height = Nothing
+                    ha_area = Nothing : m_width = Nothing : m_length = Nothing : as_number = Nothing : m_height = Nothing
                     cwidth = get_SOLVAVO_Unit(efaid, current_MSID, 0, current_SOLVAVO_year)
 
                     ha_area = get_land_size(LID, -4)
-                    m_length = get_land_size(LID, -5)
-                    as_number = get_land_size(LID, -6)
-                    m_width = get_land_size(LID, -7)
+                    m_width = get_land_size(LID, -5)
+                    m_length = get_land_size(LID, -6)
+                    as_number = get_land_size(LID, -7)
                     m_height = get_land_size(LID, -8)
                     fsize = 0
                     ' When tp is not 1, or the unit code is not 1, 2 or 3, fsize stays 0 and
@@ -59,17 +59,17 @@ Partial Module Module5
                             fsize = ha_area
                         End If
                         If cwidth = 2 Then
-                            fsize = as_number
+                            fsize = m_length
                         End If
                         If cwidth = 3 Then
-                            fsize = m_width
+                            fsize = as_number
                         End If
                     End If
                     dfeature.Edit()
                     dfeature.Fields("Area").Value = ha_area
-                    dfeature.Fields("Length").Value = as_number
-                    dfeature.Fields("Number").Value = m_width
-                    dfeature.Fields("Width").Value = m_length
+                    dfeature.Fields("Length").Value = m_length
+                    dfeature.Fields("Number").Value = as_number
+                    dfeature.Fields("Width").Value = m_width
                     dfeature.Fields("Height").Value = m_height
                     ' The raw measures are stored first; SOLVAVO Size holds the value after
                     ' calc_SOLVAVO_CW.

@@ -149,16 +149,16 @@ close_rules:
         Dim features_to_check = ""
         Dim pull_features_to_check As DAO.Recordset
         Dim tot_area_ft = 0
-        Dim width = 0
         Dim length = 0
+        Dim number = 0
+        Dim width = 0
         Dim height = 0
-        Dim area = 0
 
         tot_area_ft = get_land_size(LID, -4)
-        width = get_land_size(LID, -6)
-        length = get_land_size(LID, -7)
-        height = get_land_size(LID, -5)
-        area = get_land_size(LID, -8)
+        length = get_land_size(LID, -6)
+        number = get_land_size(LID, -7)
+        width = get_land_size(LID, -5)
+        height = get_land_size(LID, -8)
 
         newEngine_solvavo = New DAO.DBEngine
         db_solvavo = newEngine_solvavo.OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DATABASE_PASSWORD")
@@ -172,8 +172,8 @@ close_rules:
             pull_features_to_check.Close()
         Else
             If Not IsDBNull(pull_features_to_check.Fields("Min width").Value) Then
-                If Not IsNothing(height) Then
-                    If height < pull_features_to_check.Fields("Min width").Value Then
+                If Not IsNothing(width) Then
+                    If width < pull_features_to_check.Fields("Min width").Value Then
                         ' The separator goes only before the second and later messages, so two
                         ' failures read "A. B".
                         If feature_dims <> "" Then feature_dims = feature_dims & ". "
@@ -191,8 +191,8 @@ close_rules:
             End If
 
             If Not IsDBNull(pull_features_to_check.Fields("Max width").Value) Then
-                If Not IsNothing(height) Then
-                    If height > pull_features_to_check.Fields("Max width").Value Then
+                If Not IsNothing(width) Then
+                    If width > pull_features_to_check.Fields("Max width").Value Then
                         If feature_dims <> "" Then feature_dims = feature_dims & ". "
                         feature_dims = feature_dims & "The width for " & get_feature_name(FID) & " is greater than the maximum allowed"
                     End If
@@ -205,8 +205,8 @@ close_rules:
 
 check_height:
             If Not IsDBNull(pull_features_to_check.Fields("Min height").Value) Then
-                If Not IsNothing(area) Then
-                    If area < pull_features_to_check.Fields("Min height").Value Then
+                If Not IsNothing(height) Then
+                    If height < pull_features_to_check.Fields("Min height").Value Then
                         If feature_dims <> "" Then feature_dims = feature_dims & ". "
                         feature_dims = feature_dims & "The height for " & get_feature_name(FID) & " is less than the minimum allowed"
                     End If
@@ -220,8 +220,8 @@ check_height:
             End If
 
             If Not IsDBNull(pull_features_to_check.Fields("Max height").Value) Then
-                If Not IsNothing(area) Then
-                    If area > pull_features_to_check.Fields("Max height").Value Then
+                If Not IsNothing(height) Then
+                    If height > pull_features_to_check.Fields("Max height").Value Then
                         If feature_dims <> "" Then feature_dims = feature_dims & ". "
                         feature_dims = feature_dims & "The height for " & get_feature_name(FID) & " is greater than the maximum allowed"
                     End If

@@ -132,9 +132,9 @@ found:
         load_SOLVAVO_features(SEID, EFAID)
 
         Dim lsize = Nothing
-        Dim lsizeh = Nothing
-        Dim lsizel = Nothing
         Dim lsizew = Nothing
+        Dim lsizel = Nothing
+        Dim lsizen = Nothing
         Dim lsizeht = Nothing
         Dim lsized = Nothing
         Dim lsizebl = Nothing
@@ -142,9 +142,9 @@ found:
         ' The negative codes select the measurement: -4 area, -5 width, -6 length, -7 trees, -8
         ' height, -9 distance to SNH, -10 edge adjacent to arable land.
         lsize = get_land_size(LID, -4)
-        lsizeh = get_land_size(LID, -5)
+        lsizew = get_land_size(LID, -5)
         lsizel = get_land_size(LID, -6)
-        lsizew = get_land_size(LID, -7)
+        lsizen = get_land_size(LID, -7)
         lsizeht = get_land_size(LID, -8)
         lsized = get_land_size(LID, -9)
         lsizebl = get_land_size(LID, -10)
@@ -159,13 +159,13 @@ found:
             If s <> "" Then s = s & "; "
             s = s & "Area: " & Math.Round(lsize, 1) & "m²"
         End If
+        If Not IsNothing(lsizen) And lsizen <> 0 Then
+            If s <> "" Then s = s & "; "
+            s = s & "Trees: " & Math.Round(lsizen, 1)
+        End If
         If Not IsNothing(lsizew) And lsizew <> 0 Then
             If s <> "" Then s = s & "; "
-            s = s & "Trees: " & Math.Round(lsizew, 1)
-        End If
-        If Not IsNothing(lsizeh) And lsizeh <> 0 Then
-            If s <> "" Then s = s & "; "
-            s = s & "Width: " & Math.Round(lsizeh, 1) & "m"
+            s = s & "Width: " & Math.Round(lsizew, 1) & "m"
         End If
         If Not IsNothing(lsizeht) And lsizeht <> 0 Then
             If s <> "" Then s = s & "; "
@@ -184,7 +184,7 @@ found:
         Dim LengthC = 0
         If EFAunit = 1 Then LengthC = lsize
         If EFAunit = 2 Then LengthC = lsizel
-        If EFAunit = 3 Then LengthC = lsizew
+        If EFAunit = 3 Then LengthC = lsizen
         j = -1
         Do
             j = j + 1
@@ -193,8 +193,8 @@ found:
                 SOLVAVOFeatureGrid.Rows(j).Cells("Feature/Land").Value = get_land_name(LID)
                 SOLVAVOFeatureGrid.Rows(j).Cells("Area").Value = Math.Round(lsize, 1)
                 SOLVAVOFeatureGrid.Rows(j).Cells("Length").Value = Math.Round(lsizel, 1)
-                SOLVAVOFeatureGrid.Rows(j).Cells("Number").Value = Math.Round(lsizew, 1)
-                SOLVAVOFeatureGrid.Rows(j).Cells("Width").Value = Math.Round(lsizeh, 1)
+                SOLVAVOFeatureGrid.Rows(j).Cells("Number").Value = Math.Round(lsizen, 1)
+                SOLVAVOFeatureGrid.Rows(j).Cells("Width").Value = Math.Round(lsizew, 1)
                 SOLVAVOFeatureGrid.Rows(j).Cells("Height").Value = Math.Round(lsizeht, 1)
                 SOLVAVOFeatureGrid.Rows(j).Cells("SizeDisplay").Value = s
                 SOLVAVOFeatureGrid.Rows(j).Cells("SOLVAVOSize").Value = Math.Round(calc_SOLVAVO_CW(LengthC, current_MSID, EFAID, 1, current_SOLVAVO_year), 1)
