@@ -201,7 +201,7 @@ skip_area_max:
 
         ' Doubling apostrophes keeps an assessment name that contains one a valid SQL string
         ' literal.
-        current_assessment_temp = Replace(current_assessment, "'", "''") 'Issue 771
+        current_assessment_temp = Replace(current_assessment, "'", "''")
 
         SQL = "SELECT * from [Assessment SOLVAVO-Features] where [Assessment name] = " & "'" & current_assessment_temp & "'" & " and [SEID] = " & SEID
 
