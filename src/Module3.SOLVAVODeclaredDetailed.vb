@@ -5,15 +5,15 @@ Partial Module Module3
         Dim db As DAO.Database
         Dim rstdat As DAO.Recordset
         Dim rstdat2 As DAO.Recordset
-        Dim fid, lid, sc, start_row_year As Object
-        Dim wd, ht, bl, angle, deg As Object
+        Dim fid, lid, sc, feature_count As Object
+        Dim size_area, size_width, size_length, size_height, size_trees As Object
         Dim final_size As Object
-        Dim t_cev As Object
+        Dim land_name As Object
         Dim prw As String
         Dim prw2 As String
         Dim mstr As Object
         Dim i As Object, j As Object
-        Dim e As Object
+        Dim total_percent As Object
         dbase1 = New DAO.DBEngine
         db = dbase1.OpenDatabase(current_fmdb, False, False)
         ' Quotes are doubled so the name can sit inside the quoted SQL literals of all three
@@ -56,56 +56,53 @@ Partial Module Module3
                         ' Every element with a nonzero size is expected to have at least one
                         ' feature row in this table.
                         rstdat2.MoveLast()
-                        start_row_year = rstdat2.RecordCount
+                        feature_count = rstdat2.RecordCount
                         rstdat2.MoveFirst()
                         j = 0
                         Do
                             j = j + 1
                             lid = rstdat2.Fields("LID").Value
                             fid = rstdat2.Fields("FID").Value
-                            t_cev = get_land_name(lid)
-                            wd = Nothing
-                            ht = Nothing
-                            bl = Nothing
-                            deg = Nothing
-                            angle = Nothing
-                            ' The label depends on the argument, not the variable name: -6 is
-                            ' shown as Length, -4 as Area, -7 as Trees, -5 as Width and -8 as
-                            ' Height.
-                            wd = get_land_size(lid, -4)
-                            ht = get_land_size(lid, -5)
-                            bl = get_land_size(lid, -6)
-                            deg = get_land_size(lid, -7)
-                            angle = get_land_size(lid, -8)
+                            land_name = get_land_name(lid)
+                            size_area = Nothing
+                            size_width = Nothing
+                            size_length = Nothing
+                            size_trees = Nothing
+                            size_height = Nothing
+                            size_area = get_land_size(lid, -4)
+                            size_width = get_land_size(lid, -5)
+                            size_length = get_land_size(lid, -6)
+                            size_trees = get_land_size(lid, -7)
+                            size_height = get_land_size(lid, -8)
                             final_size = ""
 
                             ' Zero dimensions are left out, and the rest are joined with "; ", as
                             ' in "Length: 120m; Width: 3m".
-                            If Not IsNothing(bl) And bl <> 0 Then
-                                final_size = final_size & "Length: " & bl & "m"
+                            If Not IsNothing(size_length) And size_length <> 0 Then
+                                final_size = final_size & "Length: " & size_length & "m"
                             End If
-                            If Not IsNothing(wd) And wd <> 0 Then
+                            If Not IsNothing(size_area) And size_area <> 0 Then
                                 If final_size <> "" Then final_size = final_size & "; "
-                                final_size = final_size & "Area: " & wd & "m²"
+                                final_size = final_size & "Area: " & size_area & "m²"
                             End If
-                            If Not IsNothing(deg) And deg <> 0 Then
+                            If Not IsNothing(size_trees) And size_trees <> 0 Then
                                 If final_size <> "" Then final_size = final_size & "; "
-                                final_size = final_size & "Trees: " & deg
+                                final_size = final_size & "Trees: " & size_trees
                             End If
-                            If Not IsNothing(ht) And ht <> 0 Then
+                            If Not IsNothing(size_width) And size_width <> 0 Then
                                 If final_size <> "" Then final_size = final_size & "; "
-                                final_size = final_size & "Width: " & ht & "m"
+                                final_size = final_size & "Width: " & size_width & "m"
                             End If
-                            If Not IsNothing(angle) And angle <> 0 Then
+                            If Not IsNothing(size_height) And size_height <> 0 Then
                                 If final_size <> "" Then final_size = final_size & "; "
-                                final_size = final_size & "Height: " & angle & "m"
+                                final_size = final_size & "Height: " & size_height & "m"
                             End If
 
-                            writer.WriteLine(t_cev & ": " & final_size)
+                            writer.WriteLine(land_name & ": " & final_size)
 
                             ' The break goes only between features, so the last feature has none
                             ' after it.
-                            If j = start_row_year Then Exit Do
+                            If j = feature_count Then Exit Do
 
                             writer.WriteLine("<br>")
                             rstdat2.MoveNext()
@@ -135,9 +132,9 @@ Partial Module Module3
 
             ' arable_area × 10000 puts hectares into m². For example, 5000 m² on 10 ha gives 5000
             ' / 100000 × 100 = 5.0%.
-            e = (rstdat.Fields("Achieved").Value / (arable_area * 10000)) * 100
-            e = System.Math.Round(e, 1)
-            writer.WriteLine("<td class=s1>" & e & "%</td>")
+            total_percent = (rstdat.Fields("Achieved").Value / (arable_area * 10000)) * 100
+            total_percent = System.Math.Round(total_percent, 1)
+            writer.WriteLine("<td class=s1>" & total_percent & "%</td>")
             writer.WriteLine("<td class=s1></td>")
 
             writer.WriteLine("</tr>")
