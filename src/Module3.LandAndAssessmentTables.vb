@@ -97,19 +97,19 @@ Partial Module Module3
 
                         'Get the land size
                         Dim la = Nothing
-                        Dim lh = Nothing
+                        Dim lw = Nothing
                         Dim ll = Nothing
-                        Dim le = Nothing
+                        Dim lh = Nothing
                         Dim lt = Nothing
                         Dim lpd = Nothing
                         Dim lls = Nothing
 
                         la = get_land_size(rsLand.Fields("Land ID").Value, -4)
 
-                        lh = get_land_size(rsLand.Fields("Land ID").Value, -5)
+                        lw = get_land_size(rsLand.Fields("Land ID").Value, -5)
                         ll = get_land_size(rsLand.Fields("Land ID").Value, -6)
                         lt = get_land_size(rsLand.Fields("Land ID").Value, -7)
-                        le = get_land_size(rsLand.Fields("Land ID").Value, -8)
+                        lh = get_land_size(rsLand.Fields("Land ID").Value, -8)
                         lpd = get_land_size(rsLand.Fields("Land ID").Value, -9)
                         lls = get_land_size(rsLand.Fields("Land ID").Value, -10)
 
@@ -130,13 +130,13 @@ Partial Module Module3
                             If LSize <> "" Then LSize = LSize & "; "
                             LSize = LSize & "Trees: " & lt
                         End If
+                        If Not (IsNothing(lw)) And lw <> 0 Then
+                            If LSize <> "" Then LSize = LSize & "; "
+                            LSize = LSize & "Width: " & lw & "m"
+                        End If
                         If Not (IsNothing(lh)) And lh <> 0 Then
                             If LSize <> "" Then LSize = LSize & "; "
-                            LSize = LSize & "Width: " & lh & "m"
-                        End If
-                        If Not (IsNothing(le)) And le <> 0 Then
-                            If LSize <> "" Then LSize = LSize & "; "
-                            LSize = LSize & "Height: " & le & "m"
+                            LSize = LSize & "Height: " & lh & "m"
                         End If
 
 
