@@ -26,22 +26,22 @@ Partial Module SOLVAVORules
         fmdb = fmdbeng.OpenDatabase(current_fmdb, False, False)
         solvavo_db = efadbeng.OpenDatabase(efadb, False, False, "MS Access;PWD=<password>")
 
-        Dim ls_non_forest_object As Object = 0
-        Dim length_nf_boundary_object As Object = 0
-        Dim length_eligible_features_NF_boundary_object As Object = 0
-        Dim width_buffer_extended_object As Object = 0
-        Dim length_buffer_extended_object As Object = 0
+        Dim footprint_area As Object = 0
+        Dim footprint_length As Object = 0
+        Dim footprint_number As Object = 0
+        Dim footprint_width As Object = 0
+        Dim footprint_height As Object = 0
 
         Dim missing_data As Object = ""
         Dim CID As Object
-        Dim PID As Object
+        Dim parameter_context As Object
 
         ' Each measurement is read once here and reused by every check below.
-        ls_non_forest_object = get_land_size(LID, -4)
-        length_nf_boundary_object = get_land_size(LID, -6)
-        length_eligible_features_NF_boundary_object = get_land_size(LID, -7)
-        width_buffer_extended_object = get_land_size(LID, -5)
-        length_buffer_extended_object = get_land_size(LID, -8)
+        footprint_area = get_land_size(LID, -4)
+        footprint_length = get_land_size(LID, -6)
+        footprint_number = get_land_size(LID, -7)
+        footprint_width = get_land_size(LID, -5)
+        footprint_height = get_land_size(LID, -8)
 
         ' Parameter 108 holds the strip's regulatory context. The same ID appears as the [PID]
         ' filter in the rules query, so both must change together. LID is passed as a query
@@ -80,9 +80,7 @@ Partial Module SOLVAVORules
                 rsTemp.Close()
             Else
                 rsTemp.Close()
-                ' PID only supplies the class name shown in the messages. The rules are selected
-                ' by CID.
-                PID = parameter_class_from_ID(108, CID, 1)
+                parameter_context = parameter_class_from_ID(108, CID, 1)
                 ' Rules are keyed on member state, element, context class and year. Only the first
                 ' matching row is read, because the recordset is never advanced.
                 sql = "PARAMETERS pMSID Double, pEID Double, pCID Double, pYear Double; SELECT * from [Rules - Dimensions - Buffers] where [Member State ID] = pMSID and [Element ID] = pEID and [PID] = 108 and [CID] = pCID and [SOLVAVO Year] = pYear"
@@ -102,16 +100,16 @@ Partial Module SOLVAVORules
                         ' A width of zero or below is reported as not specified, never as too
                         ' small. For example, width 0 with a minimum of 5 gives "has not been
                         ' specified".
-                        If width_buffer_extended_object > 0 Then
+                        If footprint_width > 0 Then
                             ' Limits are inclusive because the comparison is strict. A width of
                             ' exactly the minimum, say 5 with a minimum of 5, passes.
-                            If width_buffer_extended_object < rsData.Fields("Min width").Value Then
+                            If footprint_width < rsData.Fields("Min width").Value Then
                                 ' A ". " separator goes in only after an earlier message, so a
                                 ' single problem has no leading separator.
                                 If missing_data <> "" Then
                                     missing_data = missing_data & ". "
                                 End If
-                                missing_data = missing_data & "The width for " & get_element_name(EID, 2) & " is less than the minimum allowed for " & PID & " buffer strips"
+                                missing_data = missing_data & "The width for " & get_element_name(EID, 2) & " is less than the minimum allowed for " & parameter_context & " buffer strips"
                             End If
                         Else
                             If missing_data <> "" Then
@@ -125,12 +123,12 @@ Partial Module SOLVAVORules
                         End If
                     End If
                     If Not IsDBNull(rsData.Fields("Max width").Value) Then
-                        If width_buffer_extended_object > 0 Then
-                            If width_buffer_extended_object > rsData.Fields("Max width").Value Then
+                        If footprint_width > 0 Then
+                            If footprint_width > rsData.Fields("Max width").Value Then
                                 If missing_data <> "" Then
                                     missing_data = missing_data & ". "
                                 End If
-                                missing_data = missing_data & "The width for " & get_element_name(EID, 2) & " is greater than the maximum allowed for " & PID & " buffer strips"
+                                missing_data = missing_data & "The width for " & get_element_name(EID, 2) & " is greater than the maximum allowed for " & parameter_context & " buffer strips"
                             End If
                         Else
                             If missing_data <> "" Then
@@ -143,12 +141,12 @@ Partial Module SOLVAVORules
 height_checks:
                     ' As with width, a zero value is "not specified" and a null limit is skipped.
                     If Not IsDBNull(rsData.Fields("Min height").Value) Then
-                        If length_buffer_extended_object > 0 Then
-                            If length_buffer_extended_object < rsData.Fields("Min height").Value Then
+                        If footprint_height > 0 Then
+                            If footprint_height < rsData.Fields("Min height").Value Then
                                 If missing_data <> "" Then
                                     missing_data = missing_data & ". "
                                 End If
-                                missing_data = missing_data & "The height for " & get_element_name(EID, 2) & " is less than the minimum allowed for " & PID & " buffer strips"
+                                missing_data = missing_data & "The height for " & get_element_name(EID, 2) & " is less than the minimum allowed for " & parameter_context & " buffer strips"
                             End If
                         Else
                             If missing_data <> "" Then
@@ -162,12 +160,12 @@ height_checks:
                         End If
                     End If
                     If Not IsDBNull(rsData.Fields("Max height").Value) Then
-                        If length_buffer_extended_object > 0 Then
-                            If length_buffer_extended_object > rsData.Fields("Max height").Value Then
+                        If footprint_height > 0 Then
+                            If footprint_height > rsData.Fields("Max height").Value Then
                                 If missing_data <> "" Then
                                     missing_data = missing_data & ". "
                                 End If
-                                missing_data = missing_data & "The height for " & get_element_name(EID, 2) & " is greater than the maximum allowed for " & PID & " buffer strips"
+                                missing_data = missing_data & "The height for " & get_element_name(EID, 2) & " is greater than the maximum allowed for " & parameter_context & " buffer strips"
                             End If
                         Else
                             If missing_data <> "" Then
@@ -179,12 +177,12 @@ height_checks:
                     End If
 length_checks:
                     If Not IsDBNull(rsData.Fields("Min length").Value) Then
-                        If length_nf_boundary_object > 0 Then
-                            If length_nf_boundary_object < rsData.Fields("Min length").Value Then
+                        If footprint_length > 0 Then
+                            If footprint_length < rsData.Fields("Min length").Value Then
                                 If missing_data <> "" Then
                                     missing_data = missing_data & ". "
                                 End If
-                                missing_data = missing_data & "The length for " & get_element_name(EID, 2) & " is less than the minimum allowed for " & PID & " buffer strips"
+                                missing_data = missing_data & "The length for " & get_element_name(EID, 2) & " is less than the minimum allowed for " & parameter_context & " buffer strips"
                             End If
                         Else
                             If missing_data <> "" Then
@@ -198,12 +196,12 @@ length_checks:
                         End If
                     End If
                     If Not IsDBNull(rsData.Fields("Max length").Value) Then
-                        If length_nf_boundary_object > 0 Then
-                            If length_nf_boundary_object > rsData.Fields("Max length").Value Then
+                        If footprint_length > 0 Then
+                            If footprint_length > rsData.Fields("Max length").Value Then
                                 If missing_data <> "" Then
                                     missing_data = missing_data & ". "
                                 End If
-                                missing_data = missing_data & "The length for " & get_element_name(EID, 2) & " is greater than the maximum allowed for " & PID & " buffer strips"
+                                missing_data = missing_data & "The length for " & get_element_name(EID, 2) & " is greater than the maximum allowed for " & parameter_context & " buffer strips"
                             End If
                         Else
                             If missing_data <> "" Then
@@ -217,12 +215,12 @@ area_checks:
                     ' Area limits follow the same rules: inclusive bounds, zero means missing, and
                     ' a null column means no limit.
                     If Not IsDBNull(rsData.Fields("Min area").Value) Then
-                        If ls_non_forest_object > 0 Then
-                            If ls_non_forest_object < rsData.Fields("Min area").Value Then
+                        If footprint_area > 0 Then
+                            If footprint_area < rsData.Fields("Min area").Value Then
                                 If missing_data <> "" Then
                                     missing_data = missing_data & ". "
                                 End If
-                                missing_data = missing_data & "The area for " & get_element_name(EID, 2) & " is less than the minimum allowed for " & PID & " buffer strips"
+                                missing_data = missing_data & "The area for " & get_element_name(EID, 2) & " is less than the minimum allowed for " & parameter_context & " buffer strips"
                             End If
                         Else
                             If missing_data <> "" Then
@@ -236,12 +234,12 @@ area_checks:
                         End If
                     End If
                     If Not IsDBNull(rsData.Fields("Max area").Value) Then
-                        If ls_non_forest_object > 0 Then
-                            If ls_non_forest_object > rsData.Fields("Max area").Value Then
+                        If footprint_area > 0 Then
+                            If footprint_area > rsData.Fields("Max area").Value Then
                                 If missing_data <> "" Then
                                     missing_data = missing_data & ". "
                                 End If
-                                missing_data = missing_data & "The area for " & get_element_name(EID, 2) & " is greater than the maximum allowed for " & PID & " buffer strips"
+                                missing_data = missing_data & "The area for " & get_element_name(EID, 2) & " is greater than the maximum allowed for " & parameter_context & " buffer strips"
                             End If
                         Else
                             If missing_data <> "" Then
