@@ -10,8 +10,8 @@ Module Module3
     ''' </summary>
     Public Sub Teltafen_report_table(writer, GIDorLID, tp2, title, hyperlink, showhlink)
         Dim sql, sql3, sqlasList As String
-        Dim rx, counter, i_ID, land_IDentifier, land_num, imp_land_count, feature_count As Object
-        Dim size, land_size, selected_IDentifier, land_feature_ID As Object
+        Dim rx, counter, i_ID, land_counter, land_num, imp_land_count, feature_count As Object
+        Dim land_width, land_size, land_length, land_feature_ID As Object
         Dim dbe As DBEngine
         Dim landdb, solvavo_db As Database
         Dim rsLand, rs2, rsil As Recordset
@@ -217,10 +217,10 @@ Module Module3
                     land_num = rsLand.RecordCount
                     rsLand.MoveFirst()
 
-                    land_IDentifier = 0
+                    land_counter = 0
                     Do 'to ge the item
 
-                        land_IDentifier = land_IDentifier + 1
+                        land_counter = land_counter + 1
                         land_feature_ID = get_land_feature_ID(rsLand.Fields("Land ID").Value)
 
                         ' A land counts towards this habitat when its feature ID equals the
@@ -228,20 +228,20 @@ Module Module3
                         If land_feature_ID = rs2.Fields("FID").Value Then
                             'get the size of the land
                             land_size = 0
-                            size = 0
-                            selected_IDentifier = 9
+                            land_width = 0
+                            land_length = 9
                             ' Size -4 is used first. Only when -4 gives zero is the area width (-5) times length (-6).
                             land_size = get_land_size(rsLand.Fields("Land ID").Value, -4) 'preferred
                             If CDbl(land_size) = 0 Then
-                                size = get_land_size(rsLand.Fields("Land ID").Value, -5) 'acceptable
-                                selected_IDentifier = get_land_size(rsLand.Fields("Land ID").Value, -6)
-                                land_size = selected_IDentifier * size
+                                land_width = get_land_size(rsLand.Fields("Land ID").Value, -5) 'acceptable
+                                land_length = get_land_size(rsLand.Fields("Land ID").Value, -6)
+                                land_size = land_length * land_width
                             End If
                             small_feature_area = small_feature_area + land_size
 
                         End If 'lfid = thei (the one currently IDentified)
 
-                        If land_IDentifier = land_num Then Exit Do 'no difference - done them all for this one
+                        If land_counter = land_num Then Exit Do 'no difference - done them all for this one
                         rsLand.MoveNext()
                     Loop 'lands (getting the one)
 
