@@ -101,8 +101,8 @@ Partial Module Module3
             Dim sSQL_current_land As String
 
             Dim width As Object
-            Dim core_buffer As Object
-            Dim cropland_buffer As Object
+            Dim land_length As Object
+            Dim land_area As Object
             Dim count_SNH As Object = 0
 
             Dim feature_ID As Object
@@ -141,23 +141,23 @@ Partial Module Module3
 
                         If feature_ID = SNHFeaturers.Fields("FID").Value Then
 
-                            cropland_buffer = 0
+                            land_area = 0
 
-                            core_buffer = 0
+                            land_length = 0
 
                             width = 9
 
-                            cropland_buffer = get_land_size(Landrs.Fields("Land ID").Value, -4)
+                            land_area = get_land_size(Landrs.Fields("Land ID").Value, -4)
 
                             ' Only when the -4 size comes back as zero is the area taken as the -5 width
                             ' times the -6 length.
-                            If CDbl(cropland_buffer) = 0 Then
-                                core_buffer = get_land_size(Landrs.Fields("Land ID").Value, -6)
+                            If CDbl(land_area) = 0 Then
+                                land_length = get_land_size(Landrs.Fields("Land ID").Value, -6)
                                 width = get_land_size(Landrs.Fields("Land ID").Value, -5)
-                                cropland_buffer = width * core_buffer
+                                land_area = width * land_length
                             End If
 
-                            current_core_area = current_core_area + cropland_buffer
+                            current_core_area = current_core_area + land_area
 
                         End If
 
