@@ -8,7 +8,7 @@ Partial Module Module3
     Sub icon_report_from_db(ByVal writer, ByVal GIDorLID, ByVal tp2, ByVal title, ByVal hyperlink, ByVal showhlink)
         Dim sql As String, db As DAO.Database, rs As DAO.Recordset
         Dim n As DAO.DBEngine, TID, num_icons, no_data, LID
-        Dim impact_core, j, GID, IID, unwt, scoreneg, scorepos, landID, impact_key, k
+        Dim impact_core, j, GID, IID, unwt, scoreneg, scorepos, feature_ID, impact_key, k
         Dim AID
         If title <> "" Then
             writer.WriteLine("<h1>" & title & "</h1>")
@@ -46,11 +46,11 @@ Partial Module Module3
             ' data.
             no_impacts_flag = True
             If tp2 = 1 Then
-                landID = get_land_feature_ID(LID)
-                If landID = 26 Then
+                feature_ID = get_land_feature_ID(LID)
+                If feature_ID = 26 Then
                     writer.WriteLine("<p>Grassland has only been recently added to the software. Impact data has yet to be calculated. It will be provided in an update in the future.</p>")
                 End If
-                If landID = 27 Then
+                If feature_ID = 27 Then
                     writer.WriteLine("<p>Arable land has only been recently added to the software. Impact data has yet to be calculated. It will be provided in an update in the future.</p>")
                 End If 'Details for the two newer land features that do not have complete data loaded onto the app
             End If
