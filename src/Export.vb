@@ -344,7 +344,7 @@ Module Export
             rs2.Close()
             rs.Close()
             'sum biodiversity data
-            Dim yesno As Object = 0
+            Dim habitat_diversity As Object = 0
             ' Habitat diversity is only computed for a group or the whole farm (tp2 = 2), never
             ' for a single parcel.
             If tp2 = 2 Then
@@ -413,7 +413,7 @@ Module Export
                         ' farm_area is multiplied by 10000, so the size must be in m2 when
                         ' farm_area is in ha.
                         fract = snh_size / (farm_area * 10000)
-                        yesno += fract * Math.Log(fract)
+                        habitat_diversity += fract * Math.Log(fract)
                     End If
                     If n = im Then Exit Do
                     rs2.MoveNext()
@@ -421,22 +421,22 @@ Module Export
                 rs2.Close()
                 ' Each p*ln(p) term is zero or negative while p is at most 1, so taking the
                 ' absolute value gives the positive index, for example 0.693.
-                yesno = Math.Abs(yesno)
+                habitat_diversity = Math.Abs(habitat_diversity)
                 ' The index is expressed as a percentage of TeltaFen_diversity_max. For example,
                 ' 0.693 / 1.386 * 100 = 50.
-                Dim div As Object = yesno / TeltaFen_diversity_max * 100
-                Dim pi_count As Object = get_TeltaFen_impact_details(7, 1)
+                Dim div As Object = habitat_diversity / TeltaFen_diversity_max * 100
+                Dim impact_name As Object = get_TeltaFen_impact_details(7, 1)
                 Dim pi_unit As Object = get_TeltaFen_impact_details(7, 2)
 
                 EGrid.Rows.Add()
                 ro_s = EGrid.Rows.Count - 1 'row number
-                EGrid.Rows.Item(ro_s).Cells.Item("Impact").Value = pi_count & " (" & pi_unit & ")"
-                EGrid.Rows.Item(ro_s).Cells.Item("Value").Value = Round_By_Size(yesno)
+                EGrid.Rows.Item(ro_s).Cells.Item("Impact").Value = impact_name & " (" & pi_unit & ")"
+                EGrid.Rows.Item(ro_s).Cells.Item("Value").Value = Round_By_Size(habitat_diversity)
                 EGrid.Rows.Item(ro_s).Cells.Item("Unit").Value = get_TeltaFen_impact_details(7, 2)
 
                 EGrid.Rows.Add()
                 ro_s = EGrid.Rows.Count - 1 'row number
-                EGrid.Rows.Item(ro_s).Cells.Item("Impact").Value = pi_count & " (as % of maximum)"
+                EGrid.Rows.Item(ro_s).Cells.Item("Impact").Value = impact_name & " (as % of maximum)"
                 EGrid.Rows.Item(ro_s).Cells.Item("Value").Value = Round_By_Size(div)
                 EGrid.Rows.Item(ro_s).Cells.Item("Unit").Value = "%"
             End If
