@@ -8,7 +8,7 @@ Module Module3
         Dim fmDBEng As New DAO.DBEngine
         Dim fmdb As DAO.Database
         fmdb = fmDBEng.OpenDatabase(current_fmdb)
-        Dim nofunits, lind, pind, totalunitp, totalunitn, i, totalpairs, sumlind, posloop, neg, t, j2, passes, cumperc, k, j1, pos, iname, info, tbl, keyfield, RecordCount, sum, totalp, rowid, s, discussed As Object
+        Dim nofunits, lind, pind, totalunitp, totalunitn, i, totalpairs, has_negative, posloop, neg, t, j2, passes, cumperc, k, j1, pos, iname, info, tbl, keyfield, RecordCount, sum, total_neg, rowid, s, discussed As Object
         If tp = 1 Then
             nofunits = get_unweighted_size_group(GIDorLID, 0)
         Else
@@ -100,7 +100,7 @@ Module Module3
                 RS_imp.MoveLast(0)
                 RecordCount = RS_imp.RecordCount
                 RS_imp.MoveFirst()
-                sumlind = 0
+                has_negative = 0
                 totalpairs = 0
                 posloop = 0
                 passes = 0
@@ -111,7 +111,7 @@ Module Module3
                     OGrid.Rows(k).Cells("IID").Value = RS_imp.Fields("IID").Value
                     ' These flags record whether any detail row has negative or positive impacts.
                     ' They decide which lists are written.
-                    If RS_imp.Fields("Sneg").Value < 0 Then sumlind = 1
+                    If RS_imp.Fields("Sneg").Value < 0 Then has_negative = 1
                     If RS_imp.Fields("Spos").Value > 0 Then posloop = 1
                     OGrid.Rows(k).Cells("SNeg").Value = Math.Abs(RS_imp.Fields("Sneg").Value)
                     OGrid.Rows(k).Cells("SPos").Value = RS_imp.Fields("Spos").Value
@@ -129,7 +129,7 @@ Module Module3
                 Loop
                 RS_imp.Close()
                 sum = 0
-                totalp = 0
+                total_neg = 0
                 rowid = -1
                 Do
                     rowid = rowid + 1
@@ -139,7 +139,7 @@ Module Module3
                     OGrid.Rows(rowid).Cells("Nofmax").Value = OGrid.Rows(rowid).Cells("SNeg").Value * OGrid.Rows(rowid).Cells("Prop").Value / nofunits * 100
                     OGrid.Rows(rowid).Cells("Pofmax").Value = OGrid.Rows(rowid).Cells("SPos").Value * OGrid.Rows(rowid).Cells("Prop").Value / nofunits * 100
                     sum = sum + OGrid.Rows(rowid).Cells("Pofmax").Value
-                    totalp = totalp + OGrid.Rows(rowid).Cells("Nofmax").Value
+                    total_neg = total_neg + OGrid.Rows(rowid).Cells("Nofmax").Value
                     If rowid = (OGrid.Rows.Count - 1) Then Exit Do
                 Loop
                 If posloop = 0 Then GoTo alldone
@@ -167,7 +167,7 @@ Module Module3
                 writer.WriteLine("The majority of the positive impacts come from:</p>")
                 writer.WriteLine(s)
 alldone:
-                If sumlind = 0 Then GoTo alldone2
+                If has_negative = 0 Then GoTo alldone2
                 discussed = 1
                 ' After a positive list, a new paragraph is opened. Otherwise the text continues
                 ' the paragraph opened by the heading.
@@ -180,7 +180,7 @@ alldone:
                     rowid = rowid + 1
                     j1 = OGrid.Rows(rowid).Cells("IID").Value
                     j2 = OGrid.Rows(rowid).Cells("Prop").Value
-                    cumperc = cumperc + (OGrid.Rows(rowid).Cells("Nofmax").Value / totalp) * 100
+                    cumperc = cumperc + (OGrid.Rows(rowid).Cells("Nofmax").Value / total_neg) * 100
                     s = s & "<li><a href=" & j1 & ".ii" & t & ">" & get_impact_name_central(j1, t, 3) & "</a></li>"
                     ' The negative list stops at 40% of the summed Nofmax.
                     If cumperc >= 40 Then
