@@ -56,8 +56,8 @@ Partial Module Module3
                     'Multiplied by 100 as a work around for difference between exisitng and new not showing relative to both bars.
                     s = maxsize * 100
 
-                    q = cgrid.Rows(j).Cells("Total neg").Value
-                    Tot1 = cgrid.Rows(j).Cells("Total pos").Value
+                    Tot1 = cgrid.Rows(j).Cells("Total neg").Value
+                    Tot2 = cgrid.Rows(j).Cells("Total pos").Value
 
                     ETot1 = cgrid.Rows(j).Cells("ETot neg").Value
                     ETot2 = cgrid.Rows(j).Cells("ETot pos").Value
@@ -99,7 +99,7 @@ Partial Module Module3
                     ' Bar cells are 1.5 icon widths, for example 60px when IconSize is 40.
                     writer.WriteLine("<td class=s1 style=" & ChrW(34) & "width: " & IconSize * 1.5 & "px; text-align: center; " & ChrW(34) & ">")
                     ' Each bar call takes the negative value first and the positive value second.
-                    html_impact_horizontal_bars(writer, CDbl(q), CDbl(Tot1), CDbl(s))
+                    html_impact_horizontal_bars(writer, CDbl(Tot1), CDbl(Tot2), CDbl(s))
                     writer.WriteLine("</td>")
 
                     writer.WriteLine("<td class=s1 style=" & ChrW(34) & "width: " & IconSize * 1.5 & "px; text-align: center; " & ChrW(34) & ">")
