@@ -85,10 +85,8 @@ Partial Module Module3
 
 
                     If hyperlink = True Then
-                        Dim alt As Object
-                        alt = i
                         ' The link target joins the IID and the theme number, for example "7.ii2".
-                        writer.WriteLine("<td class=s1 style=" & ChrW(34) & "width: " & IconSize & "px; text-align: center; height: " & IconSize & "px;" & ChrW(34) & "><a href=" & p & ".ii" & alt & ">" & "<img alt=" & ChrW(34) & e & ChrW(34) & " style=" & ChrW(34) & "border: 0px; width: " & IconSize & "px; height: " & IconSize & "px;" & ChrW(34) & " src=" & ChrW(34) & r & ChrW(34) & ">" & "</a></td>")
+                        writer.WriteLine("<td class=s1 style=" & ChrW(34) & "width: " & IconSize & "px; text-align: center; height: " & IconSize & "px;" & ChrW(34) & "><a href=" & p & ".ii" & i & ">" & "<img alt=" & ChrW(34) & e & ChrW(34) & " style=" & ChrW(34) & "border: 0px; width: " & IconSize & "px; height: " & IconSize & "px;" & ChrW(34) & " src=" & ChrW(34) & r & ChrW(34) & ">" & "</a></td>")
                     Else
                         writer.WriteLine("<td class=s1 style=" & ChrW(34) & "width: " & IconSize & "px; text-align: center; height: " & IconSize & "px;" & ChrW(34) & ">" & "<img alt=" & ChrW(34) & e & ChrW(34) & " style=" & ChrW(34) & "border: 0px; width: " & IconSize & "px; height: " & IconSize & "px;" & ChrW(34) & " src=" & ChrW(34) & r & ChrW(34) & ">" & "</td>")
                     End If
