@@ -5,12 +5,12 @@ Partial Module Module3
         ' used in HTML report to create table of impacts (before mitigation) for two assessments
 
         Dim AID
-        Dim impact_level_grp
+        Dim max_size
         Dim q As String
         Dim itemp
         Dim TID
         Dim IID
-        Dim aTID
+        Dim listed_IID
         Dim i
         Dim j
         Dim database As DAO.Database
@@ -25,7 +25,7 @@ Partial Module Module3
 
         i = 0
         AID = 0
-        impact_level_grp = 0
+        max_size = 0
         TID = 0
         AIDMAX = -1
         Do
@@ -35,7 +35,7 @@ Partial Module Module3
             ' every bar below shares one scale.
             AID = CType(asslst.Items.Item(AIDMAX), ItemData).s
             itemp = get_unweighted_size_group(AID, 4)
-            If itemp > impact_level_grp Then impact_level_grp = itemp
+            If itemp > max_size Then max_size = itemp
             If AIDMAX = asslst.Items.Count - 1 Then Exit Do
         Loop
 
@@ -85,8 +85,8 @@ Partial Module Module3
 
                         ' An impact found in several assessments is listed once, matched by IID.
                         For i = 0 To lst.Items.Count - 1
-                            aTID = CType(lst.Items.Item(i), ItemData).s
-                            If IID = aTID Then GoTo nexti
+                            listed_IID = CType(lst.Items.Item(i), ItemData).s
+                            If IID = listed_IID Then GoTo nexti
                         Next
 
 newimpact:
@@ -167,13 +167,13 @@ nexti:
                             spos = 0
                             ' The scale comes from the widest group over all assessments, for
                             ' example groups 2 and 3 give 300 for every bar.
-                            itemp = impact_level_grp * 100
+                            itemp = max_size * 100
                             tempRecordSet1.Close()
                         Else
                             TID = tempRecordSet1.Fields("TID").Value
                             If m <> TID Then tempRecordSet1.Close() : GoTo nextn
                             IID = tempRecordSet1.Fields("IID").Value
-                            itemp = impact_level_grp * 100
+                            itemp = max_size * 100
                             sneg = tempRecordSet1.Fields("Sneg").Value
                             spos = tempRecordSet1.Fields("Spos").Value
                             tempRecordSet1.Close()
