@@ -150,7 +150,7 @@ nexti:
 
                     If hyperlink Then
                         ' The link target combines IID and section, for example "7.ii2".
-                        writer.WriteLine("<td class=s1 style=" & """" & "width: " & IconSize & "px; text-align: center; height: " & IconSize & "px;" & """" & "><a href=" & IID & ".ii" & m & CStr(">") & "<img alt=" & """" & ipath & """" & " style=" & """" & "border: 0px; width: " & IconSize & "px; height: " & IconSize & "px;" & """" & " src=" & """" & q & """" & "></a></td>")
+                        writer.WriteLine("<td class=s1 style=" & """" & "width: " & IconSize & "px; text-align: center; height: " & IconSize & "px;" & """" & "><a href=" & IID & ".ii" & m & ">" & "<img alt=" & """" & ipath & """" & " style=" & """" & "border: 0px; width: " & IconSize & "px; height: " & IconSize & "px;" & """" & " src=" & """" & q & """" & "></a></td>")
                     Else
                         writer.WriteLine("<td class=s1 style=" & """" & "width: " & IconSize & "px; text-align: center; height: " & IconSize & "px;" & """" & "><img alt=" & """" & ipath & """" & " style=" & """" & "border: 0px; width: " & IconSize & "px; height: " & IconSize & "px;" & """" & " src=" & """" & q & """" & "></td>")
                     End If
