@@ -68,9 +68,9 @@ Module CreateFile
         tdnew = db.CreateTableDef("Ranking List")
         With tdnew
             fdnew = .CreateField("RID", DataTypeEnum.dbLong)
-            ' 16 is the auto-increment attribute, the same value the new-file layout sets through
-            ' dbVersion20, so upgraded and new files get the same autonumber RID.
-            fdnew.Attributes = 16
+            ' This is the auto-increment attribute the new-file layout also sets, so upgraded and new
+            ' files get the same autonumber RID.
+            fdnew.Attributes = dbVersion20
             tdnew.Fields.Append(fdnew)
             fdnew = .CreateField("Ranking name", DataTypeEnum.dbText, 31)
             fdnew.AllowZeroLength = False
