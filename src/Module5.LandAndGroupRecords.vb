@@ -12,12 +12,12 @@ Partial Module Module5
         Dim dassess As DAO.Recordset
         Dim i, j
         Dim aid, efaid, seid, numase
-        Dim sum_aat
+        Dim rec_count
         Dim fsize
         Dim aname, qname
         'UPDATE SOLVAVO SIZE IN [ASSESSMENT SOLVAVO-FEATURES]
         Dim dfeature As DAO.Recordset
-        Dim ha_area, m_width, m_length, as_number, m_height, cwidth
+        Dim ha_area, m_width, m_length, as_number, m_height, solvavo_unit
         mdb = New DAO.DBEngine
         cdb = mdb.OpenDatabase(current_fmdb)
         qry = "SELECT * from [Assessment SOLVAVO-Features] where [LID] = " & LID
@@ -44,7 +44,7 @@ Partial Module Module5
                     aggregate_impacts_into_groups(-1, aid)
                     'here we update the size
                     ha_area = Nothing : m_width = Nothing : m_length = Nothing : as_number = Nothing : m_height = Nothing
-                    cwidth = get_SOLVAVO_Unit(efaid, current_MSID, 0, current_SOLVAVO_year)
+                    solvavo_unit = get_SOLVAVO_Unit(efaid, current_MSID, 0, current_SOLVAVO_year)
 
                     ha_area = get_land_size(LID, -4)
                     m_width = get_land_size(LID, -5)
@@ -55,13 +55,13 @@ Partial Module Module5
                     ' When tp is not 1, or the unit code is not 1, 2 or 3, fsize stays 0 and
                     ' calc_SOLVAVO_CW gets 0 as its input.
                     If tp = 1 Then
-                        If cwidth = 1 Then
+                        If solvavo_unit = 1 Then
                             fsize = ha_area
                         End If
-                        If cwidth = 2 Then
+                        If solvavo_unit = 2 Then
                             fsize = m_length
                         End If
-                        If cwidth = 3 Then
+                        If solvavo_unit = 3 Then
                             fsize = as_number
                         End If
                     End If
@@ -87,7 +87,7 @@ Partial Module Module5
                     ' holds at least one row and MoveLast cannot fail on an empty set.
                     dsase = cdb.OpenRecordset(qry)
                     dsase.MoveLast()
-                    sum_aat = dsase.RecordCount
+                    rec_count = dsase.RecordCount
                     dsase.MoveFirst()
                     ' aid is reused here as the running total of SOLVAVO Size. get_assess_ID_from_name
                     ' sets it again for the next feature row.
@@ -99,7 +99,7 @@ Partial Module Module5
                         If IsDBNull(dsase.Fields("SOLVAVO Size").Value) = False Then
                             aid = aid + dsase.Fields("SOLVAVO Size").Value
                         End If
-                        If j = sum_aat Then
+                        If j = rec_count Then
                             Exit Do
                         End If
                         dsase.MoveNext()
@@ -145,7 +145,7 @@ Partial Module Module5
                     dsase.Close()
                 Else
                     dsase.MoveLast()
-                    sum_aat = dsase.RecordCount
+                    rec_count = dsase.RecordCount
                     dsase.MoveFirst()
                     j = 0
                     Do
@@ -153,7 +153,7 @@ Partial Module Module5
                         If IsDBNull(dsase.Fields("SOLVAVO Size").Value) = False Then
                             aid = aid + dsase.Fields("SOLVAVO Size").Value
                         End If
-                        If j = sum_aat Then
+                        If j = rec_count Then
                             Exit Do
                         End If
                         dsase.MoveNext()
