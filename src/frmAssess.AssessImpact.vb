@@ -8,7 +8,7 @@ Partial Public Class frmAssess
         Dim DB1 As Database
         Dim Assess1 As Recordset
         Dim db As DBEngine
-        Dim edit_fields, number_ef_impacts, count1, SOLVAVO_type_1, i, resource_type, value, EF_list, Size_SOLVAVO_unweighted
+        Dim edit_fields, number_ef_impacts, count1, SOLVAVO_type_1, i, resource_type, value, solvavo_unit, Size_SOLVAVO_unweighted
 
         'Open module database
         db = New DBEngine
@@ -36,16 +36,16 @@ Partial Public Class frmAssess
             Do
                 count1 = count1 + 1
                 SOLVAVO_type_1 = ""
-                EF_list = get_SOLVAVO_Unit(EID, current_MSID, 0, current_SOLVAVO_year)
+                solvavo_unit = get_SOLVAVO_Unit(EID, current_MSID, 0, current_SOLVAVO_year)
                 ' The unit code picks which size column (Area, Length or Number) holds this
                 ' feature's unweighted size.
-                If EF_list = 1 Then
+                If solvavo_unit = 1 Then
                     SOLVAVO_type_1 = "Area"
                 End If
-                If EF_list = 2 Then
+                If solvavo_unit = 2 Then
                     SOLVAVO_type_1 = "Length"
                 End If
-                If EF_list = 3 Then
+                If solvavo_unit = 3 Then
                     SOLVAVO_type_1 = "Number"
                 End If
 
