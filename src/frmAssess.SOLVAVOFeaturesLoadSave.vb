@@ -18,7 +18,7 @@ Partial Public Class frmAssess
         Dim dbe As New DAO.DBEngine
         Dim rs As DAO.Recordset
         Dim sql As String
-        Dim i, j, Area, Length, Number, Height, Width, ids, restrictions
+        Dim i, j, Area, Length, Number, Height, Width, ids, solvavo_unit
         db = dbe.OpenDatabase(current_fmdb)
         Try
         ' The assessment name and SEID are passed as query parameters rather than built into the
@@ -31,7 +31,7 @@ Partial Public Class frmAssess
         If rs.EOF Then
             rs.Close()
         Else
-            restrictions = get_SOLVAVO_Unit(EID, current_MSID, 0, current_SOLVAVO_year)
+            solvavo_unit = get_SOLVAVO_Unit(EID, current_MSID, 0, current_SOLVAVO_year)
             Dim output As Object
             ' A DAO RecordCount covers only the records visited so far, so the end is reached
             ' first to get the full count before rewinding.
