@@ -242,13 +242,13 @@ Partial Public Class frmLandManager
         Dim RowClick As Object = DGV_Group.CurrentCell.RowIndex
         Dim new_v As Object = DGV_Group.Rows(RowClick).Cells(ColClick).Value 'new value
 
-        Dim GID As Object = DGV_Group.Rows(RowClick).Cells(0).Value 'group ID
-        Dim tables As Object = get_group_land_is_in(GID) 'get table name
+        Dim LID As Object = DGV_Group.Rows(RowClick).Cells(0).Value 'land ID
+        Dim GID As Object = get_group_land_is_in(LID) 'group the land is in
 
         ' Stays True for the whole rename, and every exit sets it back to False.
         skip_land_display = True
 
-        Select_TV_node(TreeView, "L" & GID)
+        Select_TV_node(TreeView, "L" & LID)
         ' The old name is taken from the tree node, so the cell can be restored when a check
         ' fails.
         Dim old_v As Object = TreeView.SelectedNode.Text 'old value
@@ -263,7 +263,7 @@ Partial Public Class frmLandManager
         End If
 
         Dim name_check As Object = 0
-        name_check = save_land_name(CInt(GID), old_v, txt)
+        name_check = save_land_name(CInt(LID), old_v, txt)
         ' -1 from save_land_name means the name is already taken, so the old name is put back.
         If name_check = -1 Then
             MsgBox("This name already exists. Please enter a different name.", MsgBoxStyle.Critical, "Name already exists")
@@ -275,7 +275,7 @@ Partial Public Class frmLandManager
 
         ' The tree node is renamed only after the save succeeded.
         TreeView.SelectedNode.Text = DGV_Group.Rows(DGV_Group.CurrentRow.Index).Cells(DGV_Group.CurrentCell.ColumnIndex).Value
-        Select_TV_node(TreeView, "G" & tables)
+        Select_TV_node(TreeView, "G" & GID)
         skip_land_display = False
 
     End Sub
