@@ -18,8 +18,8 @@ Partial Public Class frmLandManager
         Dim row
         Dim pID
         Dim SNHsize
-        Dim SNHPID
-        Dim arable_size
+        Dim FID
+        Dim unweighted_size
         Dim c2sum
         Dim tree_number
         Dim hedge_dimensions
@@ -34,11 +34,11 @@ Partial Public Class frmLandManager
         Dim FS
         Dim HS
 
-        ' Parameters missing from the grid stay Nothing. SNHPID in particular reaches the
+        ' Parameters missing from the grid stay Nothing. FID in particular reaches the
         ' assessments as Nothing when there is no -3 row.
-        SNHPID = Nothing
+        FID = Nothing
         CSEQ = Nothing
-        arable_size = Nothing
+        unweighted_size = Nothing
         COVER = Nothing
         FS = Nothing
         tree_number = Nothing
@@ -64,9 +64,9 @@ Partial Public Class frmLandManager
             Else
                 If pID = -3 Then
                     ' The feature ID is read before the tp filter below, so the -3 row still
-                    ' supplies SNHPID to the assessments even when only one other parameter is
+                    ' supplies FID to the assessments even when only one other parameter is
                     ' being saved.
-                    SNHPID = get_feature_ID_from_name(DGV_Single.Rows(row).Cells(2).Value, 2)
+                    FID = get_feature_ID_from_name(DGV_Single.Rows(row).Cells(2).Value, 2)
                 End If
                 'protects SNH related parameterisation from being altered
                 If tp = 1 Then
@@ -117,7 +117,7 @@ Partial Public Class frmLandManager
                 ElseIf pID = -3 Then
                     recordset.Fields("Parameter name").Value = DGV_Single.Rows(row).Cells(1).Value
                     If DGV_Single.Rows(row).Cells(2).Value <> "" Then
-                        recordset.Fields("Value ID").Value = SNHPID
+                        recordset.Fields("Value ID").Value = FID
                     Else
                         recordset.Fields("Value ID").Value = Nothing
                     End If
@@ -281,19 +281,19 @@ get_out:
 
         ' The unweighted size is read once, after all rows are written, and the same value feeds
         ' both assessments and the impact report.
-        arable_size = get_unweighted_size(LID)
+        unweighted_size = get_unweighted_size(LID)
         If TeltaFen_Mode > 0 Then
-            Dim feature_size
-            feature_size = Nothing
-            feature_size = get_SNHID_for_FID(SNHPID)
+            Dim SNHID
+            SNHID = Nothing
+            SNHID = get_SNHID_for_FID(FID)
             setup_TeltaFen_ImpactGrid()
-            assess_TeltaFen_impact_new(LID, SNHPID, feature_size, arable_size)
+            assess_TeltaFen_impact_new(LID, FID, SNHID, unweighted_size)
             save_TeltaFen_impact_data(LID)
         End If
         ' Mode 1 runs both the TeltaFen and the standard assessment, 0 or less runs only the
         ' standard one, and 2 or more runs only TeltaFen.
         If TeltaFen_Mode <= 1 Then
-            assess_impact(LID, SNHPID, arable_size)
+            assess_impact(LID, FID, unweighted_size)
             aggregate_impact_single_feature(LID)
             save_impact_data(LID)
         End If
@@ -303,7 +303,7 @@ get_out:
 
         Dim ARsize
         Dim tn
-        ARsize = arable_size
+        ARsize = unweighted_size
         tn = get_land_name(LID)
 
         impact_report(ARsize, tn, LID, 1)
