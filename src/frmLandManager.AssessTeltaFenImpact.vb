@@ -29,7 +29,7 @@ Partial Public Class frmLandManager
         cd = dbEngine.OpenDatabase(current_fmdb)
         Try
 
-        Dim ParameterLS As Object = Nothing
+        Dim ParameterSD As Object = Nothing
         Dim ConWeightPoll As Object = Nothing
         Dim ConWeightAerial As Object = Nothing
         Dim ConWeightGround As Object = Nothing
@@ -41,7 +41,7 @@ Partial Public Class frmLandManager
         Dim ParameterWBEL As Object = Nothing
         Dim ParameterSlope As Object = Nothing
         Dim ParameterSlopeBase As Object = Nothing
-        Dim ParameterRF As Object = Nothing
+        Dim ParameterSL As Object = Nothing
         Dim LS As Object = Nothing
         Dim RFactor As Object = Nothing
 
@@ -57,16 +57,16 @@ Partial Public Class frmLandManager
         Dim TeltaFen_SE_return As Object
         Dim SurveyEffort As Object
         Dim tempMass As Object
-        Dim sdDistance As Object
+        Dim counter As Object
         Dim impactNum As Object
         Dim factorNum As Object
         Dim LD As Object
         Dim field_num_tag As Object
-        Dim calc_impact_score As Object
-        Dim impact_formula As Object
-        Dim pri_handle As Object
+        Dim IID As Object
+        Dim baseline_FID As Object
+        Dim FactorID As Object
         Dim baseline_pid As Object
-        Dim evalResult As Object
+        Dim baseline_CID As Object
 
         'default TeltaFen impact calculations
         sql = "SELECT * from [Data] where [Land ID] = " & CLng(LID) & " and [Parameter ID] <=-9 and [Parameter ID] >=-16"
@@ -79,21 +79,21 @@ Partial Public Class frmLandManager
             rs.MoveLast(Options:=0)
             TempValue = rs.RecordCount
             rs.MoveFirst()
-            sdDistance = 0
+            counter = 0
             Do
-                sdDistance = sdDistance + 1
+                counter = counter + 1
 
                 If rs.Fields("Parameter ID").Value = -9 Then
                     If Not IsDBNull(rs.Fields("Value").Value) Then
 
                         If rs.Fields("Value").Value <> "" Then
-                            ParameterLS = CDbl(rs.Fields("Value").Value)
+                            ParameterSD = CDbl(rs.Fields("Value").Value)
                         Else
-                            ParameterLS = Nothing
+                            ParameterSD = Nothing
                         End If
 
                     Else
-                        ParameterLS = Nothing
+                        ParameterSD = Nothing
                     End If
                 End If
 
@@ -169,12 +169,12 @@ Partial Public Class frmLandManager
                     If Not IsDBNull(rs.Fields("Value").Value) Then
 
                         If rs.Fields("Value").Value <> "" Then
-                            ParameterRF = CDbl(rs.Fields("Value").Value)
+                            ParameterSL = CDbl(rs.Fields("Value").Value)
                         Else
-                            ParameterRF = Nothing
+                            ParameterSL = Nothing
                         End If
                     Else
-                        ParameterRF = Nothing
+                        ParameterSL = Nothing
                     End If
                 End If
 
@@ -191,7 +191,7 @@ Partial Public Class frmLandManager
                     End If
                 End If
 
-                If sdDistance = TempValue Then
+                If counter = TempValue Then
 
                     Exit Do
                 End If
@@ -250,7 +250,7 @@ Partial Public Class frmLandManager
         ' parameter gives 0.3 in the worst case, 1 in the best and 0.7 otherwise. The aerial
         ' and ground weights below follow the same rule.
         ConWeightPoll = 0
-        If IsNothing(ParameterLS) Then
+        If IsNothing(ParameterSD) Then
             If WorstBestCase = 0 Then 'worst
                 ConWeightPoll = 0.3
             ElseIf WorstBestCase = 1 Then 'best
@@ -259,14 +259,14 @@ Partial Public Class frmLandManager
                 ConWeightPoll = 0.7
             End If
         Else
-            ConWeightPoll = ForageRangePoll / ParameterLS
+            ConWeightPoll = ForageRangePoll / ParameterSD
         End If
         If ConWeightPoll > 1 Then
             ConWeightPoll = 1
         End If
 
         ConWeightAerial = 0
-        If IsNothing(ParameterLS) Then
+        If IsNothing(ParameterSD) Then
             If WorstBestCase = 0 Then 'worst
                 ConWeightAerial = 0.3
             ElseIf WorstBestCase = 1 Then 'best
@@ -275,14 +275,14 @@ Partial Public Class frmLandManager
                 ConWeightAerial = 0.7
             End If
         Else
-            ConWeightAerial = ForageRangePCAerial / ParameterLS
+            ConWeightAerial = ForageRangePCAerial / ParameterSD
         End If
         If ConWeightAerial > 1 Then
             ConWeightAerial = 1
         End If
 
         ConWeightGround = 0
-        If IsNothing(ParameterLS) Then
+        If IsNothing(ParameterSD) Then
             If WorstBestCase = 0 Then 'worst
                 ConWeightGround = 0.3
             ElseIf WorstBestCase = 1 Then 'best
@@ -291,7 +291,7 @@ Partial Public Class frmLandManager
                 ConWeightGround = 0.7
             End If
         Else
-            ConWeightGround = ForageRangePCGround / ParameterLS
+            ConWeightGround = ForageRangePCGround / ParameterSD
         End If
         If ConWeightGround > 1 Then
             ConWeightGround = 1
@@ -323,9 +323,9 @@ Partial Public Class frmLandManager
                 impactNum = impactNum + 1
                 'For this scenario (FID) determine impact factors that are used in the TeltaFen (sd based)
 
-                calc_impact_score = rs.Fields("IID").Value
+                IID = rs.Fields("IID").Value
                 Dim tmp As Object
-                tmp = get_equation(calc_impact_score)
+                tmp = get_equation(IID)
 
                 ' Missing farm or arable areas are set to 0 in the shared fields themselves,
                 ' so later code sees 0 rather than Nothing.
@@ -362,7 +362,7 @@ Partial Public Class frmLandManager
                 ' range in the worst case, 0 in the best case and half the range otherwise.
                 ' Any distance is then capped at that impact's forage range, so 650 with a
                 ' range of 400 becomes 400.
-                If calc_impact_score = 2 Then
+                If IID = 2 Then
                     'ForageRangePoll
 
                     NB_forage_range = ParameterNBAD
@@ -392,7 +392,7 @@ Partial Public Class frmLandManager
 
                 End If
 
-                If calc_impact_score = 3 Then
+                If IID = 3 Then
                     'ForageRangePCAerial
 
                     NB_forage_range = ParameterNBAD
@@ -424,7 +424,7 @@ Partial Public Class frmLandManager
 
                 End If
 
-                If calc_impact_score = 4 Then
+                If IID = 4 Then
                     'ForageRangePCGround
                     NB_forage_range = ParameterNBAD
                     If IsNothing(ParameterNBAD) Then
@@ -470,63 +470,63 @@ Partial Public Class frmLandManager
                 existCalc = Replace(existCalc, "EdgeLengthWB", ParameterWBEL)
 
 
-                If calc_impact_score = 1 Then
+                If IID = 1 Then
                     ' A baseline flag of 1 sets the SE baseline to 0 and skips the lookup.
                     If TeltaFen_SE_Baseline = 1 Then
                         TeltaFen_SE_return = 0
                     Else
                         Dim trmpSETarget As Object
                         trmpSETarget = get_parameter_valueID(LID, 139)
-                        pri_handle = 4 'SE Target
+                        FactorID = 4 'SE Target
                         If IsNothing(trmpSETarget) Then
 
                             If WorstBestCase = 0 Then 'worst
                                 ' With no SE target stored, the worst case picks the class
                                 ' with the highest score for factor 4 and every other case the
                                 ' lowest, so the average case matches the best case here.
-                                calc = "SELECT * from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & " and Score = (Select Max(Score) from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & ")"
+                                calc = "SELECT * from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [IID] = " & CLng(IID) & " and [Factor ID] = " & FactorID & " and Score = (Select Max(Score) from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [IID] = " & CLng(IID) & " and [Factor ID] = " & FactorID & ")"
                             Else
-                                calc = "SELECT * from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & " and Score = (Select Min(Score) from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & ")"
+                                calc = "SELECT * from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [IID] = " & CLng(IID) & " and [Factor ID] = " & FactorID & " and Score = (Select Min(Score) from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [IID] = " & CLng(IID) & " and [Factor ID] = " & FactorID & ")"
                             End If
 
                             rs3 = mydb.OpenRecordset(calc)
-                            impact_formula = rs3.Fields("FID").Value
+                            baseline_FID = rs3.Fields("FID").Value
                             rs3.Close()
                             baseline_pid = Nothing
-                            evalResult = Nothing
+                            baseline_CID = Nothing
                         Else
                             ' A stored target is looked up as a baseline class; an empty PID
                             ' or CID is passed on as 0.
                             calc = "SELECT * from [TeltaFen impact baselines] where [Baseline CID] = " & CLng(trmpSETarget)
                             rs3 = mydb.OpenRecordset(calc)
-                            impact_formula = rs3.Fields("FID").Value
+                            baseline_FID = rs3.Fields("FID").Value
                             If IsDBNull(rs3.Fields("PID").Value) Then
                                 baseline_pid = 0
                             Else
                                 baseline_pid = rs3.Fields("PID").Value
                             End If
                             If IsDBNull(rs3.Fields("CID").Value) Then
-                                evalResult = 0
+                                baseline_CID = 0
                             Else
-                                evalResult = rs3.Fields("CID").Value
+                                baseline_CID = rs3.Fields("CID").Value
                             End If
                             rs3.Close()
                         End If
 
-                        TeltaFen_SE_return = get_impact_factor_value(LID, impact_formula, calc_impact_score, pri_handle, 1, 0, True, baseline_pid, evalResult)
+                        TeltaFen_SE_return = get_impact_factor_value(LID, baseline_FID, IID, FactorID, 1, 0, True, baseline_pid, baseline_CID)
                     End If
 
                     existCalc = Replace(existCalc, "SEBase", TeltaFen_SE_return)
 
-                    ' The defaults are written back into ParameterRF, so later impacts in this
+                    ' The defaults are written back into ParameterSL, so later impacts in this
                     ' loop reuse them.
-                    If IsNothing(ParameterRF) Then
+                    If IsNothing(ParameterSL) Then
                         If WorstBestCase = 0 Then 'worst
-                            ParameterRF = 300
+                            ParameterSL = 300
                         ElseIf WorstBestCase = 1 Then 'best
-                            ParameterRF = 0
+                            ParameterSL = 0
                         Else
-                            ParameterRF = 150
+                            ParameterSL = 150
                         End If
                     End If
 
@@ -543,9 +543,9 @@ Partial Public Class frmLandManager
                         offsetLS = 0.5
                     End If
 
-                    ' Example: slope 30 and ParameterRF 150 give 0.065 + 1.368 + 5.887 =
+                    ' Example: slope 30 and ParameterSL 150 give 0.065 + 1.368 + 5.887 =
                     ' 7.320, and (150 / 22.1) ^ 0.5 = 2.605, so LS is about 19.07.
-                    LS = (0.065 + (0.0456 * ParameterSlope) + (0.006541 * ParameterSlope ^ 2)) * (ParameterRF / 22.1) ^ offsetLS
+                    LS = (0.065 + (0.0456 * ParameterSlope) + (0.006541 * ParameterSlope ^ 2)) * (ParameterSL / 22.1) ^ offsetLS
 
                     If ParameterSlopeBase < 1 Then
                         offsetLS = 0.2
@@ -557,10 +557,10 @@ Partial Public Class frmLandManager
                         offsetLS = 0.5
                     End If
 
-                    LSBase = (0.065 + (0.0456 * ParameterSlopeBase) + (0.006541 * ParameterSlopeBase ^ 2)) * (ParameterRF / 22.1) ^ offsetLS
+                    LSBase = (0.065 + (0.0456 * ParameterSlopeBase) + (0.006541 * ParameterSlopeBase ^ 2)) * (ParameterSL / 22.1) ^ offsetLS
 
 
-                    ' A best-case slope of 0 with ParameterRF 0 makes both factors 0. They are
+                    ' A best-case slope of 0 with ParameterSL 0 makes both factors 0. They are
                     ' floored to 0.05 so the substituted value is never zero.
                     If LS = 0 Then LS = 0.05
                     If LSBase = 0 Then LSBase = 0.05
@@ -589,57 +589,57 @@ Partial Public Class frmLandManager
                 ' Impacts 6 and 9 fill CSBase the same way SEBase is filled, from the same
                 ' parameter 139. They use lookup factor 15 for impact 6 and 16 for impact 9,
                 ' and select by Value rather than Score.
-                If calc_impact_score = 6 Or calc_impact_score = 9 Then
+                If IID = 6 Or IID = 9 Then
                     TeltaFen_SQUEAC_Baseline = 0
                     If TeltaFen_SE_Baseline = 1 Then
                         TeltaFen_SQUEAC_Baseline = 0
                     Else
                         tempMass = get_parameter_valueID(LID, 139)
                         If IsNothing(tempMass) Then
-                            pri_handle = 0
-                            If calc_impact_score = 6 Then
-                                pri_handle = 15
+                            FactorID = 0
+                            If IID = 6 Then
+                                FactorID = 15
                             End If
-                            If calc_impact_score = 9 Then
-                                pri_handle = 16
+                            If IID = 9 Then
+                                FactorID = 16
                             End If
 
                             If WorstBestCase = 0 Then 'worst
-                                calc = "SELECT * from [TeltaFen Feature-Lookup-Factor-Values] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & " and Value = (Select Max(Value) from [TeltaFen Feature-Lookup-Factor-Values] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & ")"
+                                calc = "SELECT * from [TeltaFen Feature-Lookup-Factor-Values] where [IID] = " & CLng(IID) & " and [Factor ID] = " & FactorID & " and Value = (Select Max(Value) from [TeltaFen Feature-Lookup-Factor-Values] where [IID] = " & CLng(IID) & " and [Factor ID] = " & FactorID & ")"
                             Else
-                                calc = "SELECT * from [TeltaFen Feature-Lookup-Factor-Values] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & " and Value = (Select Min(Value) from [TeltaFen Feature-Lookup-Factor-Values] where [IID] = " & CLng(calc_impact_score) & " and [Factor ID] = " & pri_handle & ")"
+                                calc = "SELECT * from [TeltaFen Feature-Lookup-Factor-Values] where [IID] = " & CLng(IID) & " and [Factor ID] = " & FactorID & " and Value = (Select Min(Value) from [TeltaFen Feature-Lookup-Factor-Values] where [IID] = " & CLng(IID) & " and [Factor ID] = " & FactorID & ")"
                             End If
 
                             rs3 = mydb.OpenRecordset(calc)
-                            impact_formula = rs3.Fields("FID").Value
+                            baseline_FID = rs3.Fields("FID").Value
                             rs3.Close()
                             baseline_pid = Nothing
-                            evalResult = Nothing
+                            baseline_CID = Nothing
                         Else
                             calc = "SELECT * from [TeltaFen impact baselines] where [Baseline CID] = " & CLng(tempMass)
                             rs3 = mydb.OpenRecordset(calc)
-                            impact_formula = rs3.Fields("FID").Value
+                            baseline_FID = rs3.Fields("FID").Value
                             If IsDBNull(rs3.Fields("PID").Value) Then
                                 baseline_pid = 0
                             Else
                                 baseline_pid = rs3.Fields("PID").Value
                             End If
                             If IsDBNull(rs3.Fields("CID").Value) Then
-                                evalResult = 0
+                                baseline_CID = 0
                             Else
-                                evalResult = rs3.Fields("CID").Value
+                                baseline_CID = rs3.Fields("CID").Value
                             End If
                             rs3.Close()
                         End If
 
-                        If calc_impact_score = 6 Then
-                            pri_handle = 15
-                            TeltaFen_SQUEAC_Baseline = get_lookup_factor_value(LID, impact_formula, calc_impact_score, pri_handle, 1, 0, True, baseline_pid, evalResult)
+                        If IID = 6 Then
+                            FactorID = 15
+                            TeltaFen_SQUEAC_Baseline = get_lookup_factor_value(LID, baseline_FID, IID, FactorID, 1, 0, True, baseline_pid, baseline_CID)
                         End If
 
-                        If calc_impact_score = 9 Then
-                            pri_handle = 16
-                            TeltaFen_SQUEAC_Baseline = get_lookup_factor_value(LID, impact_formula, calc_impact_score, pri_handle, 1, 0, True, baseline_pid, evalResult)
+                        If IID = 9 Then
+                            FactorID = 16
+                            TeltaFen_SQUEAC_Baseline = get_lookup_factor_value(LID, baseline_FID, IID, FactorID, 1, 0, True, baseline_pid, baseline_CID)
                         End If
 
                     End If
@@ -656,7 +656,7 @@ Partial Public Class frmLandManager
                 ' Each calc factor row names a token ("Factor handle") and the value that
                 ' replaces it. Source 1 reads an impact factor value, anything else a lookup
                 ' factor value, both for the current LID and FID.
-                sql2 = "SELECT * from [TeltaFen Calc Factors] where [IID] = " & CLng(calc_impact_score)
+                sql2 = "SELECT * from [TeltaFen Calc Factors] where [IID] = " & CLng(IID)
                 rs2 = mydb.OpenRecordset(sql2)
                 If Not rs2.EOF Then
                 rs2.MoveLast(Options:=0)
@@ -668,17 +668,17 @@ Partial Public Class frmLandManager
 
                     classKey = rs2.Fields("Factor handle").Value
 
-                    pri_handle = rs2.Fields("System ID").Value
+                    FactorID = rs2.Fields("System ID").Value
 
                     conscore = rs2.Fields("Source").Value
 
-                    ConValue = TeltaFen_Factor_Attributes(pri_handle, 1)
-                    conscore2 = TeltaFen_Factor_Attributes(pri_handle, 2)
+                    ConValue = TeltaFen_Factor_Attributes(FactorID, 1)
+                    conscore2 = TeltaFen_Factor_Attributes(FactorID, 2)
 
                     If conscore = 1 Then
-                        classKey2 = get_impact_factor_value(LID, FID, calc_impact_score, pri_handle, ConValue, conscore2, False, 0, 0)
+                        classKey2 = get_impact_factor_value(LID, FID, IID, FactorID, ConValue, conscore2, False, 0, 0)
                     Else
-                        classKey2 = get_lookup_factor_value(LID, FID, calc_impact_score, pri_handle, ConValue, conscore2, False, 0, 0)
+                        classKey2 = get_lookup_factor_value(LID, FID, IID, FactorID, ConValue, conscore2, False, 0, 0)
                     End If
 
 
@@ -723,15 +723,15 @@ SkipCalc:
                 ' uwsize / 10000, and 2, 3, 4 and 8 are copied. Any other IID leaves Scaled
                 ' empty. A value of 0.2 with uwsize 5000 scales to 1000 for impact 1 and 0.1
                 ' for impact 5.
-                If calc_impact_score = 1 Then
+                If IID = 1 Then
                     TeltaFen_Impact.Rows(field_num_tag).Cells("Scaled").Value = SE_Value * uwsize
-                ElseIf calc_impact_score = 2 Then
+                ElseIf IID = 2 Then
                     TeltaFen_Impact.Rows(field_num_tag).Cells("Scaled").Value = SE_Value
-                ElseIf calc_impact_score = 3 Or calc_impact_score = 4 Or calc_impact_score = 8 Then
+                ElseIf IID = 3 Or IID = 4 Or IID = 8 Then
                     TeltaFen_Impact.Rows(field_num_tag).Cells("Scaled").Value = SE_Value
-                ElseIf calc_impact_score = 5 Then
+                ElseIf IID = 5 Then
                     TeltaFen_Impact.Rows(field_num_tag).Cells("Scaled").Value = SE_Value * (uwsize / 10000)
-                ElseIf calc_impact_score = 6 Or calc_impact_score = 9 Then
+                ElseIf IID = 6 Or IID = 9 Then
                     TeltaFen_Impact.Rows(field_num_tag).Cells("Scaled").Value = SE_Value * (uwsize / 10000)
                 End If
 
