@@ -86,7 +86,7 @@ Partial Module Module4
         dbs = Nothing
         Return ans
     End Function
-    Public Function get_data_item_name_from_ID(ByVal Dname)
+    Public Function get_data_item_ID_from_name(ByVal Dname)
         Dim exsql As String
         Dim dbs As DAO.Database
         Dim dbr As DAO.Recordset

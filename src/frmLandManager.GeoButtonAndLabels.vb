@@ -250,7 +250,7 @@ Partial Public Class frmLandManager
                     ' Group columns are named by parameter ID. If the name lookup gives Nothing,
                     ' the data item name for that ID is used instead.
                     name2 = get_parameter_ID_from_name(parameter)
-                    If IsNothing(name2) Then name2 = get_data_item_name_from_ID(parameter)
+                    If IsNothing(name2) Then name2 = get_data_item_ID_from_name(parameter)
 
                     holder = CStr(name2)
 

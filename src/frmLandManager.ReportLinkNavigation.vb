@@ -241,9 +241,9 @@ Partial Public Class frmLandManager
                         temp2 = GeoData_store(col, 2)
 
                         ' The entry name is turned into a column Name. If it is not a parameter
-                        ' name, it falls back to get_data_item_name_from_ID.
+                        ' name, it falls back to get_data_item_ID_from_name.
                         Dim filterNumber = get_parameter_ID_from_name(temp1)
-                        If IsNothing(filterNumber) Then filterNumber = get_data_item_name_from_ID(temp1)
+                        If IsNothing(filterNumber) Then filterNumber = get_data_item_ID_from_name(temp1)
                         temp3 = CStr(filterNumber)
 
                         row = -1
