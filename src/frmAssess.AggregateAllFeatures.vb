@@ -22,10 +22,10 @@ Partial Public Class frmAssess
         Dim iCount As Object
         Dim iCount3 As Object
         Dim iCount4 As Object
-        Dim test As Object
-        Dim dup As Object
-        Dim NEGAdd As Object
-        Dim POSAdd As Object
+        Dim pos_sum As Object
+        Dim pos_count As Object
+        Dim neg_count As Object
+        Dim neg_sum As Object
         Dim rowtotal As Object
 
 
@@ -115,10 +115,10 @@ Partial Public Class frmAssess
                 ' early exit for an empty ImpactGrid guarantees.
                 currentrow = ImpactGrid.Rows.Count - 1
 
-                dup = 0
-                test = 0
-                NEGAdd = 0
-                POSAdd = 0
+                pos_count = 0
+                pos_sum = 0
+                neg_count = 0
+                neg_sum = 0
 
 
                 iCount4 = -1
@@ -132,11 +132,11 @@ Partial Public Class frmAssess
 
                         'Find and Count positive / negative amouts for totaling
                         If CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value) > 0 Then
-                            dup = dup + 1
-                            test = test + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
+                            pos_count = pos_count + 1
+                            pos_sum = pos_sum + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
                         Else
-                            NEGAdd = NEGAdd + 1
-                            POSAdd = POSAdd + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
+                            neg_count = neg_count + 1
+                            neg_sum = neg_sum + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
                         End If
 
                     End If
@@ -170,11 +170,11 @@ Partial Public Class frmAssess
 
                                 'Find and Count positive / negative amouts for totaling
                                 If CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value) > 0 Then
-                                    dup = dup + 1
-                                    test = test + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
+                                    pos_count = pos_count + 1
+                                    pos_sum = pos_sum + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
                                 Else
-                                    NEGAdd = NEGAdd + 1
-                                    POSAdd = POSAdd + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
+                                    neg_count = neg_count + 1
+                                    neg_sum = neg_sum + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
                                 End If
 
                             End If
@@ -192,7 +192,7 @@ Partial Public Class frmAssess
 
                 'Total impact scores and calculate and averages
 
-                If NEGAdd > 0 Or dup > 0 Then
+                If neg_count > 0 Or pos_count > 0 Then
 
                     ' A row is added only when at least one matching score was found. An entry
                     ' with no impacts has no row and is invisible to the roll-up above it.
@@ -206,18 +206,17 @@ Partial Public Class frmAssess
                     ' level up compares against.
                     ClassGrid.Rows(rowtotal).Cells("Class ID").Value = rsH.Fields(acro & " ID").Value
 
-                    If NEGAdd > 0 Then
+                    If neg_count > 0 Then
                         ' The Neg column is the mean of every non-positive leaf score, zeros
-                        ' included. For example, scaled values -3, -1 and 0 give NEGAdd 3, POSAdd
-                        ' -4 and a Neg score of -1.333. Despite its name, POSAdd holds that
-                        ' negative-side sum.
-                        ClassGrid.Rows(rowtotal).Cells("Class Score Neg").Value = POSAdd / NEGAdd
+                        ' included. For example, scaled values -3, -1 and 0 give neg_count 3, neg_sum
+                        ' -4 and a Neg score of -1.333.
+                        ClassGrid.Rows(rowtotal).Cells("Class Score Neg").Value = neg_sum / neg_count
                     Else
                         ClassGrid.Rows(rowtotal).Cells("Class Score Neg").Value = 0
                     End If
 
-                    If dup > 0 Then
-                        ClassGrid.Rows(rowtotal).Cells("Class Score Pos").Value = test / dup
+                    If pos_count > 0 Then
+                        ClassGrid.Rows(rowtotal).Cells("Class Score Pos").Value = pos_sum / pos_count
                     Else
                         ClassGrid.Rows(rowtotal).Cells("Class Score Pos").Value = 0
                     End If
@@ -247,10 +246,10 @@ Partial Public Class frmAssess
                 ' currentrow is reset here because the class scan below reuses it for ClassGrid.
                 currentrow = ImpactGrid.Rows.Count - 1
 
-                dup = 0
-                test = 0
-                NEGAdd = 0
-                POSAdd = 0
+                pos_count = 0
+                pos_sum = 0
+                neg_count = 0
+                neg_sum = 0
 
                 iCount4 = -1
                 Do
@@ -260,11 +259,11 @@ Partial Public Class frmAssess
 
                         'Find and Count positive / negative amouts for totaling
                         If CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value) > 0 Then
-                            dup = dup + 1
-                            test = test + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
+                            pos_count = pos_count + 1
+                            pos_sum = pos_sum + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
                         Else
-                            NEGAdd = NEGAdd + 1
-                            POSAdd = POSAdd + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
+                            neg_count = neg_count + 1
+                            neg_sum = neg_sum + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
                         End If
 
                     End If
@@ -309,12 +308,12 @@ Partial Public Class frmAssess
                                 ' same as one direct impact. For example, a direct +4 plus classes
                                 ' averaging 2 and 6 gives a group Pos of 12 / 3 = 4.
                                 If CDbl(ClassGrid.Rows(iCount4).Cells("Class Score Pos").Value) > 0 Then
-                                    dup = dup + 1
-                                    test = test + CDbl(ClassGrid.Rows(iCount4).Cells("Class Score Pos").Value)
+                                    pos_count = pos_count + 1
+                                    pos_sum = pos_sum + CDbl(ClassGrid.Rows(iCount4).Cells("Class Score Pos").Value)
                                 End If
                                 If CDbl(ClassGrid.Rows(iCount4).Cells("Class Score Neg").Value) < 0 Then
-                                    NEGAdd = NEGAdd + 1
-                                    POSAdd = POSAdd + CDbl(ClassGrid.Rows(iCount4).Cells("Class Score Neg").Value)
+                                    neg_count = neg_count + 1
+                                    neg_sum = neg_sum + CDbl(ClassGrid.Rows(iCount4).Cells("Class Score Neg").Value)
                                 End If
                             End If
 
@@ -332,7 +331,7 @@ endloop:
 
                 'Total impact scores and calculate and averages
 
-                If NEGAdd > 0 Or dup > 0 Then
+                If neg_count > 0 Or pos_count > 0 Then
 
                     GroupGrid.Rows.Add()
 
@@ -342,14 +341,14 @@ endloop:
                     GroupGrid.Rows(rowtotal).Cells("Top ID").Value = iCount
                     GroupGrid.Rows(rowtotal).Cells("Group ID").Value = rsH.Fields(acro & " ID").Value
 
-                    If NEGAdd > 0 Then
-                        GroupGrid.Rows(rowtotal).Cells("Group Score Neg").Value = POSAdd / NEGAdd
+                    If neg_count > 0 Then
+                        GroupGrid.Rows(rowtotal).Cells("Group Score Neg").Value = neg_sum / neg_count
                     Else
                         GroupGrid.Rows(rowtotal).Cells("Group Score Neg").Value = 0
                     End If
 
-                    If dup > 0 Then
-                        GroupGrid.Rows(rowtotal).Cells("Group Score Pos").Value = test / dup
+                    If pos_count > 0 Then
+                        GroupGrid.Rows(rowtotal).Cells("Group Score Pos").Value = pos_sum / pos_count
                     Else
                         GroupGrid.Rows(rowtotal).Cells("Group Score Pos").Value = 0
                     End If
@@ -378,10 +377,10 @@ nextstep:
                 iCount3 = iCount3 + 1
                 currentrow = ImpactGrid.Rows.Count - 1
 
-                dup = 0
-                test = 0
-                NEGAdd = 0
-                POSAdd = 0
+                pos_count = 0
+                pos_sum = 0
+                neg_count = 0
+                neg_sum = 0
 
                 iCount4 = -1
                 Do
@@ -392,11 +391,11 @@ nextstep:
 
                         'Find and Count positive / negative amouts for totaling
                         If CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value) > 0 Then
-                            dup = dup + 1
-                            test = test + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
+                            pos_count = pos_count + 1
+                            pos_sum = pos_sum + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
                         Else
-                            NEGAdd = NEGAdd + 1
-                            POSAdd = POSAdd + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
+                            neg_count = neg_count + 1
+                            neg_sum = neg_sum + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
                         End If
 
                     End If
@@ -435,12 +434,12 @@ nextstep:
                             If GroupGrid.Rows(iCount4).Cells("Group ID").Value = rsH2.Fields(acro & " ID").Value Then
 
                                 If CDbl(GroupGrid.Rows(iCount4).Cells("Group Score Pos").Value) > 0 Then
-                                    dup = dup + 1
-                                    test = test + CDbl(GroupGrid.Rows(iCount4).Cells("Group Score Pos").Value)
+                                    pos_count = pos_count + 1
+                                    pos_sum = pos_sum + CDbl(GroupGrid.Rows(iCount4).Cells("Group Score Pos").Value)
                                 End If
                                 If CDbl(GroupGrid.Rows(iCount4).Cells("Group Score Neg").Value) < 0 Then
-                                    NEGAdd = NEGAdd + 1
-                                    POSAdd = POSAdd + CDbl(GroupGrid.Rows(iCount4).Cells("Group Score Neg").Value)
+                                    neg_count = neg_count + 1
+                                    neg_sum = neg_sum + CDbl(GroupGrid.Rows(iCount4).Cells("Group Score Neg").Value)
                                 End If
                             End If
 
@@ -460,7 +459,7 @@ endloop2:
 nextstep2:
                 'Total impact scores and calculate and averages
 
-                If NEGAdd > 0 Or dup > 0 Then
+                If neg_count > 0 Or pos_count > 0 Then
 
                     DivisionGrid.Rows.Add()
 
@@ -470,14 +469,14 @@ nextstep2:
                     DivisionGrid.Rows(rowtotal).Cells("Top ID").Value = iCount
                     DivisionGrid.Rows(rowtotal).Cells("Division ID").Value = rsH.Fields(acro & " ID").Value
 
-                    If NEGAdd > 0 Then
-                        DivisionGrid.Rows(rowtotal).Cells("Division Score Neg").Value = POSAdd / NEGAdd
+                    If neg_count > 0 Then
+                        DivisionGrid.Rows(rowtotal).Cells("Division Score Neg").Value = neg_sum / neg_count
                     Else
                         DivisionGrid.Rows(rowtotal).Cells("Division Score Neg").Value = 0
                     End If
 
-                    If dup > 0 Then
-                        DivisionGrid.Rows(rowtotal).Cells("Division Score Pos").Value = test / dup
+                    If pos_count > 0 Then
+                        DivisionGrid.Rows(rowtotal).Cells("Division Score Pos").Value = pos_sum / pos_count
                     Else
                         DivisionGrid.Rows(rowtotal).Cells("Division Score Pos").Value = 0
                     End If
@@ -506,10 +505,10 @@ sectionstep:
                 iCount3 = iCount3 + 1
                 currentrow = ImpactGrid.Rows.Count - 1
 
-                dup = 0
-                test = 0
-                NEGAdd = 0
-                POSAdd = 0
+                pos_count = 0
+                pos_sum = 0
+                neg_count = 0
+                neg_sum = 0
 
                 iCount4 = -1
                 Do
@@ -519,11 +518,11 @@ sectionstep:
 
                         'Find and Count positive / negative amouts for totaling
                         If CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value) > 0 Then
-                            dup = dup + 1
-                            test = test + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
+                            pos_count = pos_count + 1
+                            pos_sum = pos_sum + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
                         Else
-                            NEGAdd = NEGAdd + 1
-                            POSAdd = POSAdd + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
+                            neg_count = neg_count + 1
+                            neg_sum = neg_sum + CDbl(ImpactGrid.Rows(iCount4).Cells("Scaled").Value)
                         End If
 
                     End If
@@ -563,12 +562,12 @@ sectionstep:
                             If DivisionGrid.Rows(iCount4).Cells("Top ID").Value = iCount And DivisionGrid.Rows(iCount4).Cells("Division ID").Value = rsH2.Fields(acro & " ID").Value Then
 
                                 If CDbl(DivisionGrid.Rows(iCount4).Cells("Division Score Pos").Value) > 0 Then
-                                    dup = dup + 1
-                                    test = test + CDbl(DivisionGrid.Rows(iCount4).Cells("Division Score Pos").Value)
+                                    pos_count = pos_count + 1
+                                    pos_sum = pos_sum + CDbl(DivisionGrid.Rows(iCount4).Cells("Division Score Pos").Value)
                                 End If
                                 If CDbl(DivisionGrid.Rows(iCount4).Cells("Division Score Neg").Value) < 0 Then
-                                    NEGAdd = NEGAdd + 1
-                                    POSAdd = POSAdd + CDbl(DivisionGrid.Rows(iCount4).Cells("Division Score Neg").Value)
+                                    neg_count = neg_count + 1
+                                    neg_sum = neg_sum + CDbl(DivisionGrid.Rows(iCount4).Cells("Division Score Neg").Value)
                                 End If
                             End If
 
@@ -588,7 +587,7 @@ nextstep3:
 
                 'Total impact scores and calculate and averages
 
-                If NEGAdd > 0 Or dup > 0 Then
+                If neg_count > 0 Or pos_count > 0 Then
 
                     SectionGrid.Rows.Add()
 
@@ -598,14 +597,14 @@ nextstep3:
                     SectionGrid.Rows(rowtotal).Cells("Top ID").Value = iCount
                     SectionGrid.Rows(rowtotal).Cells("Section ID").Value = rsH.Fields(acro & " ID").Value
 
-                    If NEGAdd > 0 Then
-                        SectionGrid.Rows(rowtotal).Cells("Section Score Neg").Value = POSAdd / NEGAdd
+                    If neg_count > 0 Then
+                        SectionGrid.Rows(rowtotal).Cells("Section Score Neg").Value = neg_sum / neg_count
                     Else
                         SectionGrid.Rows(rowtotal).Cells("Section Score Neg").Value = 0
                     End If
 
-                    If dup > 0 Then
-                        SectionGrid.Rows(rowtotal).Cells("Section Score Pos").Value = test / dup
+                    If pos_count > 0 Then
+                        SectionGrid.Rows(rowtotal).Cells("Section Score Pos").Value = pos_sum / pos_count
                     Else
                         SectionGrid.Rows(rowtotal).Cells("Section Score Pos").Value = 0
                     End If
@@ -621,10 +620,10 @@ nextstep3:
 
             ' The top score is rebuilt from section rows only, not from raw impacts, and uses the
             ' same strictly positive / strictly negative filter.
-            dup = 0
-            test = 0
-            NEGAdd = 0
-            POSAdd = 0
+            pos_count = 0
+            pos_sum = 0
+            neg_count = 0
+            neg_sum = 0
 
             ' The last index is taken after every section row for this category has been added.
             currentrow = SectionGrid.Rows.Count - 1
@@ -642,12 +641,12 @@ nextstep3:
                 If SectionGrid.Rows(iCount4).Cells("Top ID").Value = iCount Then
 
                     If CDbl(SectionGrid.Rows(iCount4).Cells("Section Score Pos").Value) > 0 Then
-                        dup = dup + 1
-                        test = test + CDbl(SectionGrid.Rows(iCount4).Cells("Section Score Pos").Value)
+                        pos_count = pos_count + 1
+                        pos_sum = pos_sum + CDbl(SectionGrid.Rows(iCount4).Cells("Section Score Pos").Value)
                     End If
                     If CDbl(SectionGrid.Rows(iCount4).Cells("Section Score Neg").Value) < 0 Then
-                        NEGAdd = NEGAdd + 1
-                        POSAdd = POSAdd + CDbl(SectionGrid.Rows(iCount4).Cells("Section Score Neg").Value)
+                        neg_count = neg_count + 1
+                        neg_sum = neg_sum + CDbl(SectionGrid.Rows(iCount4).Cells("Section Score Neg").Value)
                     End If
 
                 End If
@@ -656,7 +655,7 @@ nextstep3:
             Loop
 
 endloop4:
-            If NEGAdd > 0 Or dup > 0 Then
+            If neg_count > 0 Or pos_count > 0 Then
 
                 TopGrid.Rows.Add()
 
@@ -667,14 +666,14 @@ endloop4:
                 ' averages.
                 TopGrid.Rows(rowtotal).Cells("Top ID").Value = iCount
 
-                If NEGAdd > 0 Then
-                    TopGrid.Rows(rowtotal).Cells("Top Score Neg").Value = POSAdd / NEGAdd
+                If neg_count > 0 Then
+                    TopGrid.Rows(rowtotal).Cells("Top Score Neg").Value = neg_sum / neg_count
                 Else
                     TopGrid.Rows(rowtotal).Cells("Top Score Neg").Value = 0
                 End If
 
-                If dup > 0 Then
-                    TopGrid.Rows(rowtotal).Cells("Top Score Pos").Value = test / dup
+                If pos_count > 0 Then
+                    TopGrid.Rows(rowtotal).Cells("Top Score Pos").Value = pos_sum / pos_count
                 Else
                     TopGrid.Rows(rowtotal).Cells("Top Score Pos").Value = 0
                 End If
