@@ -59,23 +59,23 @@ Partial Public Class frmLandManager
     ''' </summary>
     Public Sub geobutton()
         Dim row As Integer
-        Dim i, x, currentparameter_class, currentfeatureID, holder, feature_name, currentGeo, currentMap, cell_value, convertflag, counter, j, geovalue, outputvar
+        Dim i, x, currentparameter_class, PID, holder, feature_name, currentGeo, currentMap, col_index, convertflag, counter, j, geovalue, outputvar
         Dim F As frmClickMap
-        Dim feature_type, param_number, story, parameter, name2, rowIndex
+        Dim data_type, param_number, LID, parameter, name2, rowIndex
 
         If DGV_Single.Visible = True Then
-            cell_value = DGV_Single.CurrentCell.ColumnIndex
+            col_index = DGV_Single.CurrentCell.ColumnIndex
             rowIndex = DGV_Single.CurrentCell.RowIndex
 
-            feature_name = DGV_Single.Rows(rowIndex).Cells(cell_value).Value
-            currentfeatureID = CInt(DGV_Single.Rows(rowIndex).Cells(0).Value)
+            feature_name = DGV_Single.Rows(rowIndex).Cells(col_index).Value
+            PID = CInt(DGV_Single.Rows(rowIndex).Cells(0).Value)
         Else
-            cell_value = DGV_Group.CurrentCell.ColumnIndex
+            col_index = DGV_Group.CurrentCell.ColumnIndex
             rowIndex = DGV_Group.CurrentCell.RowIndex
 
             ' In the group grid the column name holds the feature ID and the row index is the
             ' parameter class. CInt throws if the column name is not numeric.
-            currentfeatureID = CInt(DGV_Group.Columns(cell_value).Name)
+            PID = CInt(DGV_Group.Columns(col_index).Name)
             currentparameter_class = rowIndex
         End If
 
@@ -83,8 +83,8 @@ Partial Public Class frmLandManager
         'get the map or geo data to use
         current_Map = 0
         current_GeoData = 0
-        currentMap = get_map_for_PID(currentfeatureID)
-        currentGeo = get_geo_data_for_PID(currentfeatureID)
+        currentMap = get_map_for_PID(PID)
+        currentGeo = get_geo_data_for_PID(PID)
 
         ' The user is asked only when both a map and geo data exist. A map alone gives map mode,
         ' and anything else gives region-name mode.
@@ -115,7 +115,7 @@ Partial Public Class frmLandManager
         ' is still reset at ExitRoutine.
         If map_cancel = True Then GoTo ExitRoutine
         If geoMode = 0 Then
-            feature_type = get_map_data_type(current_Map)
+            data_type = get_map_data_type(current_Map)
 
             If DGV_Single.Visible = True Then
                 param_number = TreeView.SelectedNode.Name
@@ -123,58 +123,58 @@ Partial Public Class frmLandManager
                 ' This is Substring(1), so the first character of the node name is dropped. For
                 ' example "N7" gives "7". CInt throws if the rest is not numeric.
                 holder = param_number.substring(param_number.length - (param_number.length - 1))
-                story = CInt(holder)
+                LID = CInt(holder)
 
-                cell_value = DGV_Single.CurrentCell.ColumnIndex
+                col_index = DGV_Single.CurrentCell.ColumnIndex
                 rowIndex = DGV_Single.CurrentCell.RowIndex
 
-                feature_name = DGV_Single.Rows(rowIndex).Cells(cell_value).Value
-                currentfeatureID = CInt(DGV_Single.Rows(rowIndex).Cells(0).Value)
-                convertflag = is_it_convert_to_class(currentfeatureID, current_Map)
+                feature_name = DGV_Single.Rows(rowIndex).Cells(col_index).Value
+                PID = CInt(DGV_Single.Rows(rowIndex).Cells(0).Value)
+                convertflag = is_it_convert_to_class(PID, current_Map)
 
                 If convertflag = True Then
-                    x = convert_to_class(currentfeatureID, map_value_number)
+                    x = convert_to_class(PID, map_value_number)
                     ' A Nothing result from the class conversion leaves the cell unchanged.
                     If IsNothing(x) Then GoTo ExitRoutine
-                    DGV_Single.Rows(rowIndex).Cells("Value").Value = parameter_class_from_ID(currentfeatureID, x, 1)
-                ElseIf feature_type = 1 Then
+                    DGV_Single.Rows(rowIndex).Cells("Value").Value = parameter_class_from_ID(PID, x, 1)
+                ElseIf data_type = 1 Then
                     DGV_Single.Rows(rowIndex).Cells("Value").Value = CStr(map_value_number)
                 Else
                     DGV_Single.Rows(rowIndex).Cells("Value").Value = map_value_text
                 End If
 
                 If AutoSave = True Then
-                    save_land_data_single(story, currentfeatureID, 1)
+                    save_land_data_single(LID, PID, 1)
                 Else
                     ' Without AutoSave nothing is written here. saveflag = 1 marks pending changes
                     ' for the save report.
                     saveflag = 1
-                    impact_save_report(get_land_name(story))
+                    impact_save_report(get_land_name(LID))
                 End If
             Else
-                cell_value = DGV_Group.CurrentCell.ColumnIndex
+                col_index = DGV_Group.CurrentCell.ColumnIndex
                 rowIndex = DGV_Group.CurrentCell.RowIndex
 
-                currentfeatureID = CInt(DGV_Group.Columns(cell_value).Name)
+                PID = CInt(DGV_Group.Columns(col_index).Name)
                 currentparameter_class = rowIndex
-                story = DGV_Group.Rows(rowIndex).Cells(0).Value
-                convertflag = is_it_convert_to_class(currentfeatureID, current_Map)
+                LID = DGV_Group.Rows(rowIndex).Cells(0).Value
+                convertflag = is_it_convert_to_class(PID, current_Map)
 
                 If convertflag = True Then
-                    x = convert_to_class(currentfeatureID, map_value_number)
+                    x = convert_to_class(PID, map_value_number)
                     If IsNothing(x) Then GoTo ExitRoutine
-                    DGV_Group.Rows(rowIndex).Cells(cell_value).Value = parameter_class_from_ID(currentfeatureID, x, 1)
-                ElseIf feature_type = 1 Then
-                    DGV_Group.Rows(rowIndex).Cells(cell_value).Value = CStr(map_value_number)
+                    DGV_Group.Rows(rowIndex).Cells(col_index).Value = parameter_class_from_ID(PID, x, 1)
+                ElseIf data_type = 1 Then
+                    DGV_Group.Rows(rowIndex).Cells(col_index).Value = CStr(map_value_number)
                 Else
-                    DGV_Group.Rows(rowIndex).Cells(cell_value).Value = map_value_text
+                    DGV_Group.Rows(rowIndex).Cells(col_index).Value = map_value_text
                 End If
 
                 If AutoSave = True Then
-                    save_land_data_group(story, currentparameter_class, currentfeatureID, 1)
+                    save_land_data_group(LID, currentparameter_class, PID, 1)
                 Else
                     saveflag = 1
-                    impact_save_report(get_land_name(story))
+                    impact_save_report(get_land_name(LID))
                 End If
 
             End If
@@ -184,13 +184,13 @@ Partial Public Class frmLandManager
                 param_number = TreeView.SelectedNode.Name
 
                 holder = param_number.substring(param_number.length - (param_number.length - 1))
-                story = CInt(holder)
+                LID = CInt(holder)
 
-                cell_value = DGV_Single.CurrentCell.ColumnIndex
+                col_index = DGV_Single.CurrentCell.ColumnIndex
                 rowIndex = DGV_Single.CurrentCell.RowIndex
 
-                feature_name = DGV_Single.Rows(rowIndex).Cells(cell_value).Value
-                currentfeatureID = CInt(DGV_Single.Rows(rowIndex).Cells(0).Value)
+                feature_name = DGV_Single.Rows(rowIndex).Cells(col_index).Value
+                PID = CInt(DGV_Single.Rows(rowIndex).Cells(0).Value)
                 counter = 0
                 i = -1
 
@@ -223,20 +223,20 @@ Partial Public Class frmLandManager
                     If counter > 1 Then
                         manual_save()
                     Else
-                        save_land_data_single(story, currentfeatureID, 1)
+                        save_land_data_single(LID, PID, 1)
                     End If
 
                 Else
                     saveflag = 1
-                    impact_save_report(get_land_name(story))
+                    impact_save_report(get_land_name(LID))
                 End If
             Else
-                cell_value = DGV_Group.CurrentCell.ColumnIndex
+                col_index = DGV_Group.CurrentCell.ColumnIndex
                 rowIndex = DGV_Group.CurrentCell.RowIndex
 
-                currentfeatureID = CInt(DGV_Group.Columns(cell_value).Name)
+                PID = CInt(DGV_Group.Columns(col_index).Name)
                 currentparameter_class = rowIndex
-                story = DGV_Group.Rows(rowIndex).Cells(0).Value
+                LID = DGV_Group.Rows(rowIndex).Cells(0).Value
                 counter = 0
                 i = -1
 
@@ -275,11 +275,11 @@ Partial Public Class frmLandManager
                     If counter > 1 Then
                         manual_save()
                     Else
-                        save_land_data_group(story, currentparameter_class, currentfeatureID, 1)
+                        save_land_data_group(LID, currentparameter_class, PID, 1)
                     End If
                 Else
                     saveflag = 1
-                    impact_save_report(get_land_name(story))
+                    impact_save_report(get_land_name(LID))
                 End If
             End If
         End If
