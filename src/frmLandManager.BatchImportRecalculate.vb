@@ -37,9 +37,9 @@ Partial Public Class frmLandManager
 
                     ' Type codes 0, 1, 4 and 5 start from spreadsheets; every other code works on
                     ' existing assessment files.
-                    Dim tmp_tp = DirectCast(ToolStripComboBox5.SelectedItem, ItemData).s
+                    Dim batch_option = DirectCast(ToolStripComboBox5.SelectedItem, ItemData).s
 
-                    If tmp_tp = 0 Or tmp_tp = 1 Or tmp_tp = 4 Or tmp_tp = 5 Then
+                    If batch_option = 0 Or batch_option = 1 Or batch_option = 4 Or batch_option = 5 Then
                         batch_file_list("*.xlsx")
                     Else
                         batch_file_list("*.solvavo")
