@@ -373,7 +373,7 @@ no_needy:
         t = MsgBox("Are you sure you want to delete " & ToolStripComboBox4.SelectedItem.ToString & " from " & ToolStripComboBox3.SelectedItem.ToString & " for " & ToolStripComboBox2.SelectedItem.ToString & "?", MsgBoxStyle.YesNoCancel + MsgBoxStyle.Critical, "Delete")
         ' 7 is No and 2 is Cancel; only Yes continues to the deletes.
         If t = 7 Or t = 2 Then Exit Sub
-            Dim scr9score As String
+            Dim scr As String
 
         Dim db As DAO.Database
         Dim ws As DAO.DBEngine = New DAO.DBEngine
@@ -381,8 +381,8 @@ no_needy:
         Dim rst As DAO.Recordset
 
         'Clean up weights (3 tables)
-        scr9score = "SELECT * from [TeltaFen Feature-Impact-Factor-Parameter-Weights] where [FID] = " & CLng(FID) & " and [IID] = " & CLng(IID) & " and [Factor ID] = " & CLng(FactorID)
-        rst = db.OpenRecordset(scr9score)
+        scr = "SELECT * from [TeltaFen Feature-Impact-Factor-Parameter-Weights] where [FID] = " & CLng(FID) & " and [IID] = " & CLng(IID) & " and [Factor ID] = " & CLng(FactorID)
+        rst = db.OpenRecordset(scr)
 
         ' The EOF test skips MoveLast on an empty recordset, which would otherwise raise an error.
         If rst.EOF = False Then
@@ -402,8 +402,8 @@ no_needy:
 
         End If
         rst.close()
-            scr9score = "SELECT * from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [FID] = " & CLng(FID) & " and [IID] = " & CLng(IID) & " and [Factor ID] = " & CLng(FactorID)
-            rst = db.OpenRecordset(scr9score)
+            scr = "SELECT * from [TeltaFen Feature-Impact-Factor-Parameter-Class-Scores] where [FID] = " & CLng(FID) & " and [IID] = " & CLng(IID) & " and [Factor ID] = " & CLng(FactorID)
+            rst = db.OpenRecordset(scr)
 
             If rst.EOF = False Then
             rst.MoveLast()
@@ -423,8 +423,8 @@ no_needy:
         End If
         rst.close()
 
-        scr9score = "SELECT * from [TeltaFen Feature-Impact-Factor] where [FID] = " & CLng(FID) & " and [IID] = " & CLng(IID) & " and [Factor ID] = " & CLng(FactorID)
-        rst = db.OpenRecordset(scr9score)
+        scr = "SELECT * from [TeltaFen Feature-Impact-Factor] where [FID] = " & CLng(FID) & " and [IID] = " & CLng(IID) & " and [Factor ID] = " & CLng(FactorID)
+        rst = db.OpenRecordset(scr)
         If rst.EOF = False Then
 
 
