@@ -162,13 +162,13 @@ Partial Module SOLVAVORules
             trs.Close()
 
             If MSID = 15 Then
-                Dim MSID_14_218_condition As Boolean
+                Dim MSID_15_578_condition As Boolean
 
                 ' For MSID 15, a feature whose natural or stocked species is 578 needs only one
                 ' species; any other feature takes its required count from get_species_numbers.
-                MSID_14_218_condition = (first_natural = 578 Or first_stocked = 578)
+                MSID_15_578_condition = (first_natural = 578 Or first_stocked = 578)
 
-                If MSID_14_218_condition = True Then
+                If MSID_15_578_condition = True Then
                     number = 1
                 Else
                     number = get_species_numbers(MSID, EID, solvavo_year)
@@ -242,11 +242,11 @@ Partial Module SOLVAVORules
         trs.Close()
 
         If MSID = 15 Then
-            Dim MSID_14_218_condition As Boolean
+            Dim MSID_15_578_condition As Boolean
 
-            MSID_14_218_condition = (first_natural = 578 Or first_stocked = 578)
+            MSID_15_578_condition = (first_natural = 578 Or first_stocked = 578)
 
-            If MSID_14_218_condition = True Then
+            If MSID_15_578_condition = True Then
                 number = 1
             Else
                 number = get_species_numbers(MSID, EID, solvavo_year)
@@ -332,11 +332,11 @@ Partial Module SOLVAVORules
 
 
             If MSID = 15 Then
-                Dim MSID_14_218_condition As Boolean
+                Dim MSID_15_578_condition As Boolean
 
-                MSID_14_218_condition = (first_natural = 578 Or first_stocked = 578)
+                MSID_15_578_condition = (first_natural = 578 Or first_stocked = 578)
 
-                If MSID_14_218_condition = True Then
+                If MSID_15_578_condition = True Then
                     number = 1
                 Else
                     number = get_species_numbers(MSID, EID, solvavo_year)
