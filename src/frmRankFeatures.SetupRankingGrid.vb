@@ -83,33 +83,33 @@ Partial Public Class frmRankFeatures
             Sname = ""
 
             ' TID 0 marks the fixed overall categories, named here by IID 1 to 5.
-            If CType(TID_, Object) = 0 Then
-                If CType(IID_, Object) = 1 Then Sname = "Ecosystem services"
-                If CType(IID_, Object) = 2 Then Sname = "Biodiversity"
-                If CType(IID_, Object) = 3 Then Sname = "Management"
-                If CType(IID_, Object) = 4 Then Sname = "Land taken out of production"
-                If CType(IID_, Object) = 5 Then Sname = "Feature diversity index"
+            If TID_ = 0 Then
+                If IID_ = 1 Then Sname = "Ecosystem services"
+                If IID_ = 2 Then Sname = "Biodiversity"
+                If IID_ = 3 Then Sname = "Management"
+                If IID_ = 4 Then Sname = "Land taken out of production"
+                If IID_ = 5 Then Sname = "Feature diversity index"
             Else
                 Sname = get_impact_name_central(IID_, TID_, 3)
             End If
             ' Keys look like "TID-IID-Min", e.g. TID 2, IID 7 gives "2-7-Min". All three columns
             ' share one caption.
-            Me.RankingGrid.Columns.Add(CType(TID_ & "-" & IID_ & "-Min", String), CType(Sname, String))
-            Me.RankingGrid.Columns.Add(CType(TID_ & "-" & IID_ & "-Avr", String), CType(Sname, String))
-            Me.RankingGrid.Columns.Add(CType(TID_ & "-" & IID_ & "-Max", String), CType(Sname, String))
+            Me.RankingGrid.Columns.Add(TID_ & "-" & IID_ & "-Min", CType(Sname, String))
+            Me.RankingGrid.Columns.Add(TID_ & "-" & IID_ & "-Avr", CType(Sname, String))
+            Me.RankingGrid.Columns.Add(TID_ & "-" & IID_ & "-Max", CType(Sname, String))
 
 
             SQL3 = ""
-            If CType(TID_, Object) = 0 Then
+            If TID_ = 0 Then
                 ' IID 4 and 5 draw on every feature, whose key field is "Feature ID" rather than
                 ' "FID".
-                If CType(IID_, Object) >= 4 Then
+                If IID_ >= 4 Then
                     SQL3 = "SELECT * from [Features]"
                 Else
-                    SQL3 = "SELECT * from [Feature-Impact-All-Levels] where [TID] = " & CType(IID_, Object)
+                    SQL3 = "SELECT * from [Feature-Impact-All-Levels] where [TID] = " & IID_
                 End If
             Else
-                SQL3 = "SELECT * from [Feature-Impact-All-Levels] where [TID] = " & CType(TID_, Object) & " and [IID] = " & CType(IID_, Object)
+                SQL3 = "SELECT * from [Feature-Impact-All-Levels] where [TID] = " & TID_ & " and [IID] = " & IID_
             End If
 
 
@@ -125,7 +125,7 @@ Partial Public Class frmRankFeatures
             Do Until Rst4.EOF = True
                 i = i + 1
 
-                If CType(TID_, Object) = 0 And CType(IID_, Object) >= 4 Then
+                If TID_ = 0 And IID_ >= 4 Then
                     FID_ = Rst4.Fields("Feature ID").Value
                 Else
                     FID_ = Rst4.Fields("FID").Value
@@ -133,33 +133,33 @@ Partial Public Class frmRankFeatures
 
                 If Me.SOLVAVO_only = True Then
                     temp7 = is_feature_solvavo(FID_, current_MSID, current_SOLVAVO_year)
-                    If CType(temp7, Object) = False Then GoTo 111
+                    If temp7 = False Then GoTo 111
                 End If
 
 
                 ' Features that cannot be created new are never listed.
                 temp = can_feature_be_new(FID_)
-                If CType(temp, Object) = "N" Then GoTo 111
+                If temp = "N" Then GoTo 111
 
                 ' A feature may come from several criteria. It is skipped if its FID is already in
                 ' a row.
                 For Me_row As Integer = 0 To RankingGrid.Rows.Count - 1
                     temp2 = Me.RankingGrid.Rows.Item(Me_row).Cells.Item("FID").Value
-                    If CType(FID_, Object) = CType(temp2, Object) Then GoTo 111
+                    If FID_ = temp2 Then GoTo 111
                 Next
 
                 Me.RankingGrid.Rows.Add()
                 Dim last_row As Object
                 last_row = Me.RankingGrid.Rows.Count - 1
-                Me.RankingGrid.Rows.Item(CType(last_row, Integer)).Cells.Item("FID").Value = CType(FID_, Object)
+                Me.RankingGrid.Rows.Item(CType(last_row, Integer)).Cells.Item("FID").Value = FID_
                 Me.RankingGrid.Rows.Item(CType(last_row, Integer)).Cells.Item("Feature").Value = get_feature_name(FID_)
 111:
 
-                If CType(i, Object) = CType(Sc, Object) Then Exit Do
+                If i = Sc Then Exit Do
                 Rst4.MoveNext()
             Loop
             Rst4.Close()
-            If CType(SC_Q, Object) = CType(Ntotal, Object) Then Exit Do
+            If SC_Q = Ntotal Then Exit Do
             Rst3.MoveNext()
         Loop
         Rst3.Close()
