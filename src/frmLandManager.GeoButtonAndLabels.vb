@@ -73,7 +73,7 @@ Partial Public Class frmLandManager
             col_index = DGV_Group.CurrentCell.ColumnIndex
             rowIndex = DGV_Group.CurrentCell.RowIndex
 
-            ' In the group grid the column name holds the feature ID and the row index is the
+            ' In the group grid the column name holds the parameter ID and the row index is the
             ' parameter class. CInt throws if the column name is not numeric.
             PID = CInt(DGV_Group.Columns(col_index).Name)
             currentparameter_class = rowIndex
@@ -247,8 +247,8 @@ Partial Public Class frmLandManager
 
                     parameter = GeoData_store(i, 1)
                     geovalue = GeoData_store(i, 2)
-                    ' Group columns are named by parameter ID. If the name lookup gives Nothing,
-                    ' the data item name for that ID is used instead.
+                    ' Group columns are named by parameter ID. If the parameter lookup gives Nothing,
+                    ' the data item ID for that name is used instead.
                     name2 = get_parameter_ID_from_name(parameter)
                     If IsNothing(name2) Then name2 = get_data_item_ID_from_name(parameter)
 
