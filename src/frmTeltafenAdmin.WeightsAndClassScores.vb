@@ -94,12 +94,7 @@ Partial Public Class frmTeltafenAdmin
         IID = CType(ToolStripComboBox3.SelectedItem, ItemData).s
         FactorID = CType(ToolStripComboBox4.SelectedItem, ItemData).s
         'value cells must be numeric before any stored rows are removed
-        For m = 0 To ParameterWeightGrid.Rows.Count - 1
-            If Not IsNothing(ParameterWeightGrid.Rows(m).Cells("Weight").Value) AndAlso Not IsNumeric(ParameterWeightGrid.Rows(m).Cells("Weight").Value) Then
-                MsgBox("Please enter a number in each value cell.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Invalid value")
-                Exit Sub
-            End If
-        Next
+        If Not are_values_numeric(ParameterWeightGrid, {ParameterWeightGrid.Columns("Weight").Index}) Then Exit Sub
         odb = New DAO.DBEngine().OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
         oRS = open_FIF(odb, "TeltaFen Feature-Impact-Factor", FID, IID, FactorID)
         If oRS.EOF = True Then
@@ -153,14 +148,7 @@ Partial Public Class frmTeltafenAdmin
         FactorID = CType(ToolStripComboBox4.SelectedItem, ItemData).s
         PID = ParameterWeightGrid.Rows(ParameterWeightGrid.CurrentCell.RowIndex).Cells("PID").Value
         'value cells must be numeric before any stored rows are removed
-        For m = 0 To ClassScoreGrid.Rows.Count - 1
-            For c = 2 To ClassScoreGrid.Columns.Count - 1
-                If Not IsNothing(ClassScoreGrid.Rows(m).Cells(c).Value) AndAlso Not IsNumeric(ClassScoreGrid.Rows(m).Cells(c).Value) Then
-                    MsgBox("Please enter a number in each value cell.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Invalid value")
-                    Exit Sub
-                End If
-            Next
-        Next
+        If Not are_values_numeric(ClassScoreGrid, From col As DataGridViewColumn In ClassScoreGrid.Columns Where col.Index >= 2 Select col.Index) Then Exit Sub
         odb = New DAO.DBEngine().OpenDatabase(efadb, False, False, "MS Access;PWD=YOUR_DB_PASSWORD")
         oRS = open_FIF(odb, "TeltaFen Feature-Impact-Factor-Parameter-Class-Scores", FID, IID, FactorID)
         Do Until oRS.EOF = True
@@ -352,6 +340,22 @@ Partial Public Class frmTeltafenAdmin
         oQD.Close()
         odb.Close()
         Return linked
+    End Function
+
+    ''' <summary>
+    ''' False, after telling the user, when a filled cell of the given columns holds no number; empty
+    ''' cells pass. The saves call it before they remove any stored rows.
+    ''' </summary>
+    Function are_values_numeric(ByVal dgv As DataGridView, ByVal columns As IEnumerable(Of Integer)) As Boolean
+        For Each row As DataGridViewRow In dgv.Rows
+            For Each c In columns
+                If Not IsNothing(row.Cells(c).Value) AndAlso Not IsNumeric(row.Cells(c).Value) Then
+                    MsgBox("Please enter a number in each value cell.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Invalid value")
+                    Return False
+                End If
+            Next
+        Next
+        Return True
     End Function
 
     ''' <summary>

@@ -48,15 +48,7 @@ Partial Public Class frmTeltafenAdmin
         End If
 
         'value cells must be numeric before any stored rows are removed
-        For n = 0 To ImpactGrid.Rows.Count - 1
-            For m = 0 To ImpactGrid.Columns.Count - 1
-                x = ImpactGrid.Columns.Item(m).Name
-                If (x = "Single value" Or x = "Value") AndAlso Not IsNothing(ImpactGrid.Rows(n).Cells.Item(m).value) AndAlso Not IsNumeric(ImpactGrid.Rows(n).Cells.Item(m).value) Then
-                    MsgBox("Please enter a number in each value cell.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "Invalid value")
-                    Exit Sub
-                End If
-            Next m
-        Next n
+        If Not are_values_numeric(ImpactGrid, From c As DataGridViewColumn In ImpactGrid.Columns Where c.Name = "Single value" Or c.Name = "Value" Select c.Index) Then Exit Sub
 
         'first delete all existing values.
         Dim DBEngine8 As New DAO.DBEngine
