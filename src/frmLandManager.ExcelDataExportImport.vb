@@ -229,14 +229,7 @@ Partial Public Class frmLandManager
         xlxsheet.SaveAs(saveFile)
         xlxapp.Quit()
         Catch ex As Exception
-            xlxapp.DisplayAlerts = False
-            xlxapp.Quit()
-            If Not IsNothing(db) Then db.Close()
-            ToolStripStatusLabel2.Visible = False
-            ToolStripProgressBar1.Visible = False
-            ToolStripStatusLabel2.Text = ""
-            Cursor.Current = Cursors.Default
-            MsgBox("Export failed: " & ex.Message, MsgBoxStyle.Critical, "Export to Excel")
+            export_failed(xlxapp, db, "Export failed: " & ex.Message)
             Exit Sub
         End Try
 

@@ -359,14 +359,7 @@ close_db:
 
         objExcel.Quit()
         Catch ex As Exception
-            objExcel.DisplayAlerts = False
-            objExcel.Quit()
-            If Not IsNothing(db) Then db.Close()
-            ToolStripStatusLabel2.Visible = False
-            ToolStripProgressBar1.Visible = False
-            ToolStripStatusLabel2.Text = ""
-            Cursor.Current = Cursors.Default
-            MsgBox("Template creation failed: " & ex.Message, MsgBoxStyle.Critical, "Export to Excel")
+            export_failed(objExcel, db, "Template creation failed: " & ex.Message)
             Exit Sub
         End Try
 
@@ -376,6 +369,21 @@ close_db:
         Cursor.Current = Cursors.Default
 
         MsgBox("Template creation successful", MsgBoxStyle.Information, "Export to Excel")
+    End Sub
+
+    ''' <summary>
+    ''' After a failed export to Excel: quits Excel without prompts, closes the farm database if it is
+    ''' open, clears the status strip and tells the user why.
+    ''' </summary>
+    Private Sub export_failed(ByVal xlapp As Microsoft.Office.Interop.Excel.Application, ByVal db As DAO.Database, ByVal message As String)
+        xlapp.DisplayAlerts = False
+        xlapp.Quit()
+        If Not IsNothing(db) Then db.Close()
+        ToolStripStatusLabel2.Visible = False
+        ToolStripProgressBar1.Visible = False
+        ToolStripStatusLabel2.Text = ""
+        Cursor.Current = Cursors.Default
+        MsgBox(message, MsgBoxStyle.Critical, "Export to Excel")
     End Sub
 
     
