@@ -116,8 +116,9 @@ Partial Module Module2
         rs1 = db.OpenRecordset(strSQL)
 
         ' DAO counts only the rows it has visited, so MoveLast is needed before RecordCount gives
-        ' the full total. The RID must have at least one content row, because MoveLast on an empty
-        ' recordset raises an error.
+        ' the full total. A report with no content rows leaves the list empty, as MoveLast on an
+        ' empty recordset raises an error.
+        If rs1.EOF Then Exit Try
         rs1.MoveLast()
         numplans = rs1.RecordCount
         rs1.MoveFirst()

@@ -273,6 +273,8 @@ close_and_return:
             ' The feature name heading is written before that feature's limits, even when the
             ' feature has none.
             writer.WriteLine("<p><strong>" & get_feature_name(rs.Fields.Item("Feature ID").Value) & ":</strong></p>")
+            ' Buffer rows (rec_count 1) apply in their regulatory context, as the element's rules show them.
+            If rec_count = 1 Then writer.WriteLine("<p>Regulatory context: " & parameter_class_from_ID(rs.Fields.Item("PID").Value, rs.Fields.Item("CID").Value, 1) & "</p>")
 
             If Not IsDBNull(rs.Fields.Item("Min width").Value) Then
 

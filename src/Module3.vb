@@ -15,6 +15,7 @@ Partial Module Module3
     ''' selects one Biblio row.
     ''' </summary>
     Public Sub html_biblio_list(ByVal writer As System.IO.StreamWriter, ByVal lst As ListBox)
+        If lst.Items.Count = 0 Then Exit Sub
         Dim db As Database
         Dim dbe As DBEngine
         dbe = New DBEngine

@@ -42,6 +42,8 @@ Partial Public Class frmAdmin
         If Not rs.EOF Then
             MsgBox("That year already exists", MsgBoxStyle.Critical, "Duplicate year")
             rs.Close()
+            db.Close()
+            Exit Sub
         Else
             rs.AddNew()
             rs.Fields("SOLVAVO Year").Value = new_admin_year
@@ -105,6 +107,8 @@ Partial Public Class frmAdmin
         rs_existing_year = db.OpenRecordset(strSQL)
         strSQL = "SELECT * from [" & table_name & "]"
         rs_new_year = db.OpenRecordset(strSQL)
+        ' A table with no rows for the source year has nothing to copy.
+        If rs_existing_year.EOF Then GoTo close_tables
         ' In DAO, RecordCount only counts rows already visited, so MoveLast is needed before it
         ' gives the full total used to stop the loop.
         rs_existing_year.MoveLast()
@@ -143,6 +147,7 @@ nextfield:
 
         Loop
 
+close_tables:
         rs_existing_year.Close()
         rs_new_year.Close()
         rs_existing_year = Nothing
@@ -360,13 +365,13 @@ nextfield:
     End Sub
 
     ''' <summary>
-    ''' Both group classes must be selected, because each CType of SelectedItem needs a selected
-    ''' item.
+    ''' Saves nothing unless a species and both group classes are selected.
     ''' </summary>
     Private Sub ToolStripButton30_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton30.Click
         Dim SID As Object
         Dim GCID1 As Object
         Dim GCID2 As Object
+        If ListBox8.SelectedItem Is Nothing Or ListBox9.SelectedItem Is Nothing Or ListBox10.SelectedItem Is Nothing Then Exit Sub
         SID = CInt(CType(ListBox8.SelectedItem, ItemData).s)
         GCID1 = CInt(CType(ListBox9.SelectedItem, ItemData).s)
         GCID2 = CInt(CType(ListBox10.SelectedItem, ItemData).s)
@@ -401,6 +406,9 @@ nextfield:
         Dim SID As Object
         Dim GCID1 As Object
         Dim GCID2 As Object
+        ' ListBox8's handler selects the classes of a stored row, so with either class list
+        ' unselected (as after a delete) the species has no row to delete.
+        If ListBox8.SelectedItem Is Nothing Or ListBox9.SelectedItem Is Nothing Or ListBox10.SelectedItem Is Nothing Then Exit Sub
         SID = CInt(CType(ListBox8.SelectedItem, ItemData).s)
         GCID1 = CInt(CType(ListBox9.SelectedItem, ItemData).s)
         GCID2 = CInt(CType(ListBox10.SelectedItem, ItemData).s)
@@ -470,6 +478,8 @@ nextfield:
         ' element and year are removed.
         strSQL = "SELECT * from [Element CW] where [Activated] = 'N'"
         rs = db.OpenRecordset(strSQL)
+        ' With no deactivated element there is nothing to remove.
+        If rs.EOF Then GoTo close_elements
         ' MoveLast gives the full RecordCount so that the outer loop runs exactly once per
         ' deactivated element.
         rs.MoveLast()
@@ -508,6 +518,7 @@ nextrecord:
 
         Loop
 
+close_elements:
         rs.Close()
         rs = Nothing
         db.Close()

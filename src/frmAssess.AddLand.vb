@@ -206,7 +206,7 @@ found:
         If Not (i < DataGridView1.Rows.Count - 1) Then
             DataGridView1.Rows.Add()
             Dim tie = DataGridView1.CurrentCell.RowIndex
-            DataGridView1.CurrentCell = DataGridView1.Rows(tie + 1).Cells(1)
+            DataGridView1.CurrentCell = DataGridView1.Rows(tie + 1).Cells("SOLVAVO Element")
         End If
         ' Saves only after the matching row has been updated.
         save_SOLVAVO_features(SEID, EFAID)

@@ -97,8 +97,8 @@ Partial Public Class frmImpTemp
             ' Cleared whatever the answer was, so choosing No discards the pending changes.
             saveflag = 0
 
-            ' The grid is reset to defaults before the file dialog opens. A cancel below leaves
-            ' those defaults shown with saveflag at 0.
+            ' The grid is reset to defaults before the file dialog opens. A cancel below shows the
+            ' current file's options again, so a later Save does not write the defaults over them.
             setup_DGV_Options()
             Dim ofile
             Dim osfd As New SaveFileDialog()
@@ -119,6 +119,7 @@ Partial Public Class frmImpTemp
             If osfd.FileName <> ("") Then
                 ofile = osfd.FileName
             Else
+                If current_ecit <> "" Then load_DGV_Options()
                 Exit Sub
             End If
 

@@ -24,13 +24,15 @@ Partial Public Class frmTeltafenAdmin
     End Sub
 
     Private Sub Button15_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button15.Click
-        ' This needs a selected item, because SelectedIndex is -1 when nothing is selected.
+        ' SelectedIndex is -1 when nothing is selected, and then there is nothing to remove.
         Dim i = ListBox6.SelectedIndex
+        If i = -1 Then Exit Sub
         ListBox6.Items.RemoveAt(i)
     End Sub
 
     Private Sub Button16_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button16.Click
         Dim s$
+        If ListBox5.SelectedItem Is Nothing Then Exit Sub
         Dim fid = CType(ListBox5.SelectedItem, ItemData).s
         If fid = Nothing Then Exit Sub
         Dim DBE As New DAO.DBEngine
@@ -102,6 +104,7 @@ Partial Public Class frmTeltafenAdmin
 
     Private Sub Button17_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button17.Click
         Dim s$
+        If ListBox5.SelectedItem Is Nothing Or ListBox9.SelectedItem Is Nothing Then Exit Sub
         Dim fid = CInt(CType(ListBox5.SelectedItem, ItemData).s)
         Dim biblio_id = CInt(CType(ListBox9.SelectedItem, ItemData).s)
 
@@ -129,6 +132,7 @@ ending:
 
     Private Sub Button18_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button18.Click
         Dim s$
+        If ListBox5.SelectedItem Is Nothing Or ListBox8.SelectedItem Is Nothing Then Exit Sub
         Dim fid = CInt(CType(ListBox5.SelectedItem, ItemData).s)
         Dim biblio_id = CInt(CType(ListBox8.SelectedItem, ItemData).s)
 

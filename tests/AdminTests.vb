@@ -48,6 +48,24 @@ Public Class AdminTests
             Assert.Equal(without_year(t, 2015), without_year(t, 2016))
         Next
         Assert.Single(Rows("SELECT * FROM [Version] WHERE [Version type] = 'SOLVAVO data' AND [SOLVAVO Year] = 2016"))
+
+        ' The same year again is refused with no second version row; a year made from one with no
+        ' rows in a table still gets the tables after it.
+        Rows("DELETE FROM [Rules - Dimensions - Buffers] WHERE [SOLVAVO Year] = 2016")
+        current_SOLVAVO_year_ADMIN = 2016
+        Using admin As New frmAdmin, answers As New Answers("Yes", "OK", "Yes")
+            admin.Show()
+            admin.TabControl1.SelectedIndex = 0
+            admin.TextBox11.Text = "2016"
+            admin.Button24.PerformClick()
+            admin.TextBox11.Text = "2017"
+            admin.Button24.PerformClick()
+            answers.AllAnswered()
+        End Using
+        Assert.Single(Rows("SELECT * FROM [Version] WHERE [Version type] = 'SOLVAVO data' AND [SOLVAVO Year] = 2016"))
+        For Each t In tables
+            Assert.Equal(without_year(t, 2016), without_year(t, 2017))
+        Next
     End Sub
 
     <Fact>
@@ -66,9 +84,32 @@ Public Class AdminTests
                 admin.CheckedListBox2.SetItemChecked(i, FID = 2)
             Next
             admin.ToolStripButton18.PerformClick()
+            ' with no element deactivated, removing their features removes nothing
+            Rows("UPDATE [Element CW] SET [Activated] = 'Y'")
+            admin.ToolStripButton33.PerformClick()
         End Using
         Assert.Equal({"2|1", "3|0"}, Rows("SELECT [FID], [Required] FROM [Element-Features] WHERE [MSID] = 1 AND [EID] = 19 AND [SOLVAVO Year] = 2015 ORDER BY [FID]"))
         Assert.Equal(others_before, Rows(others))
+    End Sub
+
+    <Fact>
+    Public Sub A_species_group_pair_is_saved_only_with_both_classes_and_deleted_once()
+        Using admin As New frmAdmin
+            admin.Show()
+            admin.TabControl1.SelectedIndex = 2
+            admin.Button28.PerformClick()
+            Choose(admin.ListBox8, 590)
+            Choose(admin.ListBox9, 1060)
+            admin.ToolStripButton30.PerformClick()
+            Assert.Empty(Rows("SELECT * FROM [Species Groups CC]"))
+            Choose(admin.ListBox10, 1071)
+            admin.ToolStripButton30.PerformClick()
+            Assert.Equal({"590|1060|1071"}, Rows("SELECT * FROM [Species Groups CC]"))
+            admin.ToolStripButton31.PerformClick()
+            Assert.Equal(-1, admin.ListBox9.SelectedIndex)
+            admin.ToolStripButton31.PerformClick()
+        End Using
+        Assert.Empty(Rows("SELECT * FROM [Species Groups CC]"))
     End Sub
 
     <Fact>

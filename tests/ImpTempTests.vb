@@ -79,6 +79,15 @@ Public Class ImpTempTests
                 Assert.Equal(parameters, Listed(frm.ListBox2))
             End Using
         Next
+
+        ' New with its file dialog cancelled leaves the open file's settings, which Save keeps
+        Using frm = Window(True), answers As New Answers(ecpo, "Cancel")
+            Click(frm, "ToolStripButton4_Click")
+            Click(frm, "ToolStripButton1_Click")
+            answers.AllAnswered()
+            Click(frm, "ToolStripButton5_Click")
+            Assert.Equal("Yes", OptionRow(frm, "Single file").Cells("Setting").Value)
+        End Using
     End Sub
 
     <Fact>

@@ -96,6 +96,8 @@ Public Class LandManagerPagesTests
         Using lfm = Open("Strip", 1, "Wide strip", 1, "Clover", 2, "Crop", 2, "Fine crop", 2, "Vetch", 2)
             Dim check = Function(land As String, values As Object(,), eid As Integer) lfm.check_solvavo_rules(Enter(lfm, land, values), Nothing, eid, get_land_feature_ID(get_land_ID_from_name(land)))
             Assert.Equal("", check("Strip", {{-5, "6"}, {-6, "400"}, {108, "Example watercourse"}}, 12))
+            ' the buffer strip element has no feature rows: its feature rules are its buffer rows, in their context
+            Assert.Contains("<p><strong>Example buffer strip:</strong></p>" & Environment.NewLine & "<p>Regulatory context: Example watercourse</p>", File.ReadAllText(TestDir & "/solvavo_report.htm"))
             Assert.Equal("", check("Clover", {{-4, "2000"}, {1, "Coarse"}, {58, "Example clover"}}, 19))
             ' dimensions that the rules need and that were not entered: the eligibility is uncertain
             Assert.StartsWith("<li>The length of the feature must be entered", lfm.check_solvavo_rules(get_land_ID_from_name("Clover"), Nothing, 12, 2))

@@ -99,6 +99,20 @@ Public Class TeltafenAdminTests
     End Sub
 
     <Fact>
+    Public Sub The_feature_impact_and_reference_buttons_change_nothing_while_their_items_are_not_chosen()
+        Dim links = Function() Column("SELECT [FID] || ' ' || [IID] from [TeltaFen Feature-Impact]").Concat(Column("SELECT [FID] || ' ' || [RID] from [Feature-Biblio]")).OrderBy(Function(l) l).ToList
+        Dim before = links()
+        admin.TabControl1.SelectedIndex = 6
+        Pick(admin.ListBox5, "Example buffer strip")
+        Assert.Equal({-1, -1, -1}, {admin.ListBox6.SelectedIndex, admin.ListBox8.SelectedIndex, admin.ListBox9.SelectedIndex})
+        ' Remove impact, Add reference, Remove reference with nothing chosen in their lists, then Save
+        For Each b In {admin.Button15, admin.Button17, admin.Button18, admin.Button16}
+            b.PerformClick()
+        Next
+        Assert.Equal(before, links())
+    End Sub
+
+    <Fact>
     Public Sub Linking_a_feature_to_an_SNH_replaces_its_previous_link()
         admin.TabControl1.SelectedIndex = 2
         Pick(admin.ListBox2, "Example buffer strip")
